@@ -1,0 +1,762 @@
+Option Explicit On
+Imports System.IO
+Imports System.Runtime.InteropServices
+Imports System.Security.AccessControl
+Imports System.Security.Cryptography
+Imports Interop
+Imports Microsoft.Win32.SafeHandles
+Imports Microsoft.VisualBasic.FileIO
+Imports System.Threading
+Imports System.Globalization
+
+Partial Public Class CYRIBEXFile
+    Implements IDisposable
+
+
+#Region "ファイルコピーまわり"
+    Partial Public Class CYRIBEXCopyFile
+        Implements IDisposable
+
+#Region "デリゲート"
+        ''' <summary>
+        ''' CYRIBEXFileクラス実行の際のコントロールセット状態を現すフラグ
+        ''' </summary>
+        Private BlnCls_SetControlCopyFileFlag As Boolean
+        'CYRIBEXFileクラスイベント認識　インスタンスコントロール管理用　　ArrayListで複数個認識可能
+        ''' <summary>
+        ''' End listeners; an entry is removed once its end event is raised.
+        ''' </summary>
+        Private Instance_Event_CopyFileEnd As ArrayList
+        ''' <summary>
+        ''' Reset to 0 when a copy ends, whatever the end style.
+        ''' </summary>
+        Private IntCls_CopyFileRun As Integer
+#End Region
+
+#Region "クラス起動非同期書き込み終了ルーチン【Streamを用いたファイル操作】"
+
+        ''' <summary>
+        ''' コピーファイルデータの書き込みの終了通知メソッド　コールバック処理でコール(CYRIBEX_CopyFileInfoオブジェクト参照付き)
+        ''' </summary>
+        ''' <param name="Ar">コール側より渡された非同期IAsyncResultオブジェクト(CYRIBEX_CopyFileInfoオブジェクト参照付き)</param>
+        Private Sub EndWritesCallback(ByVal Ar As IAsyncResult)
+            ' Ends one asynchronous write and verifies it when CopyCompare is set. It then updates
+            ' progress and listeners, and either starts the next read or ends the copy.
+            ' BlnVal_future set to True makes Finally call the end routine. On the path that
+            ' starts the next read it stays False, so the copy continues.
+            Dim BlnVal_future As Boolean = False
+            ' Stays Nothing if the state cast fails. The end routine still runs then, and only
+            ' resets IntCls_CopyFileRun.
+            Dim ClsVal_CopyFileInfo As CYRIBEX_CopyFileInfo = Nothing
+            Dim EndStyle_Val As CYRIBEXFileCopy_EndStyle = CYRIBEXFileCopy_EndStyle.NoErr
+            Try
+                'CYRIBEX_CopyFileInfoオブジェクトの参照を取得する
+                ClsVal_CopyFileInfo = CType(Ar.AsyncState, CYRIBEX_CopyFileInfo)
+                '非同期書き込みを終了する
+                ClsVal_CopyFileInfo.FS_Destinations(0).EndWrite(Ar)
+                ' EndWrite above rethrows any error from the write, which reaches the outer Catch
+                ' and ends the copy with ErrStop. Only FS_Destinations(0) is written and verified
+                ' in this callback. This flag starts as True so that, with CopyCompare off, every
+                ' chunk counts as matching.
+                Dim BlnVal_future1 As Boolean = True    '書き込み内容が一致しているかを確認する為の変数
+                If ClsVal_CopyFileInfo.CopyCompare = True Then
+                    ' The write has already ended, so Flush(True) pushes it to disk before it is
+                    ' read back. The verification stream is never repositioned here. It advances
+                    ' one chunk per callback, so it stays aligned with the bytes just written only
+                    ' while every chunk is verified in order.
+                    ClsVal_CopyFileInfo.FS_Destinations(0).Flush(True)
+                    BlnVal_future1 = False
+                    ' The buffer is sized to this chunk's bytes, not MaxReadSize, so a shorter
+                    ' last chunk compares only what it holds. For example, a 10,000 byte file with
+                    ' a 4,096 byte buffer verifies 4,096, then 4,096, then 1,808 bytes.
+                    Dim DataVal_Buffer As Byte() = New Byte((ClsVal_CopyFileInfo.Lng_ReadSize) - 1) {}
+                    Dim IntVal_ComRet As Integer = ClsVal_CopyFileInfo.FS_DestinationReads(0).Read(DataVal_Buffer, 0, DataVal_Buffer.Length)
+                    ' A short read counts as a mismatch, so a destination shorter than what was
+                    ' written ends the copy with ErrStop.
+                    If IntVal_ComRet = ClsVal_CopyFileInfo.Lng_ReadSize Then
+                        If memcmp(DataVal_Buffer, ClsVal_CopyFileInfo.DataBuff, New UIntPtr(CUInt(IntVal_ComRet))) = 0 Then
+                            BlnVal_future1 = True
+                        End If
+                    End If
+                End If
+                'Read and write the file and catch the exception if there is one
+                Dim BlnVal_future2 As Boolean = False
+                Try
+                    '書き込み内容が一致しない場合はエラー
+                    If BlnVal_future1 = False Then
+                        ' A mismatch stops the whole copy; the chunk is not written again.
+                        BlnVal_future = True
+                        EndStyle_Val = CYRIBEXFileCopy_EndStyle.ErrStop
+                    Else
+                        ' Offset moves forward only after the chunk is written and, when enabled,
+                        ' verified. The controls and listeners below see the new value.
+                        ClsVal_CopyFileInfo.Offset += ClsVal_CopyFileInfo.Lng_ReadSize
+                        '現在のコピーバイト数を変更する
+                        Try
+                            'コントロールを変更する
+                            If ClsVal_CopyFileInfo.Control IsNot Nothing AndAlso ClsVal_CopyFileInfo.Control.Control.Count > 0 Then
+                                With ClsVal_CopyFileInfo.Control.Control
+                                    For ForCnt As Integer = 0 To .Count - 1
+                                        With CType(.Item(ForCnt), CYRIBEX_DispControl)
+                                            Select Case .Int_ControlKind
+                                                Case CYRIBEX_DispControl_ControlKind.Kind_CYRIBEX, CYRIBEX_DispControl_ControlKind.Kind_Standard
+                                                    ' The callback runs off the UI thread, so the update
+                                                    ' goes through Invoke on the owning form. Invoke
+                                                    ' waits for it, so the next read starts only
+                                                    ' afterwards. One call is enough because
+                                                    ' SetControl_CopyFile walks every control itself;
+                                                    ' the first control with a form only supplies the
+                                                    ' thread. Failures are ignored so a missing form
+                                                    ' never stops the copy.
+                                                    If .Obj_Control IsNot Nothing AndAlso .Obj_Control.Parent.FindForm IsNot Nothing Then
+                                                        'コントロールのセット
+                                                        .Obj_Control.Parent.FindForm.Invoke(New SetControlCopyFileHandler(AddressOf SetControl_CopyFile), ClsVal_CopyFileInfo)
+                                                        Exit For
+                                                    End If
+                                            End Select
+                                        End With
+                                    Next
+                                End With
+                            End If
+                        Catch ex As Exception
+
+                        End Try
+                        If Instance_Event_CopyFileDataWrite IsNot Nothing AndAlso Instance_Event_CopyFileDataWrite.Count > 0 Then
+                            Dim ControlEvent As CYRIBEXCopyFileEvents_Private = GetEvents_Event_CopyFile(Instance_Event_CopyFileDataWrite, ClsVal_CopyFileInfo.SourceFile, ClsVal_CopyFileInfo.DestinationFile)
+                            If ControlEvent IsNot Nothing Then
+                                If ControlEvent.IntCls_Instance_Event_Handler IsNot Nothing Then
+                                    ' The handler is attached only for this one raise and removed
+                                    ' right after. That way the shared event reaches just the
+                                    ' listener whose source and destination match this copy.
+                                    AddHandler Event_CopyFileDataWrite, ControlEvent.IntCls_Instance_Event_Handler
+                                    Try
+                                        Dim EventArgs As CYRIBEXFileCopyEventArgs = New CYRIBEXFileCopyEventArgs(ClsVal_CopyFileInfo.SourceFileSize, ClsVal_CopyFileInfo.Offset, CYRIBEXFileCopy_EndStyle.Running, ClsVal_CopyFileInfo.Obj_Source)
+                                        RaiseEvent Event_CopyFileDataWrite(Nothing, EventArgs)
+                                        ' A listener sets SearchStop to ask for a stop, which ends
+                                        ' the copy with UserStop after this chunk.
+                                        If EventArgs.SearchStop = True Then
+                                            BlnVal_future2 = True
+                                            EndStyle_Val = CYRIBEXFileCopy_EndStyle.UserStop
+                                        End If
+                                        EventArgs = Nothing
+                                    Catch ex As Exception
+
+                                    End Try
+                                    ' This runs even when a listener throws, because the Try above
+                                    ' swallows the exception. Otherwise the handler would stay
+                                    ' attached and also receive later raises.
+                                    RemoveHandler Event_CopyFileDataWrite, ControlEvent.IntCls_Instance_Event_Handler
+                                End If
+                            End If
+                        End If
+                        ' The stop flag is polled once per chunk, after the listeners, so Offset
+                        ' already includes the last written chunk when the copy ends.
+                        If BlnCls_StopCopyFile = True Then
+                            BlnVal_future2 = True
+                            EndStyle_Val = CYRIBEXFileCopy_EndStyle.UserStop
+                        End If
+                        '中止フラグを見て中止の場合はエラー
+                        If BlnVal_future2 = False Then
+                            '次の書き込みを開始する
+                            With ClsVal_CopyFileInfo
+                                ' With no source stream left nothing can be read, so the copy ends
+                                ' with ErrStop.
+                                If .FS_Source Is Nothing Then
+                                    BlnVal_future = True
+                                    EndStyle_Val = CYRIBEXFileCopy_EndStyle.ErrStop
+                                Else
+                                    ' DataBuff is reused for the next read. The write has ended
+                                    ' and the compare is done, so its old contents are no longer
+                                    ' needed.
+                                    .FS_Source.BeginRead(.DataBuff, 0, .MaxReadSize, AddressOf EndReadsCallback, ClsVal_CopyFileInfo)
+                                End If
+                            End With
+                        Else
+                            BlnVal_future = True
+                        End If
+                    End If
+                Catch ex As Exception
+                    'Some other exception, possibly I/O related.
+                    ' Do not attempt to reset because this does not solve most errors
+                    ' and will result in an infinite loop.
+                    BlnVal_future = True
+                    ' Any exception ends the copy with ErrStop; there is no retry.
+                    EndStyle_Val = CYRIBEXFileCopy_EndStyle.ErrStop
+                End Try
+            Catch ex As Exception
+                BlnVal_future = True
+                EndStyle_Val = CYRIBEXFileCopy_EndStyle.ErrStop
+            Finally
+                '終了ルーチンを呼び出す
+                If BlnVal_future = True Then
+                    EndReadWriteCallback(ClsVal_CopyFileInfo, EndStyle_Val)
+                End If
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' コピーファイル終了時コールバック処理　The EndReadWriteCallback subroutine will receive all of the information about the copy and
+        ''' do any post processing (I.e., flush the buffer to the destination file,
+        ''' close files).
+        ''' </summary>
+        Private Sub EndReadWriteCallback(ByRef ClsRef_FileCopyInfo As CYRIBEX_CopyFileInfo, ByVal IntVal_EndStyle As CYRIBEXCopyFile.CYRIBEXFileCopy_EndStyle)
+            ' Both stay -1 when the copy info is Nothing or an exception occurs before they are
+            ' read, so the end listener can receive -1 for size and offset.
+            Dim LngVal_Filesize As Long = -1
+            Dim LngVal_Offset As Long = -1
+            Try
+                If ClsRef_FileCopyInfo IsNot Nothing Then
+                    'Closes all streams, then copies the source 
+                    ' properties to the the destination and all other files.
+                    With ClsRef_FileCopyInfo
+                        ' All streams are closed before the destination times are set, so no
+                        ' pending write can change those times afterwards.
+                        If .FS_Source IsNot Nothing Then
+                            With .FS_Source
+                                .Close()
+                                .Dispose()
+                            End With
+                            .FS_Source = Nothing
+                        End If
+                        If .FS_Destination IsNot Nothing Then
+                            With .FS_Destination
+                                .Flush()
+                                .Close()
+                                .Dispose()
+                            End With
+                            .FS_Destination = Nothing
+                        End If
+                        If .FS_DestinationRead IsNot Nothing Then
+                            With .FS_DestinationRead
+                                .Close()
+                                .Dispose()
+                            End With
+                            .FS_DestinationRead = Nothing
+                        End If
+                        ' Exceptions here are swallowed so the metadata step below still runs.
+                        Try
+                            If .FS_Destinations IsNot Nothing Then
+                                For ForVar_Cnt As Integer = 0 To .FS_Destinations.Length - 1
+                                    .FS_Destinations(ForVar_Cnt).Flush()
+                                    .FS_Destinations(ForVar_Cnt).Close()
+                                    .FS_Destinations(ForVar_Cnt).Dispose()
+                                    .FS_Destinations(ForVar_Cnt) = Nothing
+                                Next
+                                .FS_Destinations = Nothing
+                            End If
+                        Catch ex As Exception
+
+                        End Try
+                        Try
+                            If .FS_DestinationReads IsNot Nothing Then
+                                If .FS_DestinationReads.Length > 0 Then
+                                    For ForVar_Cnt As Integer = 0 To .FS_DestinationReads.Length - 1
+                                        If .FS_DestinationReads(ForVar_Cnt) IsNot Nothing Then
+                                            With .FS_DestinationReads(ForVar_Cnt)
+                                                .Close()
+                                                .Dispose()
+                                            End With
+                                        End If
+                                        .FS_DestinationReads(ForVar_Cnt) = Nothing
+                                    Next
+                                    .FS_DestinationReads = Nothing
+                                End If
+                            End If
+                        Catch ex As Exception
+
+                        End Try
+                    End With
+                    Dim StrVal_Path As String = Directory.GetCurrentDirectory
+                    If String.IsNullOrEmpty(ClsRef_FileCopyInfo.SourceFile) = False Then
+                        ' Paths of 260 characters or more, the Windows MAX_PATH limit, are
+                        ' skipped: no times, security or attributes are copied to them.
+                        If ClsRef_FileCopyInfo.SourceFile.Length < 260 Then
+                            Dim NewFileInfo As New FileInfo(ClsRef_FileCopyInfo.SourceFile)
+                            ' DestinationFiles being Nothing means a single destination in
+                            ' DestinationFile. Otherwise every entry of DestinationFiles is
+                            ' handled, and DestinationFile is not used here.
+                            If ClsRef_FileCopyInfo.DestinationFiles Is Nothing Then
+                                If String.IsNullOrEmpty(ClsRef_FileCopyInfo.DestinationFile) = False Then
+                                    If ClsRef_FileCopyInfo.DestinationFile.Length < 260 Then
+                                        Dim OldFileInfo As New FileInfo(ClsRef_FileCopyInfo.DestinationFile)
+                                        ' Metadata is copied only when the destination has the
+                                        ' source's length, so a stopped or failed copy keeps its
+                                        ' own times and does not look complete.
+                                        If NewFileInfo.Length = OldFileInfo.Length Then
+                                            ' Timestamps cannot be set on a read-only file, so
+                                            ' ReadOnly is cleared first. Xor clears the bit here
+                                            ' only because it was just checked to be set. The
+                                            ' source attributes, ReadOnly included, are applied
+                                            ' again at the end.
+                                            If (OldFileInfo.Attributes And FileAttributes.ReadOnly) <> 0 Then
+                                                OldFileInfo.Attributes = OldFileInfo.Attributes Xor FileAttributes.ReadOnly
+                                            End If
+                                            '一度カレントカルチャーを保存
+                                            Dim OldInfo As CultureInfo = CultureInfo.CurrentCulture
+                                            ' The current culture is swapped only for the time
+                                            ' copy and restored in Finally, even when something
+                                            ' throws.
+                                            Try
+                                                'UTCを用いるためInvariantCultureを設定
+                                                Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture
+                                                ' Up to 5 passes. Each time is written again only
+                                                ' until it reads back equal to the source. For
+                                                ' example, if the creation time matches on pass 1
+                                                ' and the write time on pass 3, the loop makes 3
+                                                ' passes and sets the creation time once.
+                                                Dim ForVar_TimeCopyErrCnt As Integer = 5
+                                                Dim BlnVar_RecTry As Boolean = False
+                                                Dim BlnVar_CreTimeTry As Boolean = True
+                                                Dim BlnVar_WriteTimeTry As Boolean = True
+                                                Do
+                                                    'リトライフラグ初期化
+                                                    BlnVar_RecTry = False
+                                                    '作成時間設定のリトライの場合以外
+                                                    If BlnVar_CreTimeTry = True Then
+                                                        ' A failure is ignored here; the comparison below
+                                                        ' decides whether to try again.
+                                                        Try
+                                                            OldFileInfo.CreationTimeUtc = NewFileInfo.CreationTimeUtc
+                                                        Catch ex As Exception
+
+                                                        End Try
+                                                    End If
+                                                    '更新時間設定のリトライの場合以外
+                                                    If BlnVar_WriteTimeTry = True Then
+                                                        Try
+                                                            OldFileInfo.LastWriteTimeUtc = NewFileInfo.LastWriteTimeUtc
+                                                        Catch ex As Exception
+
+                                                        End Try
+                                                    End If
+                                                    '設定されていない場合はリトライフラグを設定する
+                                                    If OldFileInfo.CreationTimeUtc <> NewFileInfo.CreationTimeUtc Then
+                                                        BlnVar_RecTry = True
+                                                    Else
+                                                        BlnVar_CreTimeTry = False
+                                                    End If
+                                                    If OldFileInfo.LastWriteTimeUtc <> NewFileInfo.LastWriteTimeUtc Then
+                                                        BlnVar_RecTry = True
+                                                    Else
+                                                        BlnVar_WriteTimeTry = False
+                                                    End If
+                                                    'リトライカウンタの減少とリトライの最大数重複によるフラグ無効化
+                                                    ForVar_TimeCopyErrCnt -= 1
+                                                    ' After the fifth pass the loop ends even if a time
+                                                    ' still differs, and no error is reported for it.
+                                                    If ForVar_TimeCopyErrCnt <= 0 Then BlnVar_RecTry = False
+                                                Loop While BlnVar_RecTry
+                                            Catch ex As Exception
+
+                                            Finally
+                                                'カレントカルチャーの再設定
+                                                Thread.CurrentThread.CurrentCulture = OldInfo
+                                            End Try
+                                            Try
+                                                ' Security is copied after the times. A failure is
+                                                ' ignored and leaves the destination's own access
+                                                ' rules.
+                                                OldFileInfo.SetAccessControl(NewFileInfo.GetAccessControl)
+                                            Catch ex As Exception
+
+                                            End Try
+                                            Try
+                                                ' Attributes come last, so a source ReadOnly bit is
+                                                ' set only after the times were written.
+                                                OldFileInfo.Attributes = NewFileInfo.Attributes
+                                            Catch ex As Exception
+
+                                            End Try
+                                        End If
+
+                                    End If
+                                End If
+                            Else
+                                ' Same steps as for a single destination, per entry.
+                                ' CopyErrorStyle is indexed in step with DestinationFiles.
+                                For ForVar_Cnt As Integer = 0 To ClsRef_FileCopyInfo.DestinationFiles.Length - 1
+                                    Try
+                                        If String.IsNullOrEmpty(ClsRef_FileCopyInfo.DestinationFiles(ForVar_Cnt)) = False Then
+                                            If ClsRef_FileCopyInfo.DestinationFiles(ForVar_Cnt).Length < 260 Then
+                                                Dim OldFileInfo As New FileInfo(ClsRef_FileCopyInfo.DestinationFiles(ForVar_Cnt))
+                                                If NewFileInfo.Length = OldFileInfo.Length Then
+                                                    If (OldFileInfo.Attributes And FileAttributes.ReadOnly) <> 0 Then
+                                                        OldFileInfo.Attributes = OldFileInfo.Attributes Xor FileAttributes.ReadOnly
+                                                    End If
+                                                    '一度カレントカルチャーを保存
+                                                    Dim OldInfo As CultureInfo = CultureInfo.CurrentCulture
+                                                    Try
+                                                        'UTCを用いるためInvariantCultureを設定
+                                                        Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture
+                                                        Dim ForVar_TimeCopyErrCnt As Integer = 5
+                                                        Dim BlnVar_RecTry As Boolean = False
+                                                        Dim BlnVar_CreTimeTry As Boolean = True
+                                                        Dim BlnVar_WriteTimeTry As Boolean = True
+                                                        Do
+                                                            'リトライフラグ初期化
+                                                            BlnVar_RecTry = False
+                                                            '作成時間設定のリトライの場合以外
+                                                            If BlnVar_CreTimeTry = True Then
+                                                                Try
+                                                                    OldFileInfo.CreationTimeUtc = NewFileInfo.CreationTimeUtc
+                                                                Catch ex As Exception
+
+                                                                End Try
+                                                            End If
+                                                            '更新時間設定のリトライの場合以外
+                                                            If BlnVar_WriteTimeTry = True Then
+                                                                Try
+                                                                    OldFileInfo.LastWriteTimeUtc = NewFileInfo.LastWriteTimeUtc
+                                                                Catch ex As Exception
+
+                                                                End Try
+                                                            End If
+                                                            '設定されていない場合はリトライフラグを設定する
+                                                            If OldFileInfo.CreationTimeUtc <> NewFileInfo.CreationTimeUtc Then
+                                                                BlnVar_RecTry = True
+                                                            Else
+                                                                BlnVar_CreTimeTry = False
+                                                            End If
+                                                            If OldFileInfo.LastWriteTimeUtc <> NewFileInfo.LastWriteTimeUtc Then
+                                                                BlnVar_RecTry = True
+                                                            Else
+                                                                BlnVar_WriteTimeTry = False
+                                                            End If
+                                                            'リトライカウンタの減少とリトライの最大数重複によるフラグ無効化
+                                                            ForVar_TimeCopyErrCnt -= 1
+                                                            If ForVar_TimeCopyErrCnt <= 0 Then BlnVar_RecTry = False
+                                                        Loop While BlnVar_RecTry
+                                                    Catch ex As Exception
+
+                                                    Finally
+                                                        'カレントカルチャーの再設定
+                                                        Thread.CurrentThread.CurrentCulture = OldInfo
+                                                    End Try
+                                                    Try
+                                                        OldFileInfo.SetAccessControl(NewFileInfo.GetAccessControl)
+                                                    Catch ex As Exception
+
+                                                    End Try
+                                                    Try
+                                                        OldFileInfo.Attributes = NewFileInfo.Attributes
+                                                    Catch ex As Exception
+
+                                                    End Try
+                                                End If
+                                            End If
+                                        End If
+                                    Catch ex As Exception
+                                        ' Any exception for this destination marks it
+                                        ' STYLE_NOTCOPY, and the loop goes on with the next one.
+                                        ClsRef_FileCopyInfo.CopyErrorStyle(ForVar_Cnt) = CYRIBEX_FILECOPY_ERROR_STYLE.STYLE_NOTCOPY
+                                    Finally
+                                        ' Every entry not marked STYLE_NOTCOPY becomes
+                                        ' STYLE_NOERROR, including one skipped for a long path or
+                                        ' a length mismatch. A STYLE_NOTCOPY set before this point
+                                        ' is kept.
+                                        If ClsRef_FileCopyInfo.CopyErrorStyle(ForVar_Cnt) <> CYRIBEX_FILECOPY_ERROR_STYLE.STYLE_NOTCOPY Then
+                                            ClsRef_FileCopyInfo.CopyErrorStyle(ForVar_Cnt) = CYRIBEX_FILECOPY_ERROR_STYLE.STYLE_NOERROR
+                                        End If
+                                    End Try
+                                Next
+                            End If
+                        End If
+                    End If
+                    ' These values are read only after the streams are closed and the metadata
+                    ' copied, and they go to the end event.
+                    LngVal_Filesize = ClsRef_FileCopyInfo.SourceFileSize
+                    LngVal_Offset = ClsRef_FileCopyInfo.Offset
+                End If
+            Catch ex As Exception
+
+            Finally
+                'End of EndReadWriteCallback
+                Try
+                    ' The end event and the reset of IntCls_CopyFileRun run in Finally, so they
+                    ' also happen after an exception above. With no copy info, only the reset
+                    ' happens.
+                    Dim StateObj As Object = Nothing
+                    If ClsRef_FileCopyInfo IsNot Nothing Then
+                        StateObj = ClsRef_FileCopyInfo.Obj_Source
+                        If Instance_Event_CopyFileEnd IsNot Nothing AndAlso Instance_Event_CopyFileEnd.Count > 0 Then
+                            ' The listener is found by SourceFile and DestinationFile, even when
+                            ' the copy had several destinations.
+                            Dim ControlEvent As CYRIBEXCopyFileEvents_Private = GetEvents_Event_CopyFile(Instance_Event_CopyFileEnd, ClsRef_FileCopyInfo.SourceFile, ClsRef_FileCopyInfo.DestinationFile)
+                            If ControlEvent IsNot Nothing Then
+                                If ControlEvent.IntCls_Instance_Event_Handler IsNot Nothing Then
+                                    'イベントをhandler（登録）
+                                    AddHandler Event_CopyFileEnd, ControlEvent.IntCls_Instance_Event_Handler
+                                    'データを置く
+                                    Dim EventArg As New CYRIBEXFileCopyEventArgs(LngVal_Filesize, LngVal_Offset, IntVal_EndStyle, StateObj)
+                                    ' The listener gets the whole copy info, including
+                                    ' CopyErrorStyle. Its streams are already closed and set to
+                                    ' Nothing.
+                                    EventArg.CopyInfo = ClsRef_FileCopyInfo
+                                    'イベントを通知
+                                    RaiseEvent Event_CopyFileEnd(Nothing, EventArg)
+                                    EventArg = Nothing
+                                    'イベントの登録を削除する
+                                    RemoveHandler Event_CopyFileEnd, ControlEvent.IntCls_Instance_Event_Handler
+                                End If
+                                If Instance_Event_CopyFileEnd IsNot Nothing Then
+                                    ' The matched entry is removed after one end notification,
+                                    ' even when it had no handler, so a registration gets its end
+                                    ' event once. Entries in Instance_Event_CopyFileDataWrite are
+                                    ' not removed here.
+                                    Instance_Event_CopyFileEnd.Remove(ControlEvent)
+                                End If
+                            End If
+                        End If
+                    End If
+                    'フラグをfalseする
+                    IntCls_CopyFileRun = 0
+                Catch ex As Exception
+
+                End Try
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' GetEvents_Event_CopyFile　コントロール認識コレクションから該当する対象コントロールのコントロール認識クラスを返す
+        ''' </summary>
+        ''' <param name="List">コントロール認識クラスＡｒｒａｙＬｉｓｔ</param>
+        ''' <param name="StrVal_SourcePath">検索するコピー元パス</param>
+        ''' <param name="StrVal_Destination">検索するコピー先パス</param>
+        ''' <returns>検索できた場合は該当する項目を、それ以外はNothingを返す</returns>
+        ''' <remarks></remarks>
+        Private Function GetEvents_Event_CopyFile(ByVal List As ArrayList, ByVal StrVal_SourcePath As String, ByVal StrVal_Destination As String) As CYRIBEXCopyFileEvents_Private
+            ' Returns the first entry whose source and destination both equal the given paths. It
+            ' returns Nothing when the list is Nothing, nothing matches, or an entry of another
+            ' type is met before a match.
+            Dim getEvents As CYRIBEXCopyFileEvents_Private = Nothing
+            Try
+                If List IsNot Nothing Then
+                    For Each ControlVariant As CYRIBEXCopyFileEvents_Private In List
+                        If ControlVariant.Str_SourceName = StrVal_SourcePath AndAlso
+                        ControlVariant.Str_Destinaton = StrVal_Destination Then
+                            getEvents = ControlVariant
+                            Exit For
+                        End If
+                    Next
+                End If
+            Catch ex As Exception
+            End Try
+
+            Return getEvents
+        End Function
+
+#End Region
+
+#Region "コントロール機能一式"
+        ''' <summary>
+        ''' コントロールセット機能
+        ''' </summary>
+        ''' <param name="ClsVal_CopyInfo">コピーファイル情報(コントロールセット列を持つ)</param>
+        Public Sub SetControl_CopyFile(ByVal ClsVal_CopyInfo As CYRIBEX_CopyFileInfo)
+            ' When called from EndWritesCallback this runs on the form's thread. The flag makes a
+            ' call that arrives during an update skip instead of waiting. Skipped steps are not
+            ' made up, but the last chunk sets the bar to Maximum.
+            Try
+                If BlnCls_SetControlCopyFileFlag = False Then
+                    Try
+                        BlnCls_SetControlCopyFileFlag = True
+                        With ClsVal_CopyInfo.Control.Control
+                            For ColCnt As Integer = 0 To .Count - 1
+                                With CType(.Item(ColCnt), CYRIBEX_DispControl)
+                                    If .Obj_Control IsNot Nothing Then
+                                        Select Case .Int_ControlKind
+                                            Case CYRIBEX_DispControl_ControlKind.Kind_CYRIBEX, CYRIBEX_DispControl_ControlKind.Kind_Standard
+                                                Select Case .Int_ControlStyle
+                                                    Case = CYRIBEX_DispControl_Style.ProgressBar
+                                                        With CType(.Obj_Control, ProgressBar)
+                                                            '終了時
+                                                            If ClsVal_CopyInfo.Offset = ClsVal_CopyInfo.SourceFileSize Then
+                                                                ' The last chunk jumps to Maximum, so rounding in
+                                                                ' the initial Maximum never leaves the bar short.
+                                                                .Value = .Maximum
+                                                            Else
+                                                                If .Value < .Maximum Then
+                                                                    ' One step per chunk, matching the chunk count set
+                                                                    ' as Maximum in SetControlInit_CopyFile. The check
+                                                                    ' keeps Value within range if more chunks arrive
+                                                                    ' than counted.
+                                                                    .Value += 1
+                                                                End If
+                                                            End If
+                                                        End With
+                                                    Case = CYRIBEX_DispControl_Style.ChangeText
+                                                        ' StyleVal starts as CopyFile_NotText, which no case
+                                                        ' below handles. The text changes only when it holds
+                                                        ' one of the four styles after these calls.
+                                                        Dim StyleVal As CYRIBEX_DispControl_TextStyle = CYRIBEX_DispControl_TextStyle.CopyFile_NotText
+                                                        Dim CopySize_Disp As String = .GetDisp_Text(ClsVal_CopyInfo.Offset, StyleVal)
+                                                        Dim FileSize_Disp As String = .GetDisp_Text(ClsVal_CopyInfo.SourceFileSize, StyleVal)
+                                                        Select Case StyleVal
+                                                            Case = CYRIBEX_DispControl_TextStyle.CopyFile_SourceSizeAndCopySize
+                                                                .Obj_Control.Text = .Str_SourceText & .Str_AddBeforeText &
+                                                                CopySize_Disp & "/" & FileSize_Disp & .Str_AddAfterText
+                                                            Case = CYRIBEX_DispControl_TextStyle.CopyFile_SourceSize
+                                                                .Obj_Control.Text = .Str_SourceText & .Str_AddBeforeText &
+                                                                FileSize_Disp & .Str_AddAfterText
+                                                            Case = CYRIBEX_DispControl_TextStyle.CopyFile_CopySize
+                                                                .Obj_Control.Text = .Str_SourceText & .Str_AddBeforeText &
+                                                                CopySize_Disp & .Str_AddAfterText
+                                                            Case = CYRIBEX_DispControl_TextStyle.CopyFile_Parsent
+                                                                ' Floating division, then truncation: 4,096 of
+                                                                ' 10,000 bytes gives 40.96, shown as 40.
+                                                                .Obj_Control.Text = .Str_SourceText & .Str_AddBeforeText &
+                                                                Fix((ClsVal_CopyInfo.Offset / ClsVal_CopyInfo.SourceFileSize) * 100) & .Str_AddAfterText
+                                                        End Select
+                                                End Select
+                                        End Select
+                                    End If
+                                End With
+                            Next
+                        End With
+                    Catch ex As Exception
+
+                    Finally
+                        BlnCls_SetControlCopyFileFlag = False
+                    End Try
+                End If
+            Catch ex As Exception
+
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' APIコピーコントロールセット機能
+        ''' </summary>
+        ''' <param name="ClsVal_CopyInfo">コピーファイル情報(コントロールセット列を持つ)</param>
+        Public Sub SetControl_APICopyFile(ByVal ClsVal_CopyInfo As CYRIBEX_CopyFileInfo)
+            ' Byte-based variant: Maximum and Value are recomputed from Offset and SourceFileSize
+            ' on every call instead of stepping by one.
+            Try
+                If BlnCls_SetControlCopyFileFlag = False Then
+                    Try
+                        BlnCls_SetControlCopyFileFlag = True
+                        With ClsVal_CopyInfo.Control.Control
+                            For ColCnt As Integer = 0 To .Count - 1
+                                With CType(.Item(ColCnt), CYRIBEX_DispControl)
+                                    If .Obj_Control IsNot Nothing Then
+                                        Select Case .Int_ControlKind
+                                            Case CYRIBEX_DispControl_ControlKind.Kind_CYRIBEX, CYRIBEX_DispControl_ControlKind.Kind_Standard
+                                                Select Case .Int_ControlStyle
+                                                    Case = CYRIBEX_DispControl_Style.ProgressBar
+                                                        With CType(.Obj_Control, ProgressBar)
+                                                            '終了時
+                                                            If ClsVal_CopyInfo.Offset = ClsVal_CopyInfo.SourceFileSize Then
+                                                                .Value = .Maximum
+                                                            Else
+                                                                'ファイルが大きい場合
+                                                                If ClsVal_CopyInfo.SourceFileSize > CType(Integer.MaxValue, Long) Then
+                                                                    ' ProgressBar takes Integer, so sizes above
+                                                                    ' Integer.MaxValue are shown in 4,096 byte units.
+                                                                    ' For example, 8,589,934,592 bytes gives a Maximum
+                                                                    ' of 2,097,152. CInt rounds, so Value can reach a
+                                                                    ' unit slightly early.
+                                                                    .Maximum = CInt(ClsVal_CopyInfo.SourceFileSize / 4096)
+                                                                    .Value = CInt(ClsVal_CopyInfo.Offset / 4096)
+                                                                Else
+                                                                    ' Up to Integer.MaxValue the bar counts bytes
+                                                                    ' directly.
+                                                                    .Maximum = CInt(ClsVal_CopyInfo.SourceFileSize)
+                                                                    .Value = CInt(ClsVal_CopyInfo.Offset)
+                                                                End If
+                                                            End If
+                                                        End With
+                                                    Case = CYRIBEX_DispControl_Style.ChangeText
+                                                        Dim StyleVal As CYRIBEX_DispControl_TextStyle = CYRIBEX_DispControl_TextStyle.CopyFile_NotText
+                                                        Dim CopySize_Disp As String = .GetDisp_Text(ClsVal_CopyInfo.Offset, StyleVal)
+                                                        Dim FileSize_Disp As String = .GetDisp_Text(ClsVal_CopyInfo.SourceFileSize, StyleVal)
+                                                        Select Case StyleVal
+                                                            Case = CYRIBEX_DispControl_TextStyle.CopyFile_SourceSizeAndCopySize
+                                                                .Obj_Control.Text = .Str_SourceText & .Str_AddBeforeText &
+                                                                CopySize_Disp & "/" & FileSize_Disp & .Str_AddAfterText
+                                                            Case = CYRIBEX_DispControl_TextStyle.CopyFile_SourceSize
+                                                                .Obj_Control.Text = .Str_SourceText & .Str_AddBeforeText &
+                                                                FileSize_Disp & .Str_AddAfterText
+                                                            Case = CYRIBEX_DispControl_TextStyle.CopyFile_CopySize
+                                                                .Obj_Control.Text = .Str_SourceText & .Str_AddBeforeText &
+                                                                CopySize_Disp & .Str_AddAfterText
+                                                            Case = CYRIBEX_DispControl_TextStyle.CopyFile_Parsent
+                                                                .Obj_Control.Text = .Str_SourceText & .Str_AddBeforeText &
+                                                                Fix((ClsVal_CopyInfo.Offset / ClsVal_CopyInfo.SourceFileSize) * 100) & .Str_AddAfterText
+                                                        End Select
+                                                End Select
+
+                                        End Select
+
+                                    End If
+                                End With
+                            Next
+                        End With
+                    Catch ex As Exception
+
+                    Finally
+                        BlnCls_SetControlCopyFileFlag = False
+                    End Try
+                End If
+            Catch ex As Exception
+
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' コントロール初期化機能
+        ''' </summary>
+        ''' <param name="ClsVal_CopyInfo">コピーファイル情報(コントロールセット列を持つ)</param>
+        Public Sub SetControlInit_CopyFile(ByVal ClsVal_CopyInfo As CYRIBEX_CopyFileInfo)
+            Try
+                ' This also clears the reentrancy flag, so a flag left set by an earlier copy
+                ' cannot block updates.
+                BlnCls_SetControlCopyFileFlag = False
+                With ClsVal_CopyInfo.Control.Control
+                    For ColCnt As Integer = 0 To .Count - 1
+                        With CType(.Item(ColCnt), CYRIBEX_DispControl)
+                            If .Obj_Control IsNot Nothing Then
+                                Select Case .Int_ControlKind
+                                    Case CYRIBEX_DispControl_ControlKind.Kind_CYRIBEX, CYRIBEX_DispControl_ControlKind.Kind_Standard
+                                        Select Case .Int_ControlStyle
+                                            Case = CYRIBEX_DispControl_Style.ProgressBar
+                                                With CType(.Obj_Control, ProgressBar)
+                                                    .Minimum = 0
+                                                    .Value = 0
+                                                    ' DataBuff being Nothing selects a byte scale capped
+                                                    ' at Integer.MaxValue. SetControl_APICopyFile sets
+                                                    ' its own Maximum later anyway.
+                                                    If ClsVal_CopyInfo.DataBuff Is Nothing Then
+                                                        If Integer.MaxValue < ClsVal_CopyInfo.SourceFileSize Then
+                                                            .Maximum = Integer.MaxValue
+                                                        Else
+                                                            .Maximum = CInt(ClsVal_CopyInfo.SourceFileSize)
+                                                        End If
+                                                    Else
+                                                        ' This is the chunk count for SetControl_CopyFile.
+                                                        ' For 10,000 bytes and a 4,096 byte buffer, 10,000 /
+                                                        ' 4,096 = 2.44, CInt gives 2, and the result is 3.
+                                                        ' CInt rounds, so 12,000 bytes gives 4 for 3 chunks;
+                                                        ' the last chunk fills the bar.
+                                                        .Maximum = Fix(CInt(ClsVal_CopyInfo.SourceFileSize / ClsVal_CopyInfo.DataBuff.Length)) + 1
+                                                    End If
+                                                End With
+                                            Case = CYRIBEX_DispControl_Style.ChangeText
+                                                ' Text controls go back to their base text; sizes
+                                                ' appear with the first chunk.
+                                                .Obj_Control.Text = .Str_SourceText
+                                        End Select
+                                End Select
+                            End If
+                        End With
+                    Next
+                End With
+            Catch ex As Exception
+
+            End Try
+        End Sub
+#End Region
+
+    End Class
+#End Region
+
+End Class
