@@ -6,10 +6,6 @@ Imports System.Runtime.InteropServices
 Imports Microsoft.Win32.SafeHandles
 Partial Public Class CYRIBEXFile
     Implements IDisposable
-    ''' <summary>
-    ''' Backs SearchPatterndelimiter.
-    ''' </summary>
-    Private StrCls_SearchPatterndelimiter As String
 #Region "Path Method"
     ''' <summary>
     ''' Add kernel32.dll CreateFileW Method
@@ -683,11 +679,6 @@ Partial Public Class CYRIBEXFile
     ''' <summary>
     ''' 搜尋器使用的字串比對規則
     ''' </summary>
-    ''' <remarks></remarks>
-    Public IntCls_StringComparison As System.StringComparison
-    ''' <summary>
-    ''' 搜尋器使用的字串比對規則
-    ''' </summary>
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
@@ -738,11 +729,6 @@ Partial Public Class CYRIBEXFile
             Me.IntCls_GetFileList_SelectFileSize_Style = Value
         End Set
     End Property
-    ''' <summary>
-    ''' 取得檔案列表時，與要讀取檔案大小資訊搭配的檔案大小限制
-    ''' </summary>
-    ''' <remarks></remarks>
-    Public IntCls_GetFileList_SelectFileSize_Size As Integer
     ''' <summary>
     ''' 取得檔案列表時，與要讀取檔案大小資訊搭配的檔案大小限制
     ''' </summary>
@@ -818,13 +804,6 @@ Partial Public Class CYRIBEXFile
             Me.IntCls_GetFileList_GetDate_Style = Value
         End Set
     End Property
-    ''' <summary>
-    ''' 取得檔案列表時，
-    ''' 與要讀取檔案時間 年 大於等於大於的數值
-    ''' 活著是要讀取檔案時間 月 大於等於大於的數值
-    ''' </summary>
-    ''' <remarks></remarks>
-    Public IntCls_GetFileList_GetDate_Style_Month As Integer
 
     ''' <summary>
     ''' 取得檔案列表時，
@@ -842,12 +821,6 @@ Partial Public Class CYRIBEXFile
             Me.IntCls_GetFileList_GetDate_Style_Month = Value
         End Set
     End Property
-    ''' <summary>
-    ''' 取得檔案列表時，
-    ''' 是要讀取檔案時間 天
-    ''' </summary>
-    ''' <remarks></remarks>
-    Public IntCls_GetFileList_GetDate_Style_Day As Integer
 
     ''' <summary>
     ''' 取得檔案列表時，
@@ -864,13 +837,6 @@ Partial Public Class CYRIBEXFile
             Me.IntCls_GetFileList_GetDate_Style_Day = Value
         End Set
     End Property
-    ''' <summary>
-    ''' 取得檔案列表時，
-    ''' 檔案時間要大於等於指定的日期，
-    ''' 是不包含 時、分、秒
-    ''' </summary>
-    ''' <remarks></remarks>
-    Public DateCls_GetFileList_GetDate_Style_StartYMD As DateTime
 
     ''' <summary>
     ''' 取得檔案列表時，
@@ -888,13 +854,6 @@ Partial Public Class CYRIBEXFile
             Me.DateCls_GetFileList_GetDate_Style_StartYMD = Value
         End Set
     End Property
-    ''' <summary>
-    ''' 取得檔案列表時，
-    ''' 檔案時間要小於指定的日期，
-    ''' 是不包含 時、分、秒
-    ''' </summary>
-    ''' <remarks></remarks>
-    Public DateCls_GetFileList_GetDate_Style_EndYMD As DateTime
     ''' <summary>
     ''' 取得檔案列表時，
     ''' 檔案時間要小於等於指定的日期，

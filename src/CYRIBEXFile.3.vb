@@ -237,7 +237,7 @@ Partial Public Class CYRIBEXFile
                     ' GetFileListSubCallBack.
                     Dim ClsLoc_FileList As New GetFileListAll(AddressOf GetFileListSub)
 
-                    Dim ClsLoc_Info_2 As New NSDFILE_GET_INFO_2
+                    Dim ClsLoc_Info_2 As New CYRIBEXFILE_GET_INFO_2
                     With ClsLoc_Info_2
                         .FileList = ClsLoc_FileList
                         .ClsFileGetInfo = ClsLoc_Info

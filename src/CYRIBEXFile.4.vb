@@ -78,9 +78,6 @@ Partial Public Class CYRIBEXFile
             UserStop = 3
             NotSourceFolder = 6
         End Enum
-        Public Event Event_GetFolderSizeOneAdd As FolderSizeEventHandler
-        Public Event Event_GetFolderSizeOneFolderAdd As FolderSizeEventHandler
-        Public Event Event_GetFolderSizeEnd As FolderSizeEventHandler
         Private Sub AddHandler_Event_GetFolderSizeOneAdd(ByVal Ev As FolderSizeEventHandler)
             Try
                 If Ev IsNot Nothing Then
@@ -140,11 +137,6 @@ Partial Public Class CYRIBEXFile
             Catch ex As Exception
             End Try
         End Sub
-        Private IntCls_Instance_Event_GetFolderSizeOneAdd As FolderSizeEventHandler
-        Private IntCls_Instance_Event_GetFolderSizeOneFolderAdd As FolderSizeEventHandler
-        Private IntCls_Instance_Event_GetFolderSizeEnd As FolderSizeEventHandler
-        Private Cls_FileAndFolder_GetList As CYRIBEXFile
-        Private BlnCls_StopGetFolderSize As Boolean
         Private Sub GetFolderSize_OneFileCallBack(ByVal sender As Object, _
                                                   ByVal e As CYRIBEXFileFolderListEventArgs)
             Try
@@ -231,7 +223,6 @@ Partial Public Class CYRIBEXFile
                 End If
             End Try
         End Sub
-        Private FolderSize_Control As CYRIBEX_Asynchronization_DispControl
 
         Public Sub SetControl_FolderSize()
             Try
@@ -304,10 +295,6 @@ Partial Public Class CYRIBEXFile
             Catch ex As Exception
             End Try
         End Sub
-        Private LngCls_FileCount As Long
-        Private LngCls_FolderCount As Long
-        Private LngCls_FolderSize As Long
-        Private IntCls_EndStyle As CYRIBEXFolderSize_EndStyle
     End Class
 
     Public Class CYRIBEX_DispControl_CountInfo

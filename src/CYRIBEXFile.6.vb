@@ -3,7 +3,6 @@ Imports System.IO
 Imports System.Runtime.InteropServices
 Imports System.Security.AccessControl
 Imports System.Security.Cryptography
-Imports Interop
 Imports Microsoft.Win32.SafeHandles
 Imports Microsoft.VisualBasic.FileIO
 Imports System.Threading

@@ -8,7 +8,6 @@ Partial Public Class CYRIBEXFile
     Partial Public Class CYRIBEXTextFile
         Implements IDisposable
 
-        Private Cls_File As CYRIBEXFile
 
         ''' <summary>
         ''' テキストファイルのファイルの先頭から削除する行数分の処理を行う

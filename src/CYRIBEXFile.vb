@@ -4,22 +4,6 @@ Imports System.IO
 Partial Public Class CYRIBEXFile
     Implements System.IDisposable
 
-    Private Declare Unicode Function SetFileTime Lib "kernel32.dll" _
-                        Alias "SetFileTime" (ByVal hFile As IntPtr,
-                                             ByVal lpCreationTime As CYRIBEX_FILETIME,
-                                             ByVal lpLastAccessTime As CYRIBEX_FILETIME,
-                                             ByVal lpLastWriteTime As CYRIBEX_FILETIME) _
-                                                As Boolean
-    ''' <summary>
-    ''' This form takes raw pointers, so IntPtr.Zero can be passed for any time that should stay
-    ''' unchanged, which the Win32 call treats as no change.
-    ''' </summary>
-    Private Declare Unicode Function SetFileTime Lib "kernel32.dll" _
-                        Alias "SetFileTime" (ByVal hFile As IntPtr,
-                                             ByVal lpCreationTime As IntPtr,
-                                             ByVal lpLastAccessTime As IntPtr,
-                                             ByVal lpLastWriteTime As IntPtr) _
-                                                As Boolean
 
     ''' <summary>
     ''' 今回スコープ用のルート名を作成します

@@ -2,7 +2,7 @@ Imports System.Text
 Imports System.Runtime.InteropServices
 Imports System.Management
 
-Public Class NSDPG_Main
+Public Class CYRIBEXPG_Main
 	''' <summary>
 	''' Pairs a display name with an encoding. ToString returns the name so the object can be listed
 	''' directly in a Windows Forms control.

@@ -39,12 +39,12 @@ Public Class Dialog_Account
     ''' Load and SetControl read this value, so it must be set before the dialog is shown and left
     ''' unchanged until OK. MODE_DIFFERENCE is used when it is not set.
     ''' </summary>
-    Private IntCls_Mode As Cls_Main.NSD_DIFFERENCE_COPY_MODE = Cls_Main.NSD_DIFFERENCE_COPY_MODE.MODE_DIFFERENCE
-    Public Property Mode() As Cls_Main.NSD_DIFFERENCE_COPY_MODE
+    Private IntCls_Mode As Cls_Main.CYRIBEX_DIFFERENCE_COPY_MODE = Cls_Main.CYRIBEX_DIFFERENCE_COPY_MODE.MODE_DIFFERENCE
+    Public Property Mode() As Cls_Main.CYRIBEX_DIFFERENCE_COPY_MODE
         Get
             Return (IntCls_Mode)
         End Get
-        Set(ByVal value As Cls_Main.NSD_DIFFERENCE_COPY_MODE)
+        Set(ByVal value As Cls_Main.CYRIBEX_DIFFERENCE_COPY_MODE)
             IntCls_Mode = value
         End Set
     End Property
@@ -54,12 +54,12 @@ Public Class Dialog_Account
     ''' Pairs one account button with its folder list for a single NSD_CTRL_INDEX slot. Both
     ''' controls carry that slot number in Tag.
     ''' </summary>
-    Friend Class NSD_PG_CTRL_INFO
+    Friend Class CYRIBEX_PG_CTRL_INFO
         Friend Cls_AccountBtn As Button = Nothing
         Friend Cls_LV_Folder As ListView = Nothing
     End Class
-    Private Cls_CtrlInfo() As NSD_PG_CTRL_INFO = Nothing
-    Private Enum NSD_CTRL_INDEX As Integer
+    Private Cls_CtrlInfo() As CYRIBEX_PG_CTRL_INFO = Nothing
+    Private Enum CYRIBEX_CTRL_INDEX As Integer
         Index_Difference_SourceFolder
         Index_Difference_DestinationFolder
         Index_Difference_CopyFolder1
@@ -84,10 +84,10 @@ Public Class Dialog_Account
             ' The array is indexed by mode value, so every value from 0 to MODE_MIRROR needs a
             ' panel. An empty slot throws at Cls_Temp.Left, and the catch then skips the rest of
             ' Load, leaving the lists unfilled.
-            ReDim P_Mode(CInt(Cls_Main.NSD_DIFFERENCE_COPY_MODE.MODE_MIRROR))
-            P_Mode(CInt(Cls_Main.NSD_DIFFERENCE_COPY_MODE.MODE_DIFFERENCE)) = P_Difference
-            P_Mode(CInt(Cls_Main.NSD_DIFFERENCE_COPY_MODE.MODE_COPY)) = P_Copy
-            P_Mode(CInt(Cls_Main.NSD_DIFFERENCE_COPY_MODE.MODE_MIRROR)) = P_Mirror
+            ReDim P_Mode(CInt(Cls_Main.CYRIBEX_DIFFERENCE_COPY_MODE.MODE_MIRROR))
+            P_Mode(CInt(Cls_Main.CYRIBEX_DIFFERENCE_COPY_MODE.MODE_DIFFERENCE)) = P_Difference
+            P_Mode(CInt(Cls_Main.CYRIBEX_DIFFERENCE_COPY_MODE.MODE_COPY)) = P_Copy
+            P_Mode(CInt(Cls_Main.CYRIBEX_DIFFERENCE_COPY_MODE.MODE_MIRROR)) = P_Mirror
             For I As Integer = 0 To P_Mode.Length - 1
                 Dim Cls_Temp As Panel = P_Mode(I)
                 If I = CInt(IntCls_Mode) Then
@@ -115,11 +115,11 @@ Public Class Dialog_Account
             P_Difference_02_02.Visible = False
 
             Select Case IntCls_Mode
-                Case Cls_Main.NSD_DIFFERENCE_COPY_MODE.MODE_DIFFERENCE
+                Case Cls_Main.CYRIBEX_DIFFERENCE_COPY_MODE.MODE_DIFFERENCE
                     StrTempVal_ModeStr = "差分モード"
 
                     Select Case ClsPub_PgInfo.Cls_DIFF.Int_CopyFolderAnyStyle
-                        Case Cls_Main.NSD_DIFFERENCE_COPY_FOLDER_STYLE.STYLE_ONE_FOLDER
+                        Case Cls_Main.CYRIBEX_DIFFERENCE_COPY_FOLDER_STYLE.STYLE_ONE_FOLDER
 
                             ' In the designer this panel sits directly on the form, so it is moved
                             ' into GB_Difference_02 and docked to fill it.
@@ -130,7 +130,7 @@ Public Class Dialog_Account
                                 .Visible = True
                             End With
 
-                        Case Cls_Main.NSD_DIFFERENCE_COPY_FOLDER_STYLE.STYLE_DIVIDE_FOLDER
+                        Case Cls_Main.CYRIBEX_DIFFERENCE_COPY_FOLDER_STYLE.STYLE_DIVIDE_FOLDER
 
                             With P_Difference_02_02
                                 .Parent = GB_Difference_02
@@ -140,9 +140,9 @@ Public Class Dialog_Account
                             End With
 
                     End Select
-                Case Cls_Main.NSD_DIFFERENCE_COPY_MODE.MODE_COPY
+                Case Cls_Main.CYRIBEX_DIFFERENCE_COPY_MODE.MODE_COPY
                     StrTempVal_ModeStr = "コピーモード"
-                Case Cls_Main.NSD_DIFFERENCE_COPY_MODE.MODE_MIRROR
+                Case Cls_Main.CYRIBEX_DIFFERENCE_COPY_MODE.MODE_MIRROR
                     StrTempVal_ModeStr = "ミラーモード"
             End Select
             ' For a mode outside the three cases the text stays Nothing, and the title ends in
@@ -191,37 +191,37 @@ Public Class Dialog_Account
                         ' is. Every NSD_CTRL_INDEX value needs a case below; otherwise the Tag
                         ' assignment throws on Nothing and the loop stops with the later slots
                         ' empty.
-                        ReDim Cls_CtrlInfo(CInt(NSD_CTRL_INDEX.MaxIndex))
+                        ReDim Cls_CtrlInfo(CInt(CYRIBEX_CTRL_INDEX.MaxIndex))
                         For I As Integer = 0 To Cls_CtrlInfo.Length - 1
                             Dim Cls_AccountBtn As Button = Nothing
                             Dim Cls_FolderList As ListView = Nothing
 
-                            Select Case CType(CInt(I), NSD_CTRL_INDEX)
-                                Case NSD_CTRL_INDEX.Index_Difference_SourceFolder
+                            Select Case CType(CInt(I), CYRIBEX_CTRL_INDEX)
+                                Case CYRIBEX_CTRL_INDEX.Index_Difference_SourceFolder
                                     Cls_AccountBtn = Btn_Difference_01_01
                                     Cls_FolderList = LV_Difference_01_01
-                                Case NSD_CTRL_INDEX.Index_Difference_DestinationFolder
+                                Case CYRIBEX_CTRL_INDEX.Index_Difference_DestinationFolder
                                     Cls_AccountBtn = Btn_Difference_01_02
                                     Cls_FolderList = LV_Difference_01_02
-                                Case NSD_CTRL_INDEX.Index_Difference_CopyFolder1
+                                Case CYRIBEX_CTRL_INDEX.Index_Difference_CopyFolder1
                                     Cls_AccountBtn = Btn_Difference_02_01
                                     Cls_FolderList = LV_Difference_02_01
-                                Case NSD_CTRL_INDEX.Index_Difference_CopyFolder_Source
+                                Case CYRIBEX_CTRL_INDEX.Index_Difference_CopyFolder_Source
                                     Cls_AccountBtn = Btn_Difference_02_02
                                     Cls_FolderList = LV_Difference_02_02
-                                Case NSD_CTRL_INDEX.Index_Difference_CopyFolder_Destination
+                                Case CYRIBEX_CTRL_INDEX.Index_Difference_CopyFolder_Destination
                                     Cls_AccountBtn = Btn_Difference_02_03
                                     Cls_FolderList = LV_Difference_02_03
-                                Case NSD_CTRL_INDEX.Index_Copy_Source
+                                Case CYRIBEX_CTRL_INDEX.Index_Copy_Source
                                     Cls_AccountBtn = Btn_Copy_01
                                     Cls_FolderList = LV_Copy_01
-                                Case NSD_CTRL_INDEX.Index_Copy_Destination
+                                Case CYRIBEX_CTRL_INDEX.Index_Copy_Destination
                                     Cls_AccountBtn = Btn_Copy_02
                                     Cls_FolderList = LV_Copy_02
-                                Case NSD_CTRL_INDEX.Index_Mirror_Source
+                                Case CYRIBEX_CTRL_INDEX.Index_Mirror_Source
                                     Cls_AccountBtn = Btn_Mirror_01
                                     Cls_FolderList = LV_Mirror_01
-                                Case NSD_CTRL_INDEX.Index_Mirror_Destination
+                                Case CYRIBEX_CTRL_INDEX.Index_Mirror_Destination
                                     Cls_AccountBtn = Btn_Mirror_02
                                     Cls_FolderList = LV_Mirror_02
                             End Select
@@ -230,7 +230,7 @@ Public Class Dialog_Account
                             Cls_AccountBtn.Tag = CInt(I)
                             Cls_FolderList.Tag = CInt(I)
 
-                            Cls_CtrlInfo(I) = New NSD_PG_CTRL_INFO
+                            Cls_CtrlInfo(I) = New CYRIBEX_PG_CTRL_INFO
                             With Cls_CtrlInfo(I)
                                 .Cls_AccountBtn = Cls_AccountBtn
                                 ' Buttons start disabled and are enabled only while their list has
@@ -295,70 +295,70 @@ Public Class Dialog_Account
             ' back. Both branches must choose the same fields from the same style values, or a
             ' list would be saved into a field it was not loaded from.
             Select Case IntCls_Mode
-                Case Cls_Main.NSD_DIFFERENCE_COPY_MODE.MODE_DIFFERENCE
+                Case Cls_Main.CYRIBEX_DIFFERENCE_COPY_MODE.MODE_DIFFERENCE
                     With ClsPub_PgInfo.Cls_DIFF
                         Select Case BlnVal_Set
                             Case Const_Set
                                 Select Case .Int_SourceStyle
-                                    Case Cls_Main.NSD_DIFFERENCE_FOLDER_STYLE.STYLE_ONE_FOLDER
+                                    Case Cls_Main.CYRIBEX_DIFFERENCE_FOLDER_STYLE.STYLE_ONE_FOLDER
                                         Call SetFolderAccount(.Str_SourceFolder1, .Str_Account_SourceFolder1, StrTemp_Folders, StrTemp_Accounts)
-                                    Case Cls_Main.NSD_DIFFERENCE_FOLDER_STYLE.STYLE_ANY_FOLDER
+                                    Case Cls_Main.CYRIBEX_DIFFERENCE_FOLDER_STYLE.STYLE_ANY_FOLDER
                                         Call SetFolderAccount(.Cls_SourceFolders, StrTemp_Folders, StrTemp_Accounts)
                                 End Select
 
-                                Call SetLV_Account(StrTemp_Folders, StrTemp_Accounts, NSD_CTRL_INDEX.Index_Difference_SourceFolder)
+                                Call SetLV_Account(StrTemp_Folders, StrTemp_Accounts, CYRIBEX_CTRL_INDEX.Index_Difference_SourceFolder)
 
                                 Call SetFolderAccount(.Str_DestinationFolder, .Str_Account_DestinationFolder, StrTemp_Folders, StrTemp_Accounts)
-                                Call SetLV_Account(StrTemp_Folders, StrTemp_Accounts, NSD_CTRL_INDEX.Index_Difference_DestinationFolder)
+                                Call SetLV_Account(StrTemp_Folders, StrTemp_Accounts, CYRIBEX_CTRL_INDEX.Index_Difference_DestinationFolder)
 
                                 ' The one-folder copy style feeds LV_Difference_02_01, and the
                                 ' divided style feeds the two lists on P_Difference_02_02. This
                                 ' matches the panel Load made visible. A style value outside these
                                 ' cases leaves the lists empty and saves nothing for them.
                                 Select Case .Int_CopyFolderAnyStyle
-                                    Case Cls_Main.NSD_DIFFERENCE_COPY_FOLDER_STYLE.STYLE_ONE_FOLDER
+                                    Case Cls_Main.CYRIBEX_DIFFERENCE_COPY_FOLDER_STYLE.STYLE_ONE_FOLDER
                                         Select Case .Int_EqualCopyStyle
-                                            Case Cls_Main.NSD_DIFFERENCE_FOLDER_STYLE.STYLE_ONE_FOLDER
+                                            Case Cls_Main.CYRIBEX_DIFFERENCE_FOLDER_STYLE.STYLE_ONE_FOLDER
                                                 Call SetFolderAccount(.Str_CopyFolder1, .Str_Account_CopyFolder1, StrTemp_Folders, StrTemp_Accounts)
-                                            Case Cls_Main.NSD_DIFFERENCE_FOLDER_STYLE.STYLE_ANY_FOLDER
+                                            Case Cls_Main.CYRIBEX_DIFFERENCE_FOLDER_STYLE.STYLE_ANY_FOLDER
                                                 Call SetFolderAccount(.Cls_CopySourceFolders, StrTemp_Folders, StrTemp_Accounts)
                                         End Select
-                                        Call SetLV_Account(StrTemp_Folders, StrTemp_Accounts, NSD_CTRL_INDEX.Index_Difference_CopyFolder1)
+                                        Call SetLV_Account(StrTemp_Folders, StrTemp_Accounts, CYRIBEX_CTRL_INDEX.Index_Difference_CopyFolder1)
 
-                                    Case Cls_Main.NSD_DIFFERENCE_COPY_FOLDER_STYLE.STYLE_DIVIDE_FOLDER
+                                    Case Cls_Main.CYRIBEX_DIFFERENCE_COPY_FOLDER_STYLE.STYLE_DIVIDE_FOLDER
                                         Call SetFolderAccount(.Str_DevideCopyFolder1, .Str_Account_DevideCopyFolder1, StrTemp_Folders, StrTemp_Accounts)
-                                        Call SetLV_Account(StrTemp_Folders, StrTemp_Accounts, NSD_CTRL_INDEX.Index_Difference_CopyFolder_Source)
+                                        Call SetLV_Account(StrTemp_Folders, StrTemp_Accounts, CYRIBEX_CTRL_INDEX.Index_Difference_CopyFolder_Source)
 
                                         Call SetFolderAccount(.Str_DevideCopyFolder2, .Str_Account_DevideCopyFolder2, StrTemp_Folders, StrTemp_Accounts)
-                                        Call SetLV_Account(StrTemp_Folders, StrTemp_Accounts, NSD_CTRL_INDEX.Index_Difference_CopyFolder_Destination)
+                                        Call SetLV_Account(StrTemp_Folders, StrTemp_Accounts, CYRIBEX_CTRL_INDEX.Index_Difference_CopyFolder_Destination)
                                 End Select
                             Case Else
                                 Select Case .Int_SourceStyle
-                                    Case Cls_Main.NSD_DIFFERENCE_FOLDER_STYLE.STYLE_ONE_FOLDER
-                                        Call GetLV_Account(NSD_CTRL_INDEX.Index_Difference_SourceFolder, .Str_Account_SourceFolder1)
-                                    Case Cls_Main.NSD_DIFFERENCE_FOLDER_STYLE.STYLE_ANY_FOLDER
-                                        Call GetLV_Account(NSD_CTRL_INDEX.Index_Difference_SourceFolder, .Cls_SourceFolders)
+                                    Case Cls_Main.CYRIBEX_DIFFERENCE_FOLDER_STYLE.STYLE_ONE_FOLDER
+                                        Call GetLV_Account(CYRIBEX_CTRL_INDEX.Index_Difference_SourceFolder, .Str_Account_SourceFolder1)
+                                    Case Cls_Main.CYRIBEX_DIFFERENCE_FOLDER_STYLE.STYLE_ANY_FOLDER
+                                        Call GetLV_Account(CYRIBEX_CTRL_INDEX.Index_Difference_SourceFolder, .Cls_SourceFolders)
                                 End Select
 
-                                Call GetLV_Account(NSD_CTRL_INDEX.Index_Difference_DestinationFolder, .Str_Account_DestinationFolder)
+                                Call GetLV_Account(CYRIBEX_CTRL_INDEX.Index_Difference_DestinationFolder, .Str_Account_DestinationFolder)
 
                                 Select Case .Int_CopyFolderAnyStyle
-                                    Case Cls_Main.NSD_DIFFERENCE_COPY_FOLDER_STYLE.STYLE_ONE_FOLDER
+                                    Case Cls_Main.CYRIBEX_DIFFERENCE_COPY_FOLDER_STYLE.STYLE_ONE_FOLDER
                                         Select Case .Int_EqualCopyStyle
-                                            Case Cls_Main.NSD_DIFFERENCE_FOLDER_STYLE.STYLE_ONE_FOLDER
-                                                Call GetLV_Account(NSD_CTRL_INDEX.Index_Difference_CopyFolder1, .Str_Account_CopyFolder1)
-                                            Case Cls_Main.NSD_DIFFERENCE_FOLDER_STYLE.STYLE_ANY_FOLDER
-                                                Call GetLV_Account(NSD_CTRL_INDEX.Index_Difference_CopyFolder1, .Cls_CopySourceFolders)
+                                            Case Cls_Main.CYRIBEX_DIFFERENCE_FOLDER_STYLE.STYLE_ONE_FOLDER
+                                                Call GetLV_Account(CYRIBEX_CTRL_INDEX.Index_Difference_CopyFolder1, .Str_Account_CopyFolder1)
+                                            Case Cls_Main.CYRIBEX_DIFFERENCE_FOLDER_STYLE.STYLE_ANY_FOLDER
+                                                Call GetLV_Account(CYRIBEX_CTRL_INDEX.Index_Difference_CopyFolder1, .Cls_CopySourceFolders)
                                         End Select
-                                    Case Cls_Main.NSD_DIFFERENCE_COPY_FOLDER_STYLE.STYLE_DIVIDE_FOLDER
-                                        Call GetLV_Account(NSD_CTRL_INDEX.Index_Difference_CopyFolder_Source, .Str_Account_DevideCopyFolder1)
-                                        Call GetLV_Account(NSD_CTRL_INDEX.Index_Difference_CopyFolder_Destination, .Str_Account_DevideCopyFolder2)
+                                    Case Cls_Main.CYRIBEX_DIFFERENCE_COPY_FOLDER_STYLE.STYLE_DIVIDE_FOLDER
+                                        Call GetLV_Account(CYRIBEX_CTRL_INDEX.Index_Difference_CopyFolder_Source, .Str_Account_DevideCopyFolder1)
+                                        Call GetLV_Account(CYRIBEX_CTRL_INDEX.Index_Difference_CopyFolder_Destination, .Str_Account_DevideCopyFolder2)
                                 End Select
 
                         End Select
                     End With
 
-                Case Cls_Main.NSD_DIFFERENCE_COPY_MODE.MODE_COPY
+                Case Cls_Main.CYRIBEX_DIFFERENCE_COPY_MODE.MODE_COPY
                     With ClsPub_PgInfo.Cls_Copy
                         Select Case BlnVal_Set
                             Case Const_Set
@@ -366,44 +366,44 @@ Public Class Dialog_Account
                                 ' pairs with a destination group, and a source group pairs with a
                                 ' single destination.
                                 Select Case .Int_CopySourceStyle
-                                    Case Cls_Main.NSD_DIFFERENCE_FOLDER_STYLE.STYLE_ONE_FOLDER
+                                    Case Cls_Main.CYRIBEX_DIFFERENCE_FOLDER_STYLE.STYLE_ONE_FOLDER
                                         Call SetFolderAccount(.Str_CopySourceFolder1, .Str_Account_CopySourceFolder1, StrTemp_Folders, StrTemp_Accounts)
-                                        Call SetLV_Account(StrTemp_Folders, StrTemp_Accounts, NSD_CTRL_INDEX.Index_Copy_Source)
+                                        Call SetLV_Account(StrTemp_Folders, StrTemp_Accounts, CYRIBEX_CTRL_INDEX.Index_Copy_Source)
 
                                         Call SetFolderAccount(.Cls_CopySourceOne_DestinationFolders, StrTemp_Folders, StrTemp_Accounts)
-                                        Call SetLV_Account(StrTemp_Folders, StrTemp_Accounts, NSD_CTRL_INDEX.Index_Copy_Destination)
-                                    Case Cls_Main.NSD_DIFFERENCE_FOLDER_STYLE.STYLE_ANY_FOLDER
+                                        Call SetLV_Account(StrTemp_Folders, StrTemp_Accounts, CYRIBEX_CTRL_INDEX.Index_Copy_Destination)
+                                    Case Cls_Main.CYRIBEX_DIFFERENCE_FOLDER_STYLE.STYLE_ANY_FOLDER
                                         Call SetFolderAccount(.Cls_CopySourceFolders, StrTemp_Folders, StrTemp_Accounts)
-                                        Call SetLV_Account(StrTemp_Folders, StrTemp_Accounts, NSD_CTRL_INDEX.Index_Copy_Source)
+                                        Call SetLV_Account(StrTemp_Folders, StrTemp_Accounts, CYRIBEX_CTRL_INDEX.Index_Copy_Source)
 
                                         Call SetFolderAccount(.Str_CopySourceAny_DestinationFolder, .Str_Account_CopySourceAny_DestinationFolder, StrTemp_Folders, StrTemp_Accounts)
-                                        Call SetLV_Account(StrTemp_Folders, StrTemp_Accounts, NSD_CTRL_INDEX.Index_Copy_Destination)
+                                        Call SetLV_Account(StrTemp_Folders, StrTemp_Accounts, CYRIBEX_CTRL_INDEX.Index_Copy_Destination)
                                 End Select
                             Case Else
                                 Select Case .Int_CopySourceStyle
-                                    Case Cls_Main.NSD_DIFFERENCE_FOLDER_STYLE.STYLE_ONE_FOLDER
-                                        Call GetLV_Account(NSD_CTRL_INDEX.Index_Copy_Source, .Str_Account_CopySourceFolder1)
-                                        Call GetLV_Account(NSD_CTRL_INDEX.Index_Copy_Destination, .Cls_CopySourceOne_DestinationFolders)
-                                    Case Cls_Main.NSD_DIFFERENCE_FOLDER_STYLE.STYLE_ANY_FOLDER
-                                        Call GetLV_Account(NSD_CTRL_INDEX.Index_Copy_Source, .Cls_CopySourceFolders)
-                                        Call GetLV_Account(NSD_CTRL_INDEX.Index_Copy_Destination, .Str_Account_CopySourceAny_DestinationFolder)
+                                    Case Cls_Main.CYRIBEX_DIFFERENCE_FOLDER_STYLE.STYLE_ONE_FOLDER
+                                        Call GetLV_Account(CYRIBEX_CTRL_INDEX.Index_Copy_Source, .Str_Account_CopySourceFolder1)
+                                        Call GetLV_Account(CYRIBEX_CTRL_INDEX.Index_Copy_Destination, .Cls_CopySourceOne_DestinationFolders)
+                                    Case Cls_Main.CYRIBEX_DIFFERENCE_FOLDER_STYLE.STYLE_ANY_FOLDER
+                                        Call GetLV_Account(CYRIBEX_CTRL_INDEX.Index_Copy_Source, .Cls_CopySourceFolders)
+                                        Call GetLV_Account(CYRIBEX_CTRL_INDEX.Index_Copy_Destination, .Str_Account_CopySourceAny_DestinationFolder)
                                 End Select
                         End Select
                     End With
 
-                Case Cls_Main.NSD_DIFFERENCE_COPY_MODE.MODE_MIRROR
+                Case Cls_Main.CYRIBEX_DIFFERENCE_COPY_MODE.MODE_MIRROR
                     With ClsPub_PgInfo.Cls_Mirror
                         Select Case BlnVal_Set
                             Case Const_Set
                                 Call SetFolderAccount(.Str_SourceFolder, .Str_Account_SourceFolder, StrTemp_Folders, StrTemp_Accounts)
-                                Call SetLV_Account(StrTemp_Folders, StrTemp_Accounts, NSD_CTRL_INDEX.Index_Mirror_Source)
+                                Call SetLV_Account(StrTemp_Folders, StrTemp_Accounts, CYRIBEX_CTRL_INDEX.Index_Mirror_Source)
 
                                 Call SetFolderAccount(.Str_DestinationFolder, .Str_Account_DestinationFolder, StrTemp_Folders, StrTemp_Accounts)
-                                Call SetLV_Account(StrTemp_Folders, StrTemp_Accounts, NSD_CTRL_INDEX.Index_Mirror_Destination)
+                                Call SetLV_Account(StrTemp_Folders, StrTemp_Accounts, CYRIBEX_CTRL_INDEX.Index_Mirror_Destination)
 
                             Case Else
-                                Call GetLV_Account(NSD_CTRL_INDEX.Index_Mirror_Source, .Str_Account_SourceFolder)
-                                Call GetLV_Account(NSD_CTRL_INDEX.Index_Mirror_Destination, .Str_Account_DestinationFolder)
+                                Call GetLV_Account(CYRIBEX_CTRL_INDEX.Index_Mirror_Source, .Str_Account_SourceFolder)
+                                Call GetLV_Account(CYRIBEX_CTRL_INDEX.Index_Mirror_Destination, .Str_Account_DestinationFolder)
 
                         End Select
                     End With
@@ -519,7 +519,7 @@ Public Class Dialog_Account
     ''' Copies the folder and account arrays of a folder group with Clone, so resizing the outputs
     ''' never resizes the arrays held in the stored settings.
     ''' </summary>
-    Private Function SetFolderAccount(ByVal ClsVal_Info As Cls_Main.NSDPgInfo_FolderInfo, ByRef StrRef_Fodlers() As String, ByRef StrRef_Accounts() As String) As Boolean
+    Private Function SetFolderAccount(ByVal ClsVal_Info As Cls_Main.CYRIBEXPgInfo_FolderInfo, ByRef StrRef_Fodlers() As String, ByRef StrRef_Accounts() As String) As Boolean
         Dim FncRtn_Value As Boolean = False
         Try
             StrRef_Fodlers = Nothing
@@ -565,7 +565,7 @@ Public Class Dialog_Account
     ''' leaves StrRef_AccountInfo as it was. When the flag is off, Nothing is passed for the user
     ''' name and password.
     ''' </summary>
-    Private Function GetLV_Account(ByVal IntVal_Index As NSD_CTRL_INDEX, ByRef StrRef_AccountInfo As String) As Boolean
+    Private Function GetLV_Account(ByVal IntVal_Index As CYRIBEX_CTRL_INDEX, ByRef StrRef_AccountInfo As String) As Boolean
         Dim FncRtn_Value As Boolean = False
         Dim Cls_Temp As Cls_Main = Nothing
         Try
@@ -580,7 +580,7 @@ Public Class Dialog_Account
                     '-----------------------------------
                     '現在の一覧の項目を取得
                     '-----------------------------------
-                    Dim Cls_Data As Cls_Main.NSDPgInfo_AccountInfo = .Items(0).Tag
+                    Dim Cls_Data As Cls_Main.CYRIBEXPgInfo_AccountInfo = .Items(0).Tag
                     With Cls_Data
                         Dim StrTemp_UserName As String = Nothing
                         Dim StrTemp_Password As String = Nothing
@@ -612,7 +612,7 @@ Public Class Dialog_Account
     ''' order matches the folder array because SetLV_Account adds rows in that order. The ReDim
     ''' discards the previous accounts, but an empty list leaves the array untouched.
     ''' </summary>
-    Private Function GetLV_Account(ByVal IntVal_Index As NSD_CTRL_INDEX, ByRef ClsRef_AccountInfo As Cls_Main.NSDPgInfo_FolderInfo) As Boolean
+    Private Function GetLV_Account(ByVal IntVal_Index As CYRIBEX_CTRL_INDEX, ByRef ClsRef_AccountInfo As Cls_Main.CYRIBEXPgInfo_FolderInfo) As Boolean
         Dim FncRtn_Value As Boolean = False
         Dim Cls_Temp As Cls_Main = Nothing
         Try
@@ -634,7 +634,7 @@ Public Class Dialog_Account
                         '-----------------------------------
                         'フォルダーの数だけ項目を走査して取得
                         '-----------------------------------
-                        Dim Cls_Data As Cls_Main.NSDPgInfo_AccountInfo = .Items(I).Tag
+                        Dim Cls_Data As Cls_Main.CYRIBEXPgInfo_AccountInfo = .Items(I).Tag
                         With Cls_Data
                             Dim StrTemp_UserName As String = Nothing
                             Dim StrTemp_Password As String = Nothing
@@ -669,7 +669,7 @@ Public Class Dialog_Account
     ''' to them. Each row's Tag holds an NSDPgInfo_AccountInfo, which GetLV_Account and
     ''' Btn_Account_Click read back.
     ''' </summary>
-    Private Function SetLV_Account(ByVal StrVal_Folder() As String, ByVal StrVal_AccountInfo() As String, ByVal IntVal_Index As NSD_CTRL_INDEX) As Boolean
+    Private Function SetLV_Account(ByVal StrVal_Folder() As String, ByVal StrVal_AccountInfo() As String, ByVal IntVal_Index As CYRIBEX_CTRL_INDEX) As Boolean
         Dim FncRtn_Value As Boolean = False
         Try
             With Cls_CtrlInfo(IntVal_Index).Cls_LV_Folder
@@ -702,7 +702,7 @@ Public Class Dialog_Account
                         ' leave the list only partly filled.
                         Call GetAccountInfo(StrVal_Folder(I), StrVal_AccountInfo(I), BlnTemp_HasFolder, StrTemp_Folder, StrTemp_UserName, StrTemp_Password)
 
-                        Dim Cls_Data As New Cls_Main.NSDPgInfo_AccountInfo
+                        Dim Cls_Data As New Cls_Main.CYRIBEXPgInfo_AccountInfo
                         With Cls_Data
                             .Bln_Account = BlnTemp_HasFolder
                             .Str_UserName = StrTemp_UserName
@@ -793,7 +793,7 @@ Public Class Dialog_Account
             ElseIf Cls_CtrlInfo(IntTemp_Index).Cls_LV_Folder.SelectedItems.Count = 0 Then
             Else
                 ' MultiSelect is off for every list, so the first selected item is the only one.
-                Dim Cls_Data As Cls_Main.NSDPgInfo_AccountInfo = Cls_CtrlInfo(IntTemp_Index).Cls_LV_Folder.SelectedItems(0).Tag
+                Dim Cls_Data As Cls_Main.CYRIBEXPgInfo_AccountInfo = Cls_CtrlInfo(IntTemp_Index).Cls_LV_Folder.SelectedItems(0).Tag
                 Using Cls_Dialog As New Dialog_SetAccount
                     With Cls_Dialog
                         .ConnectFolder = Cls_Data.Str_Folder
@@ -829,7 +829,7 @@ Public Class Dialog_Account
     '----------------------
     'GetInfo
     '------------------
-    Private Function GetAccountInfo(ByRef Cls_Info As Cls_Main.NSDPgInfo_FolderInfo) As Boolean
+    Private Function GetAccountInfo(ByRef Cls_Info As Cls_Main.CYRIBEXPgInfo_FolderInfo) As Boolean
         Dim FncRtn_Value As Boolean = False
         Return (FncRtn_Value)
     End Function

@@ -139,7 +139,7 @@ Public Class Dialog_COPY_Option
             Dim Aenc() As System.Text.EncodingInfo = Nothing            'エンコーディングの配列
             Dim Senc As System.Text.Encoding = Nothing                  'Senc.EncodingNameで表示名称の取得が出来る
             Dim Int_Loop As Integer = 0                                 'Ｆｏｒループ用
-            Dim Cls_Info As NSDPG_Main.CYRIBEX_EncodeInfo = Nothing
+            Dim Cls_Info As CYRIBEXPG_Main.CYRIBEX_EncodeInfo = Nothing
 
             '-----------------------------------------------------------------------------------------------
             '           コンボボックス初期化処理
@@ -198,7 +198,7 @@ Public Class Dialog_COPY_Option
                 .Items.Clear()
                 For Int_Loop = 0 To Aenc.Length - 1
                     Senc = Aenc(Int_Loop).GetEncoding
-                    Cls_Info = New NSDPG_Main.CYRIBEX_EncodeInfo(Senc.EncodingName, Senc)
+                    Cls_Info = New CYRIBEXPG_Main.CYRIBEX_EncodeInfo(Senc.EncodingName, Senc)
                     .Items.Add(Cls_Info)
                 Next
             End With
@@ -300,7 +300,7 @@ Public Class Dialog_COPY_Option
                         For Int_Loop = 0 To .Items.Count - 1
                             ' Matching uses Encoding.Equals against each listed encoding. If none
                             ' matches, SelectedIndex stays -1 and nothing is preselected.
-                            If ClsCopy.Enc_ListEncodeing.Equals(CType(.Items(Int_Loop), NSDPG_Main.CYRIBEX_EncodeInfo).Encode) Then
+                            If ClsCopy.Enc_ListEncodeing.Equals(CType(.Items(Int_Loop), CYRIBEXPG_Main.CYRIBEX_EncodeInfo).Encode) Then
                                 .SelectedIndex = Int_Loop
                                 Exit For
                             End If
@@ -325,7 +325,7 @@ Public Class Dialog_COPY_Option
                     Dim ClsCopy As Cls_Main.CYRIBEXPgInfo_Copy = ClsPub_PgInfo.Cls_Copy
                     Dim ClsCopy_Condition As Cls_Main.CYRIBEXPgInfo_Condition = Nothing
                     Dim ClsCopy_ExName As Cls_Main.CYRIBEXPgInfo_ExName = Nothing
-                    Dim ClsEncInfo As NSDPG_Main.CYRIBEX_EncodeInfo = Nothing                                      'エンコードオブジェクト
+                    Dim ClsEncInfo As CYRIBEXPG_Main.CYRIBEX_EncodeInfo = Nothing                                      'エンコードオブジェクト
                     Dim Int_Loop As Integer = 0                                                                'ループ用
 
                     'コピーリシート
@@ -393,7 +393,7 @@ Public Class Dialog_COPY_Option
                     Next
 
                     'コピーリスト
-                    ClsEncInfo = CType(Me.Cmb_03_01.SelectedItem, NSDPG_Main.CYRIBEX_EncodeInfo)
+                    ClsEncInfo = CType(Me.Cmb_03_01.SelectedItem, CYRIBEXPG_Main.CYRIBEX_EncodeInfo)
                     ' With no selection ClsEncInfo is Nothing, this line throws, and the catch
                     ' leaves the stored encoding as it was. Clone gives the setting its own
                     ' Encoding object, separate from the one held by the combo item.

@@ -352,12 +352,12 @@ Public Class Dialog_DIFF_Option
                 ' in the order returned.
                 Dim EncInfo() As System.Text.EncodingInfo = System.Text.Encoding.GetEncodings()
                 Dim EncVal As System.Text.Encoding
-                Dim EncData As NSDPG_Main.CYRIBEX_EncodeInfo
+                Dim EncData As CYRIBEXPG_Main.CYRIBEX_EncodeInfo
 
                 For IntCnt As Integer = 0 To EncInfo.Length - 1
                     'エンコードを取得
                     EncVal = EncInfo(IntCnt).GetEncoding()
-                    EncData = New NSDPG_Main.CYRIBEX_EncodeInfo(EncVal.EncodingName, EncVal)
+                    EncData = New CYRIBEXPG_Main.CYRIBEX_EncodeInfo(EncVal.EncodingName, EncVal)
                     .Items.Add(EncData)
                 Next
             End With
@@ -493,7 +493,7 @@ Public Class Dialog_DIFF_Option
                         ' Selects the entry whose encoding equals the stored one. If no entry
                         ' matches, the combo is left with no selection.
                         For IntCnt = 0 To Me.Cmb_07_04.Items.Count - 1
-                            If .Enc_LogEncodeing.Equals(CType(Me.Cmb_07_04.Items(IntCnt), NSDPG_Main.CYRIBEX_EncodeInfo).Encode) Then
+                            If .Enc_LogEncodeing.Equals(CType(Me.Cmb_07_04.Items(IntCnt), CYRIBEXPG_Main.CYRIBEX_EncodeInfo).Encode) Then
                                 Me.Cmb_07_04.SelectedIndex = IntCnt
                                 Exit For
                             End If
@@ -625,8 +625,8 @@ Public Class Dialog_DIFF_Option
                                                      .Int_Log_Style)
                         .Bln_Log_DestinationCopyFileName = Me.Chk_07_02.Checked
                         .Bln_Log_NotFile_WriteFolderInfo = Me.Chk_07_03.Checked
-                        Dim EncDat As NSDPG_Main.CYRIBEX_EncodeInfo
-                        EncDat = CType(Me.Cmb_07_04.SelectedItem, NSDPG_Main.CYRIBEX_EncodeInfo)
+                        Dim EncDat As CYRIBEXPG_Main.CYRIBEX_EncodeInfo
+                        EncDat = CType(Me.Cmb_07_04.SelectedItem, CYRIBEXPG_Main.CYRIBEX_EncodeInfo)
                         ' Stores a clone, so the setting does not share the Encoding instance held
                         ' by the combo item.
                         .Enc_LogEncodeing = CType(EncDat.Encode.Clone(), System.Text.Encoding)

@@ -211,7 +211,7 @@ Public Class Dialog_Option
                     With Cmb_07_04
 
                         Dim Enc As System.Text.Encoding = Nothing               'エンコード用変数
-                        Dim EncodeInfo As NSDPG_Main.CYRIBEX_EncodeInfo = Nothing   'エンコード情報のアイテム
+                        Dim EncodeInfo As CYRIBEXPG_Main.CYRIBEX_EncodeInfo = Nothing   'エンコード情報のアイテム
                         Dim Int_AddCount As Integer = Nothing                   '追加時の戻り値
                         Dim Int_SelectIndex As Integer = -1                     '選択するアイテムのインデックス
 
@@ -226,7 +226,7 @@ Public Class Dialog_Option
                             Enc = EncInfo.GetEncoding
 
                             'エンコード情報をアイテムに追加
-                            EncodeInfo = New NSDPG_Main.CYRIBEX_EncodeInfo(Enc.EncodingName, Enc)
+                            EncodeInfo = New CYRIBEXPG_Main.CYRIBEX_EncodeInfo(Enc.EncodingName, Enc)
                             ' Items.Add returns the index of the new item, and that index is what
                             ' SelectedIndex is later set to.
                             Int_AddCount = .Items.Add(EncodeInfo)
@@ -272,7 +272,7 @@ Public Class Dialog_Option
                         If .SelectedIndex <> -1 Then
                             ' The saved encoding is replaced only when an item is selected. With
                             ' no selection, Enc_ErrLogEncodeing keeps its previous value.
-                            Dim EncodeInfo As NSDPG_Main.CYRIBEX_EncodeInfo = CType(.Items(.SelectedIndex), NSDPG_Main.CYRIBEX_EncodeInfo)       '結果用
+                            Dim EncodeInfo As CYRIBEXPG_Main.CYRIBEX_EncodeInfo = CType(.Items(.SelectedIndex), CYRIBEXPG_Main.CYRIBEX_EncodeInfo)       '結果用
                             ClsPub_PgInfo.Cls_Option.Enc_ErrLogEncodeing = EncodeInfo.Encode
                         End If
 

@@ -3,7 +3,7 @@ Imports System.IO
 Public Class Dialog_OverWrite
 
     'ダイアログの結果列挙体
-    Public Enum NSD_OVERWRITE_RESULT
+    Public Enum CYRIBEX_OVERWRITE_RESULT
         ''' <summary>
         ''' RESULT_CHECK is never set inside this form. It can only come from a caller through the
         ''' Result property.
@@ -21,13 +21,13 @@ Public Class Dialog_OverWrite
 
     Private Cls_OldFile As FileInfo = Nothing
     Private Cls_NewFile As FileInfo = Nothing
-    Private Cls_OldFileInfo As NSDFile.NSDFileInfo = Nothing    '旧ファイル情報
-    Private Cls_NewFileInfo As NSDFile.NSDFileInfo = Nothing    '新ファイル情報
+    Private Cls_OldFileInfo As CYRIBEXFile.CYRIBEXFileInfo = Nothing    '旧ファイル情報
+    Private Cls_NewFileInfo As CYRIBEXFile.CYRIBEXFileInfo = Nothing    '新ファイル情報
     ''' <summary>
     ''' RESULT_YES is the default. The result stays RESULT_YES if the form closes without one of the
     ''' four buttons being pressed and the caller did not set Result beforehand.
     ''' </summary>
-    Private IntCls_Result As NSD_OVERWRITE_RESULT = NSD_OVERWRITE_RESULT.RESULT_YES   'ダイアログの結果
+    Private IntCls_Result As CYRIBEX_OVERWRITE_RESULT = CYRIBEX_OVERWRITE_RESULT.RESULT_YES   'ダイアログの結果
 
     '========================================================================================
     ' メッソド  : Private Sub Yes_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Yes_Button.Click
@@ -40,7 +40,7 @@ Public Class Dialog_OverWrite
         Try
             ' The result must be stored before Close, because the caller reads Result after
             ' ShowDialog returns.
-            IntCls_Result = NSD_OVERWRITE_RESULT.RESULT_YES
+            IntCls_Result = CYRIBEX_OVERWRITE_RESULT.RESULT_YES
             ' ShowDialog returns Cancel for every button here, so the choice is available only
             ' through Result.
             Me.Close()
@@ -58,7 +58,7 @@ Public Class Dialog_OverWrite
     '========================================================================================
     Private Sub AllYes_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AllYes_Button.Click
         Try
-            IntCls_Result = NSD_OVERWRITE_RESULT.RESULT_ALLYES
+            IntCls_Result = CYRIBEX_OVERWRITE_RESULT.RESULT_ALLYES
             Me.Close()
         Catch ex As Exception
             'エラーを無視
@@ -74,7 +74,7 @@ Public Class Dialog_OverWrite
     '========================================================================================
     Private Sub No_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles No_Button.Click
         Try
-            IntCls_Result = NSD_OVERWRITE_RESULT.RESULT_NO
+            IntCls_Result = CYRIBEX_OVERWRITE_RESULT.RESULT_NO
             Me.Close()
         Catch ex As Exception
             'エラーを無視
@@ -90,7 +90,7 @@ Public Class Dialog_OverWrite
     '========================================================================================
     Private Sub AllNo_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AllNo_Button.Click
         Try
-            IntCls_Result = NSD_OVERWRITE_RESULT.RESULT_ALLNO
+            IntCls_Result = CYRIBEX_OVERWRITE_RESULT.RESULT_ALLNO
             Me.Close()
         Catch ex As Exception
             'エラーを無視
@@ -136,11 +136,11 @@ Public Class Dialog_OverWrite
     ' 機能説明  : 
     ' 備考      : 
     '========================================================================================
-    Public Property OldFileInfo() As NSDFile.NSDFileInfo
+    Public Property OldFileInfo() As CYRIBEXFile.CYRIBEXFileInfo
         Get
             OldFileInfo = Cls_OldFileInfo
         End Get
-        Set(ByVal Value As NSDFile.NSDFileInfo)
+        Set(ByVal Value As CYRIBEXFile.CYRIBEXFileInfo)
             Cls_OldFileInfo = Value
         End Set
     End Property
@@ -152,11 +152,11 @@ Public Class Dialog_OverWrite
     ' 機能説明  : 
     ' 備考      : 
     '========================================================================================
-    Public Property NewFileInfo() As NSDFile.NSDFileInfo
+    Public Property NewFileInfo() As CYRIBEXFile.CYRIBEXFileInfo
         Get
             NewFileInfo = Cls_NewFileInfo
         End Get
-        Set(ByVal Value As NSDFile.NSDFileInfo)
+        Set(ByVal Value As CYRIBEXFile.CYRIBEXFileInfo)
             Cls_NewFileInfo = Value
         End Set
     End Property
@@ -168,12 +168,12 @@ Public Class Dialog_OverWrite
     ' 機能説明  : 
     ' 備考      : 
     '========================================================================================
-    Public Property Result() As NSD_OVERWRITE_RESULT
+    Public Property Result() As CYRIBEX_OVERWRITE_RESULT
         Get
             ' Read this after ShowDialog returns, since it holds the button choice.
             Result = IntCls_Result
         End Get
-        Set(ByVal Value As NSD_OVERWRITE_RESULT)
+        Set(ByVal Value As CYRIBEX_OVERWRITE_RESULT)
             IntCls_Result = Value
         End Set
     End Property

@@ -2,12 +2,12 @@ Imports System.IO
 Imports System.Text
 
 Imports password_interface
-Imports NSDDir
-Imports NSDSort
-Imports NSDRegex
+Imports CYRIBEXDir
+Imports CYRIBEXSort
+Imports CYRIBEXRegex
 
-Imports NSDDate
-Imports NSDMirror
+Imports CYRIBEXDate
+Imports CYRIBEXMirror
 
 Imports DCopy9.Cls_Main
 Imports DCopy9.Mdl_Main
@@ -16,10 +16,6 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     'ミラーコピーで使用日付
-    ''' <summary>
-    ''' Shared, so one set of copy slots serves every Form1 instance.
-    ''' </summary>
-    Private Shared Cls_NSDCopyFiles() As NSDFile.NSDCopyFile
 
 #Region "ミラー処理"
 
@@ -29,8 +25,8 @@ Partial Public Class Form1
     ''' <param name="ClsVal_BeforeItem">挿入基準アイテム</param>
     ''' <param name="BlnRef_Ok">挿入ＯＫフラグ</param>
     ''' <returns>True:正常終了 False:異常終了</returns>
-    Private Function Mirror_Copy_InsertItem(ByRef ClsRef_Item() As NSDMirror.NSD_MIRROR_INFO_ITEM, ByVal ClsVal_InsertItem As NSDMirror.NSD_MIRROR_INFO_ITEM,
-                                            ByVal ClsVal_BeforeItem As NSDMirror.NSD_MIRROR_INFO_ITEM, ByRef BlnRef_Ok As Boolean) As Boolean
+    Private Function Mirror_Copy_InsertItem(ByRef ClsRef_Item() As CYRIBEXMirror.CYRIBEX_MIRROR_INFO_ITEM, ByVal ClsVal_InsertItem As CYRIBEXMirror.CYRIBEX_MIRROR_INFO_ITEM,
+                                            ByVal ClsVal_BeforeItem As CYRIBEXMirror.CYRIBEX_MIRROR_INFO_ITEM, ByRef BlnRef_Ok As Boolean) As Boolean
 
         Dim RtnChar As Boolean = False
         Dim BlnLc_Ok As Boolean = False
@@ -42,12 +38,12 @@ Partial Public Class Form1
                 Dim IntLc_i As Integer = 0
                 For IntLc_i = 0 To ClsRef_Item.Length - 1
 
-                    Dim CtlLc_Item As NSDMirror.NSD_MIRROR_INFO_ITEM = ClsRef_Item(IntLc_i)
+                    Dim CtlLc_Item As CYRIBEXMirror.CYRIBEX_MIRROR_INFO_ITEM = ClsRef_Item(IntLc_i)
                     If Equals(ClsVal_BeforeItem, CtlLc_Item) Then
 
                         ' This Using variable hides the Cls_Mirror field; a new instance serves
                         ' only this insert and the field is untouched.
-                        Using Cls_Mirror As New NSDMirror
+                        Using Cls_Mirror As New CYRIBEXMirror
                             Cls_Mirror.InsertInfoItem(ClsRef_Item, IntLc_i, ClsVal_InsertItem)
                         End Using
                         BlnLc_Ok = True
@@ -92,7 +88,7 @@ Partial Public Class Form1
             ' Runs from the last sorted entry back to the first.
             For IntLc_i = Me.Cls_Mirror.FolderList.Count - 1 To 0 Step -1
 
-                Dim DirInfo As NSDMirror.NSD_MIRROR_INFO_ITEM = CType(CType(CType(Me.Cls_Mirror.FolderList(IntLc_i), NSDSort.Item_StringSort).Data, NSDMirror.NSD_MIRROR_FOLDER_INFO).Obj_Object, NSDMirror.NSD_MIRROR_INFO_ITEM)
+                Dim DirInfo As CYRIBEXMirror.CYRIBEX_MIRROR_INFO_ITEM = CType(CType(CType(Me.Cls_Mirror.FolderList(IntLc_i), CYRIBEXSort.Item_StringSort).Data, CYRIBEXMirror.CYRIBEX_MIRROR_FOLDER_INFO).Obj_Object, CYRIBEXMirror.CYRIBEX_MIRROR_INFO_ITEM)
 
                 ' Folders without valid destination details are skipped, as are paths that are not
                 ' folders now.
@@ -103,11 +99,11 @@ Partial Public Class Form1
 
                 With DirInfo.Cls_DestinationDetails
 
-                    If Me.Cls_NSDFile.IsFolder(DirInfo.Str_DestinationPath) Then
+                    If Me.Cls_CYRIBEXFile.IsFolder(DirInfo.Str_DestinationPath) Then
 
                         ' The last write time is also passed as the last access time.
-                        Me.Cls_NSDFile.SetDirectryTime(DirInfo.Str_DestinationPath, .Data_CreateDateTime, .Date_LastDateTime, .Date_LastDateTime)
-                        Me.Cls_NSDFile.SetAttributes(DirInfo.Str_DestinationPath, CType(.Int_Attribute, FileAttribute))
+                        Me.Cls_CYRIBEXFile.SetDirectryTime(DirInfo.Str_DestinationPath, .Data_CreateDateTime, .Date_LastDateTime, .Date_LastDateTime)
+                        Me.Cls_CYRIBEXFile.SetAttributes(DirInfo.Str_DestinationPath, CType(.Int_Attribute, FileAttribute))
 
                     End If
 
@@ -141,12 +137,12 @@ Partial Public Class Form1
 
             ' FileMode.CreateNew below throws if the file exists, so the old file must be deleted
             ' first.
-            If Me.Cls_NSDFile.IsFile(StrLc_File) Then
+            If Me.Cls_CYRIBEXFile.IsFile(StrLc_File) Then
                 'ファイルあればファイル削除
-                Me.Cls_NSDFile.DeleteFile(StrLc_File)
+                Me.Cls_CYRIBEXFile.DeleteFile(StrLc_File)
             End If
 
-            Dim DateCls_Nothing As New NSDDate
+            Dim DateCls_Nothing As New CYRIBEXDate
 
             Dim IntLc_No As Integer = 0
 
@@ -172,7 +168,7 @@ Partial Public Class Form1
                         ' the name and level 0.
                         Di = New DirectoryInfo(Mdl_Main.ClsPub_PgInfo.Cls_Mirror.Str_SourceFolder)
 
-                        Dim ClsLc_Folder As New NSDMirror.NSD_MIRROR_INFO_ITEM
+                        Dim ClsLc_Folder As New CYRIBEXMirror.CYRIBEX_MIRROR_INFO_ITEM
 
                         ' Entries with no mirror date get the start time of this run, so every
                         ' written line has a date.
@@ -180,7 +176,7 @@ Partial Public Class Form1
                             ClsLc_Folder.Date_MirrorDay = Me.DateCls_StartDateTime
                         End If
 
-                        ClsLc_Folder.Cls_DestinationDetails = New NSDMirror.NSD_MIRROR_DETAILS_INFO_ITEM With {
+                        ClsLc_Folder.Cls_DestinationDetails = New CYRIBEXMirror.CYRIBEX_MIRROR_DETAILS_INFO_ITEM With {
                                     .Data_CreateDateTime = Di.CreationTime,
                                     .Date_LastDateTime = Di.LastWriteTime,
                                     .Int_Attribute = CInt(Di.Attributes)
@@ -218,13 +214,13 @@ Partial Public Class Form1
     ''' <summary>
     ''' Every file line carries the number 0, so only folder lines state a depth.
     ''' </summary>
-    Private Function Mirror_Copy_CreateInfoFile_FileSub(ByRef ClsRef_SW As StreamWriter, ByVal ClsRef_Item() As NSDMirror.NSD_MIRROR_INFO_ITEM) As Boolean
+    Private Function Mirror_Copy_CreateInfoFile_FileSub(ByRef ClsRef_SW As StreamWriter, ByVal ClsRef_Item() As CYRIBEXMirror.CYRIBEX_MIRROR_INFO_ITEM) As Boolean
 
         Dim RtnChar As Boolean = False
 
         Try
 
-            Dim DateCls_Nothing As New NSDDate
+            Dim DateCls_Nothing As New CYRIBEXDate
 
             '1行を情報として書く
             'ファイル名
@@ -242,7 +238,7 @@ Partial Public Class Form1
                         Exit Try
                     End If
 
-                    Dim ClsLc_FileInfo As NSDMirror.NSD_MIRROR_INFO_ITEM = ClsRef_Item(IntLc_i)
+                    Dim ClsLc_FileInfo As CYRIBEXMirror.CYRIBEX_MIRROR_INFO_ITEM = ClsRef_Item(IntLc_i)
                     If ClsLc_FileInfo Is Nothing Then
                         Continue For
                     End If
@@ -276,14 +272,14 @@ Partial Public Class Form1
     ''' its files and then its subfolders, so the file is a depth-first listing in which a line
     ''' belongs to the nearest folder line above it.
     ''' </summary>
-    Private Function Mirror_Copy_CreateInfoFile_FolderSub(ByRef ClsRef_SW As StreamWriter, ByVal ClsRef_Item() As NSDMirror.NSD_MIRROR_INFO_ITEM, _
+    Private Function Mirror_Copy_CreateInfoFile_FolderSub(ByRef ClsRef_SW As StreamWriter, ByVal ClsRef_Item() As CYRIBEXMirror.CYRIBEX_MIRROR_INFO_ITEM, _
                                                           ByVal IntVal_ClassNo As Integer) As Boolean
 
         Dim RtnChar As Boolean = False
 
         Try
 
-            Dim DateCls_Nothing As New NSDDate
+            Dim DateCls_Nothing As New CYRIBEXDate
 
             If ClsRef_Item IsNot Nothing Then
 
@@ -296,7 +292,7 @@ Partial Public Class Form1
                         Exit Try
                     End If
 
-                    Dim DirInfo As NSDMirror.NSD_MIRROR_INFO_ITEM = ClsRef_Item(IntLc_i)
+                    Dim DirInfo As CYRIBEXMirror.CYRIBEX_MIRROR_INFO_ITEM = ClsRef_Item(IntLc_i)
 
                     If DateCls_Nothing.IsNothingDate(DirInfo.Date_MirrorDay) Then
                         DirInfo.Date_MirrorDay = Me.DateCls_StartDateTime
@@ -329,7 +325,7 @@ Partial Public Class Form1
     ''' <param name="ClsRef_Item">返し NSD_MIRROR_INFO_ITEM</param>
     ''' <param name="IntRef_ClassNo">返し クラスレベル番号</param>
     ''' <returns>True:正常終了 False:異常終了</returns>
-    Private Function Mirror_Copy_ConvertOneLineReadData(ByVal StrVal_ReadData As String, ByRef ClsRef_Item As NSDMirror.NSD_MIRROR_INFO_ITEM, _
+    Private Function Mirror_Copy_ConvertOneLineReadData(ByVal StrVal_ReadData As String, ByRef ClsRef_Item As CYRIBEXMirror.CYRIBEX_MIRROR_INFO_ITEM, _
                                                         ByRef IntRef_ClassNo As Integer) As Boolean
 
         Dim RtnChar As Boolean = False
@@ -346,13 +342,13 @@ Partial Public Class Form1
                 If StrLc.Length = IntLc_Count Then
 
                     If ClsRef_Item Is Nothing Then
-                        ClsRef_Item = New NSDMirror.NSD_MIRROR_INFO_ITEM
+                        ClsRef_Item = New CYRIBEXMirror.CYRIBEX_MIRROR_INFO_ITEM
                     End If
 
                     With ClsRef_Item
 
                         If .Cls_DestinationDetails Is Nothing Then
-                            .Cls_DestinationDetails = New NSDMirror.NSD_MIRROR_DETAILS_INFO_ITEM
+                            .Cls_DestinationDetails = New CYRIBEXMirror.CYRIBEX_MIRROR_DETAILS_INFO_ITEM
                         End If
 
                         '1.	コピー元データがミラーコピーした日付
@@ -376,9 +372,9 @@ Partial Public Class Form1
                         ' Folder or file is decided only by the Directory bit of the stored
                         ' attribute.
                         If (.Cls_DestinationDetails.Int_Attribute And FileAttribute.Directory) <> 0 Then
-                            .Int_FileOrFolder = NSDMirror.NSD_MIRROR_FILEFOLDER_STYLE.STYLE_FOLDER
+                            .Int_FileOrFolder = CYRIBEXMirror.CYRIBEX_MIRROR_FILEFOLDER_STYLE.STYLE_FOLDER
                         Else
-                            .Int_FileOrFolder = NSDMirror.NSD_MIRROR_FILEFOLDER_STYLE.STYLE_FILE
+                            .Int_FileOrFolder = CYRIBEXMirror.CYRIBEX_MIRROR_FILEFOLDER_STYLE.STYLE_FILE
                         End If
 
                     End With
@@ -401,7 +397,7 @@ Partial Public Class Form1
 
     ''' <summary>１行文字列変換取得</summary>
     ''' <param name="ClsVal_Item">NSD_MIRROR_INFO_ITEM</param>
-    Private Function Mirror_Copy_GetOneLineWriteData(ByVal ClsVal_Item As NSDMirror.NSD_MIRROR_INFO_ITEM, ByVal IntVal_No As Integer) As String
+    Private Function Mirror_Copy_GetOneLineWriteData(ByVal ClsVal_Item As CYRIBEXMirror.CYRIBEX_MIRROR_INFO_ITEM, ByVal IntVal_No As Integer) As String
 
         Dim RtnChar As String = Nothing
 
@@ -417,7 +413,7 @@ Partial Public Class Form1
                 ' item passed in gains a Cls_DestinationDetails as a side effect.
                 If .Cls_DestinationDetails Is Nothing AndAlso .Cls_SourceDetails IsNot Nothing Then
                     '　コピー先情報がない場合はソース情報をコピー
-                    .Cls_DestinationDetails = New NSDMirror.NSD_MIRROR_DETAILS_INFO_ITEM
+                    .Cls_DestinationDetails = New CYRIBEXMirror.CYRIBEX_MIRROR_DETAILS_INFO_ITEM
                     With .Cls_DestinationDetails
                         .Int_Attribute = ClsVal_Item.Cls_SourceDetails.Int_Attribute
                         .Data_CreateDateTime = ClsVal_Item.Cls_SourceDetails.Data_CreateDateTime
@@ -483,13 +479,13 @@ Partial Public Class Form1
 
             Select Case Mdl_Main.ClsPub_PgInfo.Cls_Mirror.Int_CreateInfoFile
 
-                Case Cls_Main.NSD_MIRROR_CREATE_INFO_FILE.CREATE_MIRROR_FOLDER
+                Case Cls_Main.CYRIBEX_MIRROR_CREATE_INFO_FILE.CREATE_MIRROR_FOLDER
                     'ミラーコピー先フォルダに作成
-                    RtnChar = Me.Cls_NSDFile.AddLastDirectorySeparatorChar(Mdl_Main.ClsPub_PgInfo.Cls_Mirror.Str_DestinationFolder)
+                    RtnChar = Me.Cls_CYRIBEXFile.AddLastDirectorySeparatorChar(Mdl_Main.ClsPub_PgInfo.Cls_Mirror.Str_DestinationFolder)
                     RtnChar &= Mdl_Main.ClsPub_PgInfo.Cls_Mirror.Str_InfoFileName
-                    RtnChar = Me.Cls_NSDFile.ChangeExName(RtnChar, "FMIF")
+                    RtnChar = Me.Cls_CYRIBEXFile.ChangeExName(RtnChar, "FMIF")
 
-                Case Cls_Main.NSD_MIRROR_CREATE_INFO_FILE.CREATE_SELECT_FOLDER
+                Case Cls_Main.CYRIBEX_MIRROR_CREATE_INFO_FILE.CREATE_SELECT_FOLDER
                     '指定フォルダに作成
                     '管理ファイル
                     RtnChar = Mirror_Copy_GetKanriInfoFileName(BlnVal_NotCreate)
@@ -517,15 +513,15 @@ Partial Public Class Form1
 
         Try
 
-            Dim StrLc_FolderPath As String = Me.Cls_NSDFile.AddLastDirectorySeparatorChar(Mdl_Main.ClsPub_PgInfo.Cls_Mirror.Str_CreateInfoFileFolder)
+            Dim StrLc_FolderPath As String = Me.Cls_CYRIBEXFile.AddLastDirectorySeparatorChar(Mdl_Main.ClsPub_PgInfo.Cls_Mirror.Str_CreateInfoFileFolder)
             Dim StrLc_KanriFile As String = StrLc_FolderPath & Mdl_Main.ClsPub_PgInfo.Cls_Mirror.Str_KanriFileName
 
-            StrLc_KanriFile = Me.Cls_NSDFile.ChangeExName(StrLc_KanriFile, "FMIF")
+            StrLc_KanriFile = Me.Cls_CYRIBEXFile.ChangeExName(StrLc_KanriFile, "FMIF")
 
             Dim StrLc_FileName() As String = Nothing
             Dim IntLc_FileNo As Integer = 0
 
-            If Me.Cls_NSDFile.IsFile(StrLc_KanriFile) Then
+            If Me.Cls_CYRIBEXFile.IsFile(StrLc_KanriFile) Then
 
                 '管理ファイルが既にある
 
@@ -582,7 +578,7 @@ Partial Public Class Form1
                     ' Entries that do not parse, or whose source folder no longer exists, are
                     ' dropped from the rewritten file.
                     If Mirror_Copy_GetKanriInfoFileName_ConvertReadData(StrLc_FileName(IntLc_i), StrLc_ConvertData) AndAlso _
-                        Me.Cls_NSDFile.IsFolder(StrLc_ConvertData(0)) Then
+                        Me.Cls_CYRIBEXFile.IsFolder(StrLc_ConvertData(0)) Then
 
                         ' Exact, case-sensitive string match on both folders, so a trailing
                         ' separator counts. If several lines match, the last one wins.
@@ -612,12 +608,12 @@ Partial Public Class Form1
             If BlnVal_NotCreate = False AndAlso StrLc_CreateFile Is Nothing Then
 
                 '新規作成
-                StrLc_CreateFile = Me.Cls_NSDFile.CreateTmpFile(Mdl_Main.ClsPub_PgInfo.Cls_Mirror.Str_CreateInfoFileFolder, "NSD", "FMIF")
+                StrLc_CreateFile = Me.Cls_CYRIBEXFile.CreateTmpFile(Mdl_Main.ClsPub_PgInfo.Cls_Mirror.Str_CreateInfoFileFolder, "NSD", "FMIF")
 
                 Dim IntLc_LineNo As Integer = PreserveAddIndex(StrLc_FileName)
                 StrLc_FileName(IntLc_LineNo) = ByteDimToHex(Me.Cls_EncMirrorInfoFile.GetBytes(Mdl_Main.ClsPub_PgInfo.Cls_Mirror.Str_SourceFolder))
                 StrLc_FileName(IntLc_LineNo) &= "|" & ByteDimToHex(Me.Cls_EncMirrorInfoFile.GetBytes(Mdl_Main.ClsPub_PgInfo.Cls_Mirror.Str_DestinationFolder))
-                StrLc_FileName(IntLc_LineNo) &= "|" & Me.Cls_NSDFile.GetFileName(StrLc_CreateFile)
+                StrLc_FileName(IntLc_LineNo) &= "|" & Me.Cls_CYRIBEXFile.GetFileName(StrLc_CreateFile)
 
             End If
 
@@ -770,7 +766,7 @@ Partial Public Class Form1
     ''' <summary>コピー処理時、NSDCopyFiles配列を設定</summary>
     ''' <param name="IntVal_MaxFileCopyCount">ファイルコピー最大値</param>
     ''' <returns>True:正常終了 False:異常終了</returns>
-    Private Function Init_NSDCopyFiles(ByVal IntVal_MaxFileCopyCount As Integer) As Boolean
+    Private Function Init_CYRIBEXCopyFiles(ByVal IntVal_MaxFileCopyCount As Integer) As Boolean
 
         Dim BlnRtnChar As Boolean = False
 
@@ -779,13 +775,13 @@ Partial Public Class Form1
             ' Copy objects are created only when none exist, so their count stays that of the
             ' first call until Dispose_NSDCopyFiles runs. The flag array is rebuilt to the new
             ' count on every call.
-            If Cls_NSDCopyFiles Is Nothing Then
+            If Cls_CYRIBEXCopyFiles Is Nothing Then
 
-                ReDim Cls_NSDCopyFiles(IntVal_MaxFileCopyCount - 1)
+                ReDim Cls_CYRIBEXCopyFiles(IntVal_MaxFileCopyCount - 1)
 
                 Dim IntLc_i As Integer = 0
-                For IntLc_i = 0 To Cls_NSDCopyFiles.Length - 1
-                    Cls_NSDCopyFiles(IntLc_i) = New NSDFile.NSDCopyFile
+                For IntLc_i = 0 To Cls_CYRIBEXCopyFiles.Length - 1
+                    Cls_CYRIBEXCopyFiles(IntLc_i) = New CYRIBEXFile.CYRIBEXCopyFile
                 Next
 
             End If
@@ -807,23 +803,23 @@ Partial Public Class Form1
 
     End Function
 
-    Private Function Dispose_NSDCopyFiles() As Boolean
+    Private Function Dispose_CYRIBEXCopyFiles() As Boolean
 
         Dim BlnRtnChar As Boolean = False
 
         Try
 
-            If Cls_NSDCopyFiles IsNot Nothing Then
+            If Cls_CYRIBEXCopyFiles IsNot Nothing Then
 
                 Dim IntLc_i As Integer = 0
-                For IntLc_i = 0 To Cls_NSDCopyFiles.Length - 1
-                    If Cls_NSDCopyFiles(IntLc_i) IsNot Nothing Then
-                        Cls_NSDCopyFiles(IntLc_i).Dispose()
-                        Cls_NSDCopyFiles(IntLc_i) = Nothing
+                For IntLc_i = 0 To Cls_CYRIBEXCopyFiles.Length - 1
+                    If Cls_CYRIBEXCopyFiles(IntLc_i) IsNot Nothing Then
+                        Cls_CYRIBEXCopyFiles(IntLc_i).Dispose()
+                        Cls_CYRIBEXCopyFiles(IntLc_i) = Nothing
                     End If
                 Next
 
-                Cls_NSDCopyFiles = Nothing
+                Cls_CYRIBEXCopyFiles = Nothing
 
             End If
 
@@ -842,7 +838,7 @@ Partial Public Class Form1
     ''' setting the flag. With a zero-length flag array it never returns. With no array it returns
     ''' 0.
     ''' </summary>
-    Private Function Get_NSDCopyFiles_CopyNo() As Integer
+    Private Function Get_CYRIBEXCopyFiles_CopyNo() As Integer
 
         Dim IntRtnChar As Integer = Nothing
 
@@ -876,7 +872,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Returns once no flag is True. A missing flag array counts as all finished.
     ''' </summary>
-    Private Function Waite_NSDCopyFiles_CopyEnd() As Boolean
+    Private Function Waite_CYRIBEXCopyFiles_CopyEnd() As Boolean
 
         Dim BlnRtnChar As Boolean = False
 
@@ -975,7 +971,7 @@ Partial Public Class Form1
             Using DlgLc As New Dialog_Account
 
                 ' The Tag must hold an NSD_DIFFERENCE_COPY_MODE value.
-                DlgLc.Mode = CType(CType(sender, System.Windows.Forms.ToolStripMenuItem).Tag, NSD_DIFFERENCE_COPY_MODE)
+                DlgLc.Mode = CType(CType(sender, System.Windows.Forms.ToolStripMenuItem).Tag, CYRIBEX_DIFFERENCE_COPY_MODE)
 
                 With DlgLc
 
@@ -1108,7 +1104,7 @@ Partial Public Class Form1
 
                         ' The selected tab index is saved as the copy mode, so the tab order must
                         ' match the enum values.
-                        Mdl_Main.ClsPub_PgInfo.Int_CopyMode = CType(Me.TabControl1.SelectedIndex, NSD_DIFFERENCE_COPY_MODE)
+                        Mdl_Main.ClsPub_PgInfo.Int_CopyMode = CType(Me.TabControl1.SelectedIndex, CYRIBEX_DIFFERENCE_COPY_MODE)
 
                         WriteProgramIni(Mdl_Main.ClsPub_PgInfo, .FileName)
 

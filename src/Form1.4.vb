@@ -21,27 +21,27 @@ Partial Public Class Form1
 
             '画面コントロール情報を作成する
             ReDim Cls_CtrlInfo(13)                                          '画面コントロールの数ぶん格納する領域を確保する
-            Dim NsdFileOrFolder As NSDTextBox.NSDFileOrFolder               'ファイルorフォルダタイプ
-            Dim NsdNewPgCtrlPoint As Form1.NSD_PG_CTRL                      '次に格納する画面コントロール情報へのポインタ
-            For Int_Cnt As Form1.NSD_PG_CTRL_NO = 0 To Cls_CtrlInfo.Length - 1       'すべての画面コントロールに対し
-                Cls_CtrlInfo(Int_Cnt) = New Form1.NSD_PG_CTRL               'インスタンスを生成
+            Dim NsdFileOrFolder As CYRIBEXTextBox.CYRIBEXFileOrFolder               'ファイルorフォルダタイプ
+            Dim NsdNewPgCtrlPoint As Form1.CYRIBEX_PG_CTRL                      '次に格納する画面コントロール情報へのポインタ
+            For Int_Cnt As Form1.CYRIBEX_PG_CTRL_NO = 0 To Cls_CtrlInfo.Length - 1       'すべての画面コントロールに対し
+                Cls_CtrlInfo(Int_Cnt) = New Form1.CYRIBEX_PG_CTRL               'インスタンスを生成
                 Cls_CtrlInfo(Int_Cnt).Int_ControlNo = Int_Cnt               'コントロールNoを登録
-                Cls_CtrlInfo(Int_Cnt).Cls_TextBox = New NSDTextBox          'テキストボックス
+                Cls_CtrlInfo(Int_Cnt).Cls_TextBox = New CYRIBEXTextBox          'テキストボックス
 
                 ' This is reset on every pass so a File setting from one slot does not carry into
                 ' the next. Only the two copy-list slots switch to File.
-                NsdFileOrFolder = NSDTextBox.NSDFileOrFolder.Folder         '初期値はフォルダタイプ
+                NsdFileOrFolder = CYRIBEXTextBox.CYRIBEXFileOrFolder.Folder         '初期値はフォルダタイプ
                 Select Case Int_Cnt                                         'コントロールNoに応じて
-                    Case Form1.NSD_PG_CTRL_NO.MODE01_01                     '比較元
+                    Case Form1.CYRIBEX_PG_CTRL_NO.MODE01_01                     '比較元
                         With Cls_CtrlInfo(Int_Cnt)
                             .Cls_Open_Btn = Btn_Mode01_01_01_Open
                             .Cls_Reference_Btn = Btn_Mode01_01_01_Reference
                             .Cls_TextBox.SetTextBox = Txt_Mode01_01_01
                             ' The tag marks this combo as the source-folder list. The combo for
                             ' the copy folder carries CopyFolder instead.
-                            Cmb_Mode01_01_01.Tag = Dialog_Folder.NSD_DIFF_ANY_FOLDER_STYLE.SourceFolder
+                            Cmb_Mode01_01_01.Tag = Dialog_Folder.CYRIBEX_DIFF_ANY_FOLDER_STYLE.SourceFolder
                             .Cls_ComboBox = Cmb_Mode01_01_01
-                            .Int_FolderStyle = NSD_PG_FOLDER_STYLE.FOLDER_ONE
+                            .Int_FolderStyle = CYRIBEX_PG_FOLDER_STYLE.FOLDER_ONE
                             .Cls_OneFolder_RadioButton = RB_Mode01_01_01
                             .Cls_PluralityFolder_RadioButton = RB_Mode01_01_02
                             .Cls_FolderPanel = P_Mode01_01
@@ -50,26 +50,26 @@ Partial Public Class Form1
                             ' to that member later is not reflected in this field.
                             .Cls_FolderList = ClsPub_PgInfo.Cls_DIFF.Cls_SourceFolders
                         End With
-                    Case Form1.NSD_PG_CTRL_NO.MODE01_02                     '比較先
+                    Case Form1.CYRIBEX_PG_CTRL_NO.MODE01_02                     '比較先
                         With Cls_CtrlInfo(Int_Cnt)
                             .Cls_Open_Btn = Btn_Mode01_01_02_Open
                             .Cls_Reference_Btn = Btn_Mode01_01_02_Reference
                             .Cls_TextBox.SetTextBox = Txt_Mode01_01_02
                             .Cls_ComboBox = Nothing
-                            .Int_FolderStyle = NSD_PG_FOLDER_STYLE.FOLDER_ONE_ONLY
+                            .Int_FolderStyle = CYRIBEX_PG_FOLDER_STYLE.FOLDER_ONE_ONLY
                             .Cls_OneFolder_RadioButton = Nothing
                             .Cls_PluralityFolder_RadioButton = Nothing
                             .Cls_FolderPanel = Nothing
                             .Str_Name = "比較先"
                         End With
-                    Case Form1.NSD_PG_CTRL_NO.MODE01_03                     'コピー先
+                    Case Form1.CYRIBEX_PG_CTRL_NO.MODE01_03                     'コピー先
                         With Cls_CtrlInfo(Int_Cnt)
                             .Cls_Open_Btn = Btn_Mode01_02_01_Open
                             .Cls_Reference_Btn = Btn_Mode01_02_01_Reference
                             .Cls_TextBox.SetTextBox = Txt_Mode01_02_01
-                            Cmb_Mode01_02_01.Tag = Dialog_Folder.NSD_DIFF_ANY_FOLDER_STYLE.CopyFolder
+                            Cmb_Mode01_02_01.Tag = Dialog_Folder.CYRIBEX_DIFF_ANY_FOLDER_STYLE.CopyFolder
                             .Cls_ComboBox = Cmb_Mode01_02_01
-                            .Int_FolderStyle = NSD_PG_FOLDER_STYLE.FOLDER_ONE
+                            .Int_FolderStyle = CYRIBEX_PG_FOLDER_STYLE.FOLDER_ONE
                             .Cls_OneFolder_RadioButton = RB_Mode01_02_01_01
                             .Cls_PluralityFolder_RadioButton = RB_Mode01_02_01_02
                             .Cls_FolderPanel = P_Mode01_02_01_01
@@ -78,68 +78,68 @@ Partial Public Class Form1
                             ' that member does not reach this field.
                             .Cls_FolderList = ClsPub_PgInfo.Cls_DIFF.Cls_CopySourceFolders
                         End With
-                    Case Form1.NSD_PG_CTRL_NO.MODE01_04_1                   '比較元のコピー先用のコピー先
+                    Case Form1.CYRIBEX_PG_CTRL_NO.MODE01_04_1                   '比較元のコピー先用のコピー先
                         With Cls_CtrlInfo(Int_Cnt)
                             .Cls_Open_Btn = Btn_Mode01_02_02_Open
                             .Cls_Reference_Btn = Btn_Mode01_02_02_Reference
                             .Cls_TextBox.SetTextBox = Txt_Mode01_02_02_01
                             .Cls_ComboBox = Nothing
-                            .Int_FolderStyle = NSD_PG_FOLDER_STYLE.FOLDER_ONE_ONLY
+                            .Int_FolderStyle = CYRIBEX_PG_FOLDER_STYLE.FOLDER_ONE_ONLY
                             .Cls_OneFolder_RadioButton = Nothing
                             .Cls_PluralityFolder_RadioButton = Nothing
                             .Cls_FolderPanel = Nothing
                             .Str_Name = "比較元のコピー先"
                         End With
-                    Case Form1.NSD_PG_CTRL_NO.MODE01_04_2                   '比較先のコピー先用のコピー先
+                    Case Form1.CYRIBEX_PG_CTRL_NO.MODE01_04_2                   '比較先のコピー先用のコピー先
                         With Cls_CtrlInfo(Int_Cnt)
                             .Cls_Open_Btn = Btn_Mode01_02_03_Open
                             .Cls_Reference_Btn = Btn_Mode01_02_03_Reference
                             .Cls_TextBox.SetTextBox = Txt_Mode01_02_02_02
                             .Cls_ComboBox = Nothing
-                            .Int_FolderStyle = NSD_PG_FOLDER_STYLE.FOLDER_ONE_ONLY
+                            .Int_FolderStyle = CYRIBEX_PG_FOLDER_STYLE.FOLDER_ONE_ONLY
                             .Cls_OneFolder_RadioButton = Nothing
                             .Cls_PluralityFolder_RadioButton = Nothing
                             .Cls_FolderPanel = Nothing
                             .Str_Name = "比較先のコピー先"
                         End With
-                    Case Form1.NSD_PG_CTRL_NO.MODE01_05                     'ログファイル
+                    Case Form1.CYRIBEX_PG_CTRL_NO.MODE01_05                     'ログファイル
                         With Cls_CtrlInfo(Int_Cnt)
                             .Cls_Open_Btn = Btn_Mode01_03_Open
                             .Cls_Reference_Btn = Btn_Mode01_03_Reference
                             .Cls_TextBox.SetTextBox = Txt_Mode01_03
                             .Cls_ComboBox = Nothing
-                            .Int_FolderStyle = NSD_PG_FOLDER_STYLE.FILE_ONE
+                            .Int_FolderStyle = CYRIBEX_PG_FOLDER_STYLE.FILE_ONE
                             .Cls_OneFolder_RadioButton = Nothing
                             .Cls_PluralityFolder_RadioButton = Nothing
                             .Cls_FolderPanel = Nothing
                             .Str_Name = "ログファイル"
                         End With
-                    Case Form1.NSD_PG_CTRL_NO.MODE02_01                     '１：多コピーのコピー元
+                    Case Form1.CYRIBEX_PG_CTRL_NO.MODE02_01                     '１：多コピーのコピー元
                         With Cls_CtrlInfo(Int_Cnt)
                             .Cls_Open_Btn = Btn_Mode02_01_01_Open
                             .Cls_Reference_Btn = Btn_Mode02_01_01_Reference
                             .Cls_TextBox.SetTextBox = Txt_Mode02_01_01
                             .Cls_ComboBox = Nothing
-                            .Int_FolderStyle = NSD_PG_FOLDER_STYLE.FOLDER_ONE
+                            .Int_FolderStyle = CYRIBEX_PG_FOLDER_STYLE.FOLDER_ONE
                             .Cls_OneFolder_RadioButton = Nothing
                             .Cls_PluralityFolder_RadioButton = Nothing
                             .Cls_FolderPanel = Nothing
                             .Str_Name = "コピー元"
                         End With
-                    Case Form1.NSD_PG_CTRL_NO.MODE02_02                     '１：多コピーのコピーリスト
+                    Case Form1.CYRIBEX_PG_CTRL_NO.MODE02_02                     '１：多コピーのコピーリスト
                         With Cls_CtrlInfo(Int_Cnt)
                             .Cls_Open_Btn = Btn_Mode02_01_02_Open
                             .Cls_Reference_Btn = Btn_Mode02_01_02_Reference
                             .Cls_TextBox.SetTextBox = Txt_Mode02_01_02
                             .Cls_ComboBox = Nothing
-                            .Int_FolderStyle = NSD_PG_FOLDER_STYLE.FILE_ONE
+                            .Int_FolderStyle = CYRIBEX_PG_FOLDER_STYLE.FILE_ONE
                             .Cls_OneFolder_RadioButton = Nothing
                             .Cls_PluralityFolder_RadioButton = Nothing
                             .Cls_FolderPanel = Nothing
                             .Str_Name = "コピーリスト"
                         End With
-                        NsdFileOrFolder = NSDTextBox.NSDFileOrFolder.File       'ファイルタイプ
-                    Case Form1.NSD_PG_CTRL_NO.MODE02_03                     '１：多コピーのコピー先
+                        NsdFileOrFolder = CYRIBEXTextBox.CYRIBEXFileOrFolder.File       'ファイルタイプ
+                    Case Form1.CYRIBEX_PG_CTRL_NO.MODE02_03                     '１：多コピーのコピー先
                         With Cls_CtrlInfo(Int_Cnt)
                             .Cls_Open_Btn = Btn_Mode02_01_04_Open
                             ' List slots use Add/Delete buttons and a CheckedListBox, and
@@ -148,68 +148,68 @@ Partial Public Class Form1
                             .Cls_Add_Btn = Btn_Mode02_01_04_Add
                             .Cls_Delete_Btn = Btn_Mode02_01_04_Delete
                             .Cls_CheckedListBox = CLB_Mode02_01_04
-                            .Int_FolderStyle = NSD_PG_FOLDER_STYLE.FOLDER_PluralityList
+                            .Int_FolderStyle = CYRIBEX_PG_FOLDER_STYLE.FOLDER_PluralityList
                             .Cls_OneFolder_RadioButton = Nothing
                             .Cls_PluralityFolder_RadioButton = Nothing
                             .Cls_FolderPanel = Nothing
                             .Str_Name = "コピー先"
                         End With
-                    Case Form1.NSD_PG_CTRL_NO.MODE02_04                     '多：１コピーのコピー元
+                    Case Form1.CYRIBEX_PG_CTRL_NO.MODE02_04                     '多：１コピーのコピー元
                         With Cls_CtrlInfo(Int_Cnt)
                             .Cls_Open_Btn = Btn_Mode02_02_01_Open
                             .Cls_Add_Btn = Btn_Mode02_02_01_Add
                             .Cls_Delete_Btn = Btn_Mode02_02_01_Delete
                             .Cls_CheckedListBox = CLB_Mode02_02_01
-                            .Int_FolderStyle = NSD_PG_FOLDER_STYLE.FOLDER_PluralityList
+                            .Int_FolderStyle = CYRIBEX_PG_FOLDER_STYLE.FOLDER_PluralityList
                             .Cls_OneFolder_RadioButton = Nothing
                             .Cls_PluralityFolder_RadioButton = Nothing
                             .Cls_FolderPanel = Nothing
                             .Str_Name = "コピー元"
                         End With
-                    Case Form1.NSD_PG_CTRL_NO.MODE02_05                     '多：１コピーのコピーリスト
+                    Case Form1.CYRIBEX_PG_CTRL_NO.MODE02_05                     '多：１コピーのコピーリスト
                         With Cls_CtrlInfo(Int_Cnt)
                             .Cls_Open_Btn = Btn_Mode02_02_02_Open
                             .Cls_Reference_Btn = Btn_Mode02_02_02_Reference
                             .Cls_TextBox.SetTextBox = Txt_Mode02_02_02
                             .Cls_ComboBox = Nothing
-                            .Int_FolderStyle = NSD_PG_FOLDER_STYLE.FILE_ONE
+                            .Int_FolderStyle = CYRIBEX_PG_FOLDER_STYLE.FILE_ONE
                             .Cls_OneFolder_RadioButton = Nothing
                             .Cls_PluralityFolder_RadioButton = Nothing
                             .Cls_FolderPanel = Nothing
                             .Str_Name = "コピーリスト"
                         End With
-                        NsdFileOrFolder = NSDTextBox.NSDFileOrFolder.File
-                    Case Form1.NSD_PG_CTRL_NO.MODE02_06                     '多：１コピーのコピー先
+                        NsdFileOrFolder = CYRIBEXTextBox.CYRIBEXFileOrFolder.File
+                    Case Form1.CYRIBEX_PG_CTRL_NO.MODE02_06                     '多：１コピーのコピー先
                         With Cls_CtrlInfo(Int_Cnt)
                             .Cls_Open_Btn = Btn_Mode02_02_03_Open
                             .Cls_Reference_Btn = Btn_Mode02_02_03_Reference
                             .Cls_TextBox.SetTextBox = Txt_Mode02_02_03
                             .Cls_ComboBox = Nothing
-                            .Int_FolderStyle = NSD_PG_FOLDER_STYLE.FOLDER_ONE
+                            .Int_FolderStyle = CYRIBEX_PG_FOLDER_STYLE.FOLDER_ONE
                             .Cls_OneFolder_RadioButton = Nothing
                             .Cls_PluralityFolder_RadioButton = Nothing
                             .Cls_FolderPanel = Nothing
                             .Str_Name = "コピー先"
                         End With
-                    Case Form1.NSD_PG_CTRL_NO.MODE03_01                     'ミラーのミラー元
+                    Case Form1.CYRIBEX_PG_CTRL_NO.MODE03_01                     'ミラーのミラー元
                         With Cls_CtrlInfo(Int_Cnt)
                             .Cls_Open_Btn = Btn_Mode03_01_Open
                             .Cls_Reference_Btn = Btn_Mode03_01_Reference
                             .Cls_TextBox.SetTextBox = Txt_Mode03_01
                             .Cls_ComboBox = Nothing
-                            .Int_FolderStyle = NSD_PG_FOLDER_STYLE.FOLDER_ONE
+                            .Int_FolderStyle = CYRIBEX_PG_FOLDER_STYLE.FOLDER_ONE
                             .Cls_OneFolder_RadioButton = Nothing
                             .Cls_PluralityFolder_RadioButton = Nothing
                             .Cls_FolderPanel = Nothing
                             .Str_Name = "ミラー元"
                         End With
-                    Case Form1.NSD_PG_CTRL_NO.MODE03_02                     'ミラーのミラー
+                    Case Form1.CYRIBEX_PG_CTRL_NO.MODE03_02                     'ミラーのミラー
                         With Cls_CtrlInfo(Int_Cnt)
                             .Cls_Open_Btn = Btn_Mode03_02_Open
                             .Cls_Reference_Btn = Btn_Mode03_02_Reference
                             .Cls_TextBox.SetTextBox = Txt_Mode03_02
                             .Cls_ComboBox = Nothing
-                            .Int_FolderStyle = NSD_PG_FOLDER_STYLE.FOLDER_ONE
+                            .Int_FolderStyle = CYRIBEX_PG_FOLDER_STYLE.FOLDER_ONE
                             .Cls_OneFolder_RadioButton = Nothing
                             .Cls_PluralityFolder_RadioButton = Nothing
                             .Cls_FolderPanel = Nothing
@@ -448,15 +448,15 @@ Partial Public Class Form1
 
                             '比較元フォルダスタイルの反映
                             Select Case .Int_SourceStyle
-                                Case Cls_Main.NSD_DIFFERENCE_FOLDER_STYLE.STYLE_ONE_FOLDER
+                                Case Cls_Main.CYRIBEX_DIFFERENCE_FOLDER_STYLE.STYLE_ONE_FOLDER
                                     RB_Mode01_01_01.Checked = True
-                                Case Cls_Main.NSD_DIFFERENCE_FOLDER_STYLE.STYLE_ANY_FOLDER
+                                Case Cls_Main.CYRIBEX_DIFFERENCE_FOLDER_STYLE.STYLE_ANY_FOLDER
                                     RB_Mode01_01_02.Checked = True
                                 ' An unknown stored value falls back to one folder and is written
                                 ' back. Displaying the settings therefore also normalises them.
                                 Case Else
                                     RB_Mode01_01_01.Checked = True
-                                    .Int_SourceStyle = Cls_Main.NSD_DIFFERENCE_FOLDER_STYLE.STYLE_ONE_FOLDER
+                                    .Int_SourceStyle = Cls_Main.CYRIBEX_DIFFERENCE_FOLDER_STYLE.STYLE_ONE_FOLDER
                             End Select
                             ' The single path and the folder list are both filled whatever the
                             ' style. The radio buttons only pick which one applies.
@@ -467,7 +467,7 @@ Partial Public Class Form1
                             If .Cls_SourceFolders IsNot Nothing _
                                AndAlso .Cls_SourceFolders.Str_Folders IsNot Nothing Then
                                 For Int_Cnt As Integer = 0 To .Cls_SourceFolders.Str_Folders.Length - 1
-                                    Dim Str_TmpFolder As NSD_PG_LIST_ITEM = Nothing
+                                    Dim Str_TmpFolder As CYRIBEX_PG_LIST_ITEM = Nothing
                                     Call Convert_PgInfoFolderInfo_To_PG_LIST_ITEM(.Cls_SourceFolders, Int_Cnt, Str_TmpFolder)
                                     Cmb_Mode01_01_01.Items.Add(Str_TmpFolder)
                                 Next
@@ -479,28 +479,28 @@ Partial Public Class Form1
 
                             'コピー先フォルダスタイルの反映
                             Select Case .Int_CopyFolderAnyStyle
-                                Case Cls_Main.NSD_DIFFERENCE_COPY_FOLDER_STYLE.STYLE_ONE_FOLDER
+                                Case Cls_Main.CYRIBEX_DIFFERENCE_COPY_FOLDER_STYLE.STYLE_ONE_FOLDER
                                     RB_Mode01_02_01.Checked = True
-                                Case Cls_Main.NSD_DIFFERENCE_COPY_FOLDER_STYLE.STYLE_DIVIDE_FOLDER
+                                Case Cls_Main.CYRIBEX_DIFFERENCE_COPY_FOLDER_STYLE.STYLE_DIVIDE_FOLDER
                                     RB_Mode01_02_02.Checked = True
                                 Case Else
                                     ' An unknown stored value falls back to one folder and is
                                     ' written back.
                                     RB_Mode01_02_01.Checked = True
-                                    .Int_CopyFolderAnyStyle = Cls_Main.NSD_DIFFERENCE_COPY_FOLDER_STYLE.STYLE_ONE_FOLDER
+                                    .Int_CopyFolderAnyStyle = Cls_Main.CYRIBEX_DIFFERENCE_COPY_FOLDER_STYLE.STYLE_ONE_FOLDER
                             End Select
                             ' This field uses NSD_DIFFERENCE_FOLDER_STYLE, the same enum as the
                             ' source style. The field above uses NSD_DIFFERENCE_COPY_FOLDER_STYLE.
                             Select Case .Int_EqualCopyStyle
-                                Case Cls_Main.NSD_DIFFERENCE_FOLDER_STYLE.STYLE_ONE_FOLDER
+                                Case Cls_Main.CYRIBEX_DIFFERENCE_FOLDER_STYLE.STYLE_ONE_FOLDER
                                     RB_Mode01_02_01_01.Checked = True
-                                Case Cls_Main.NSD_DIFFERENCE_FOLDER_STYLE.STYLE_ANY_FOLDER
+                                Case Cls_Main.CYRIBEX_DIFFERENCE_FOLDER_STYLE.STYLE_ANY_FOLDER
                                     RB_Mode01_02_01_02.Checked = True
                                 Case Else
                                     ' An unknown stored value falls back to one folder and is
                                     ' written back.
                                     RB_Mode01_02_01_01.Checked = True
-                                    .Int_EqualCopyStyle = Cls_Main.NSD_DIFFERENCE_FOLDER_STYLE.STYLE_ONE_FOLDER
+                                    .Int_EqualCopyStyle = Cls_Main.CYRIBEX_DIFFERENCE_FOLDER_STYLE.STYLE_ONE_FOLDER
                             End Select
                             Txt_Mode01_02_01.Text = .Str_CopyFolder1
                             Cmb_Mode01_02_01.Items.Clear()                          '初期化
@@ -510,7 +510,7 @@ Partial Public Class Form1
                                OrElse .Cls_CopySourceFolders.Str_Folders Is Nothing Then
                             Else
                                 For Int_Cnt As Integer = 0 To .Cls_CopySourceFolders.Str_Folders.Length - 1
-                                    Dim Str_TmpFolder As NSD_PG_LIST_ITEM = Nothing
+                                    Dim Str_TmpFolder As CYRIBEX_PG_LIST_ITEM = Nothing
                                     Call Convert_PgInfoFolderInfo_To_PG_LIST_ITEM(.Cls_CopySourceFolders, Int_Cnt, Str_TmpFolder)
                                     Cmb_Mode01_02_01.Items.Add(Str_TmpFolder)
                                 Next
@@ -531,30 +531,30 @@ Partial Public Class Form1
                     With ClsPub_PgInfo.Cls_DIFF
                         '比較元フォルダスタイルの反映
                         If RB_Mode01_01_01.Checked = True Then
-                            .Int_SourceStyle = Cls_Main.NSD_DIFFERENCE_FOLDER_STYLE.STYLE_ONE_FOLDER
+                            .Int_SourceStyle = Cls_Main.CYRIBEX_DIFFERENCE_FOLDER_STYLE.STYLE_ONE_FOLDER
                         Else
-                            .Int_SourceStyle = Cls_Main.NSD_DIFFERENCE_FOLDER_STYLE.STYLE_ANY_FOLDER
+                            .Int_SourceStyle = Cls_Main.CYRIBEX_DIFFERENCE_FOLDER_STYLE.STYLE_ANY_FOLDER
                         End If
                         .Str_SourceFolder1 = Txt_Mode01_01_01.Text
                         ' The folder object is created if missing so its arrays can be resized
                         ' below.
                         If .Cls_SourceFolders Is Nothing Then
-                            .Cls_SourceFolders = New Cls_Main.NSDPgInfo_FolderInfo
+                            .Cls_SourceFolders = New Cls_Main.CYRIBEXPgInfo_FolderInfo
                         End If
                         ' The -1 bound is passed before the item count is checked. With zero items
                         ' the arrays stay at that size instead of keeping entries from an earlier
                         ' save.
-                        Call ReDimNSDPgInfo_FolderInfo(.Cls_SourceFolders, -1)
+                        Call ReDimCYRIBEXPgInfo_FolderInfo(.Cls_SourceFolders, -1)
                         If Cmb_Mode01_01_01.Items.Count > 0 Then
                             ' The bound is count minus one. For example, three combo items give
                             ' bound 2 and indices 0 to 2, matching the loop below.
-                            Call ReDimNSDPgInfo_FolderInfo(.Cls_SourceFolders, Cmb_Mode01_01_01.Items.Count - 1) '項目数ReDimしておく
+                            Call ReDimCYRIBEXPgInfo_FolderInfo(.Cls_SourceFolders, Cmb_Mode01_01_01.Items.Count - 1) '項目数ReDimしておく
                             For Int_Cnt As Integer = 0 To Cmb_Mode01_01_01.Items.Count - 1
                                 ' DirectCast requires every combo item to be an NSD_PG_LIST_ITEM.
                                 ' Any other item type throws here, and the empty Catch then ends
                                 ' the store. The destination, copy-folder and log-file fields
                                 ' below keep their previous values.
-                                Dim Str_Tmp As NSD_PG_LIST_ITEM = DirectCast(Cmb_Mode01_01_01.Items(Int_Cnt), NSD_PG_LIST_ITEM)
+                                Dim Str_Tmp As CYRIBEX_PG_LIST_ITEM = DirectCast(Cmb_Mode01_01_01.Items(Int_Cnt), CYRIBEX_PG_LIST_ITEM)
                                 ' The path is written before UnionAccount runs because that call
                                 ' takes the stored path as its last argument. Swapping the two
                                 ' lines would pass the previous or an empty value.
@@ -573,31 +573,31 @@ Partial Public Class Form1
                         Select Case RB_Mode01_02_01.Checked
                             ' Unchecked is stored as DIVIDE_FOLDER.
                             Case True
-                                .Int_CopyFolderAnyStyle = Cls_Main.NSD_DIFFERENCE_COPY_FOLDER_STYLE.STYLE_ONE_FOLDER
+                                .Int_CopyFolderAnyStyle = Cls_Main.CYRIBEX_DIFFERENCE_COPY_FOLDER_STYLE.STYLE_ONE_FOLDER
                             Case False
-                                .Int_CopyFolderAnyStyle = Cls_Main.NSD_DIFFERENCE_COPY_FOLDER_STYLE.STYLE_DIVIDE_FOLDER
+                                .Int_CopyFolderAnyStyle = Cls_Main.CYRIBEX_DIFFERENCE_COPY_FOLDER_STYLE.STYLE_DIVIDE_FOLDER
                         End Select
                         Select Case RB_Mode01_02_01_01.Checked
                             Case True
-                                .Int_EqualCopyStyle = Cls_Main.NSD_DIFFERENCE_FOLDER_STYLE.STYLE_ONE_FOLDER
+                                .Int_EqualCopyStyle = Cls_Main.CYRIBEX_DIFFERENCE_FOLDER_STYLE.STYLE_ONE_FOLDER
                             Case False
-                                .Int_EqualCopyStyle = Cls_Main.NSD_DIFFERENCE_FOLDER_STYLE.STYLE_ANY_FOLDER
+                                .Int_EqualCopyStyle = Cls_Main.CYRIBEX_DIFFERENCE_FOLDER_STYLE.STYLE_ANY_FOLDER
                         End Select
                         .Str_CopyFolder1 = Txt_Mode01_02_01.Text
                         ' The folder object is created if missing so its arrays can be resized
                         ' below.
                         If .Cls_CopySourceFolders Is Nothing Then
-                            .Cls_CopySourceFolders = New Cls_Main.NSDPgInfo_FolderInfo
+                            .Cls_CopySourceFolders = New Cls_Main.CYRIBEXPgInfo_FolderInfo
                         End If
                         ' The -1 bound is passed first, so an empty combo leaves no entries from
                         ' an earlier save.
-                        Call ReDimNSDPgInfo_FolderInfo(.Cls_CopySourceFolders, -1)
+                        Call ReDimCYRIBEXPgInfo_FolderInfo(.Cls_CopySourceFolders, -1)
                         If Cmb_Mode01_02_01.Items.Count > 0 Then
-                            Call ReDimNSDPgInfo_FolderInfo(.Cls_CopySourceFolders, Cmb_Mode01_02_01.Items.Count - 1) '項目数ReDimしておく
+                            Call ReDimCYRIBEXPgInfo_FolderInfo(.Cls_CopySourceFolders, Cmb_Mode01_02_01.Items.Count - 1) '項目数ReDimしておく
                             For Int_Cnt As Integer = 0 To Cmb_Mode01_02_01.Items.Count - 1
                                 ' Every item must be an NSD_PG_LIST_ITEM, or the cast throws and
                                 ' the remaining fields are not stored.
-                                Dim Str_Tmp As NSD_PG_LIST_ITEM = DirectCast(Cmb_Mode01_02_01.Items(Int_Cnt), NSD_PG_LIST_ITEM)
+                                Dim Str_Tmp As CYRIBEX_PG_LIST_ITEM = DirectCast(Cmb_Mode01_02_01.Items(Int_Cnt), CYRIBEX_PG_LIST_ITEM)
                                 ' The path is stored before UnionAccount, which reads it as its
                                 ' last argument.
                                 .Cls_CopySourceFolders.Str_Folders(Int_Cnt) = Str_Tmp.Str_FullPath

@@ -6,7 +6,6 @@ Imports System.IO
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    Dim Cls_NSDFile         As NSDFile
 
     '-------------------------------------------------------------------------------
     '   機能            : コピー元・コピー先一覧を元に両方一致するデータを省く
@@ -42,8 +41,8 @@ Partial Public Class Form1
                         Exit Do
                     End If
 
-                    Dim Cls_NSD_FFTmp1 As NSD_FileFolder_Item = CType(CType(Cls_SourceFileList.Item(IntLoopCnt), NSDSort.Item_StringSort).Data, Form1.NSD_FileFolder_Item)
-                    Dim Cls_NSD_FFTmp2 As NSD_FileFolder_Item = CType(CType(Cls_SourceFileList.Item(IntLoopCnt + 1), NSDSort.Item_StringSort).Data, Form1.NSD_FileFolder_Item)
+                    Dim Cls_NSD_FFTmp1 As CYRIBEX_FileFolder_Item = CType(CType(Cls_SourceFileList.Item(IntLoopCnt), CYRIBEXSort.Item_StringSort).Data, Form1.CYRIBEX_FileFolder_Item)
+                    Dim Cls_NSD_FFTmp2 As CYRIBEX_FileFolder_Item = CType(CType(Cls_SourceFileList.Item(IntLoopCnt + 1), CYRIBEXSort.Item_StringSort).Data, Form1.CYRIBEX_FileFolder_Item)
                     If Cls_NSD_FFTmp1.SortName2 = Cls_NSD_FFTmp2.SortName2 Then
                         Cls_SourceFileList.RemoveAt(IntLoopCnt)
                         TmpCnt -= 1
@@ -77,9 +76,9 @@ Partial Public Class Form1
             ' Source entries go in before destination entries and are then sorted. The pairing
             ' below relies on entries with equal SortName2 ending up next to each other.
             If Cls_SDFileList.Count > 0 Then
-                Using NSDArrayListDataSort As NSDSort.NSDArrayListDataSort = New NSDSort.NSDArrayListDataSort
-                    NSDArrayListDataSort.List = Cls_SDFileList
-                    NSDArrayListDataSort.ShellSort_ItemStringSort()
+                Using CYRIBEXArrayListDataSort As CYRIBEXSort.CYRIBEXArrayListDataSort = New CYRIBEXSort.CYRIBEXArrayListDataSort
+                    CYRIBEXArrayListDataSort.List = Cls_SDFileList
+                    CYRIBEXArrayListDataSort.ShellSort_ItemStringSort()
                 End Using
             End If
 
@@ -89,25 +88,25 @@ Partial Public Class Form1
             BlnCls_SourceOnlyCheck = False
             BlnCls_DestinationOnlyCheck = False
             Select Case Mdl_Main.ClsPub_PgInfo.Cls_DIFF.Int_CompareStyle
-                Case Cls_Main.NSD_DIFFERENCE_COMPARE_STYLE.STYLE_DIFFER
+                Case Cls_Main.CYRIBEX_DIFFERENCE_COMPARE_STYLE.STYLE_DIFFER
                     Select Case Mdl_Main.ClsPub_PgInfo.Cls_DIFF.Int_CompareStyle2
-                        Case Cls_Main.NSD_DIFFERENCE_COMPARE_STYLE2.STYLE_DIFFER_AL_LFILE   ' 全てを差分元[true]
+                        Case Cls_Main.CYRIBEX_DIFFERENCE_COMPARE_STYLE2.STYLE_DIFFER_AL_LFILE   ' 全てを差分元[true]
                             ' With the all-files style the merged list is returned unfiltered, so
                             ' every entry goes on to ComparerAndGetCopyList.
                             BlnCls_AllCheck = True
                             CheckSoruceDestinationList = True
                             Exit Function
-                        Case Cls_Main.NSD_DIFFERENCE_COMPARE_STYLE2.STYLE_DIFFER_BOTH_FILE  ' 両方を差分元[true]
+                        Case Cls_Main.CYRIBEX_DIFFERENCE_COMPARE_STYLE2.STYLE_DIFFER_BOTH_FILE  ' 両方を差分元[true]
                             BlnCls_BothCheck = True
                     End Select
-                Case Cls_Main.NSD_DIFFERENCE_COMPARE_STYLE.STYLE_SOURCE_FOUND_ONLY          ' コピー元のみ
+                Case Cls_Main.CYRIBEX_DIFFERENCE_COMPARE_STYLE.STYLE_SOURCE_FOUND_ONLY          ' コピー元のみ
                     BlnCls_SourceOnlyCheck = True
-                Case Cls_Main.NSD_DIFFERENCE_COMPARE_STYLE.STYLE_DESTINATION_FOUND_ONLY     ' コピー先のみ
+                Case Cls_Main.CYRIBEX_DIFFERENCE_COMPARE_STYLE.STYLE_DESTINATION_FOUND_ONLY     ' コピー先のみ
                     BlnCls_DestinationOnlyCheck = True
-                Case Cls_Main.NSD_DIFFERENCE_COMPARE_STYLE.STYLE_SOURCE_FOUND_AND_BOTH      ' コピー元と両方
+                Case Cls_Main.CYRIBEX_DIFFERENCE_COMPARE_STYLE.STYLE_SOURCE_FOUND_AND_BOTH      ' コピー元と両方
                     BlnCls_BothCheck = True
                     BlnCls_SourceOnlyCheck = True
-                Case Cls_Main.NSD_DIFFERENCE_COMPARE_STYLE.STYLE_DESTINATION_FOUND_AND_BOTH ' コピー先と両方
+                Case Cls_Main.CYRIBEX_DIFFERENCE_COMPARE_STYLE.STYLE_DESTINATION_FOUND_AND_BOTH ' コピー先と両方
                     BlnCls_BothCheck = True
                     BlnCls_DestinationOnlyCheck = True
             End Select
@@ -119,17 +118,17 @@ Partial Public Class Form1
                 '一覧の差分元でないものは削除する
                 TmpCnt = Cls_SDFileList.Count - 1
                 Do While IsStop() = False
-                    Dim Cls_NSD_FFTmp1      As NSD_FileFolder_Item = Nothing
-                    Dim Cls_Item_NSDTmp1    As NSDSort.Item_StringSort = Nothing
-                    Dim Cls_NSD_FFTmp2      As NSD_FileFolder_Item = Nothing
+                    Dim Cls_NSD_FFTmp1      As CYRIBEX_FileFolder_Item = Nothing
+                    Dim Cls_Item_NSDTmp1    As CYRIBEXSort.Item_StringSort = Nothing
+                    Dim Cls_NSD_FFTmp2      As CYRIBEX_FileFolder_Item = Nothing
                     ' Handles the last or only entry, which has no entry after it. Whether it is
                     ' removed depends on the compare style and its own side; in the both-files
                     ' style a lone entry is always removed.
                     If IntLoopCnt + 1 > TmpCnt Then
-                        Cls_NSD_FFTmp1 = CType(CType(Cls_SDFileList.Item(IntLoopCnt), NSDSort.Item_StringSort).Data, Form1.NSD_FileFolder_Item)
+                        Cls_NSD_FFTmp1 = CType(CType(Cls_SDFileList.Item(IntLoopCnt), CYRIBEXSort.Item_StringSort).Data, Form1.CYRIBEX_FileFolder_Item)
                         If IntLoopCnt - 1 >= 0 Then
-                            Cls_Item_NSDTmp1 = CType(Cls_SDFileList.Item(IntLoopCnt - 1), NSDSort.Item_StringSort)
-                            Cls_NSD_FFTmp2 = CType(Cls_Item_NSDTmp1.Data, Form1.NSD_FileFolder_Item)
+                            Cls_Item_NSDTmp1 = CType(Cls_SDFileList.Item(IntLoopCnt - 1), CYRIBEXSort.Item_StringSort)
+                            Cls_NSD_FFTmp2 = CType(Cls_Item_NSDTmp1.Data, Form1.CYRIBEX_FileFolder_Item)
                         End If
                         Dim BlnTmp1 As Boolean = True
                         ' If it shares SortName2 with the entry before it, it was decided together
@@ -141,55 +140,55 @@ Partial Public Class Form1
                         End If
                         If BlnTmp1 = True Then
                             Select Case Mdl_Main.ClsPub_PgInfo.Cls_DIFF.Int_CompareStyle
-                                Case Cls_Main.NSD_DIFFERENCE_COMPARE_STYLE.STYLE_DIFFER
+                                Case Cls_Main.CYRIBEX_DIFFERENCE_COMPARE_STYLE.STYLE_DIFFER
                                     Select Case Mdl_Main.ClsPub_PgInfo.Cls_DIFF.Int_CompareStyle2
-                                        Case Cls_Main.NSD_DIFFERENCE_COMPARE_STYLE2.STYLE_DIFFER_AL_LFILE   ' 全てを差分元[true]
-                                        Case Cls_Main.NSD_DIFFERENCE_COMPARE_STYLE2.STYLE_DIFFER_BOTH_FILE  ' 両方を差分元[true]
+                                        Case Cls_Main.CYRIBEX_DIFFERENCE_COMPARE_STYLE2.STYLE_DIFFER_AL_LFILE   ' 全てを差分元[true]
+                                        Case Cls_Main.CYRIBEX_DIFFERENCE_COMPARE_STYLE2.STYLE_DIFFER_BOTH_FILE  ' 両方を差分元[true]
                                             Cls_SDFileList.RemoveAt(IntLoopCnt)
                                     End Select
-                                Case Cls_Main.NSD_DIFFERENCE_COMPARE_STYLE.STYLE_SOURCE_FOUND_ONLY          ' コピー元のみ
+                                Case Cls_Main.CYRIBEX_DIFFERENCE_COMPARE_STYLE.STYLE_SOURCE_FOUND_ONLY          ' コピー元のみ
                                     Select Case Cls_NSD_FFTmp1.Int_SourceStyle
-                                        Case NSD_PG_SOURCE_STYLE.STYLE_SOURCE       ' コピー元
-                                        Case NSD_PG_SOURCE_STYLE.STYLE_DESTINATION  ' コピー先
+                                        Case CYRIBEX_PG_SOURCE_STYLE.STYLE_SOURCE       ' コピー元
+                                        Case CYRIBEX_PG_SOURCE_STYLE.STYLE_DESTINATION  ' コピー先
                                             Cls_SDFileList.RemoveAt(IntLoopCnt)
                                     End Select
-                                Case Cls_Main.NSD_DIFFERENCE_COMPARE_STYLE.STYLE_DESTINATION_FOUND_ONLY     ' コピー先のみ
+                                Case Cls_Main.CYRIBEX_DIFFERENCE_COMPARE_STYLE.STYLE_DESTINATION_FOUND_ONLY     ' コピー先のみ
                                     Select Case Cls_NSD_FFTmp1.Int_SourceStyle
-                                        Case NSD_PG_SOURCE_STYLE.STYLE_SOURCE       ' コピー元
+                                        Case CYRIBEX_PG_SOURCE_STYLE.STYLE_SOURCE       ' コピー元
                                             Cls_SDFileList.RemoveAt(IntLoopCnt)
-                                        Case NSD_PG_SOURCE_STYLE.STYLE_DESTINATION  ' コピー先
+                                        Case CYRIBEX_PG_SOURCE_STYLE.STYLE_DESTINATION  ' コピー先
                                     End Select
-                                Case Cls_Main.NSD_DIFFERENCE_COMPARE_STYLE.STYLE_SOURCE_FOUND_AND_BOTH      ' コピー元と両方
+                                Case Cls_Main.CYRIBEX_DIFFERENCE_COMPARE_STYLE.STYLE_SOURCE_FOUND_AND_BOTH      ' コピー元と両方
                                     Select Case Cls_NSD_FFTmp1.Int_SourceStyle
-                                        Case NSD_PG_SOURCE_STYLE.STYLE_SOURCE       ' コピー元
-                                        Case NSD_PG_SOURCE_STYLE.STYLE_DESTINATION  ' コピー先
+                                        Case CYRIBEX_PG_SOURCE_STYLE.STYLE_SOURCE       ' コピー元
+                                        Case CYRIBEX_PG_SOURCE_STYLE.STYLE_DESTINATION  ' コピー先
                                             Cls_SDFileList.RemoveAt(IntLoopCnt)
                                     End Select
-                                Case Cls_Main.NSD_DIFFERENCE_COMPARE_STYLE.STYLE_DESTINATION_FOUND_AND_BOTH ' コピー先と両方
+                                Case Cls_Main.CYRIBEX_DIFFERENCE_COMPARE_STYLE.STYLE_DESTINATION_FOUND_AND_BOTH ' コピー先と両方
                                     Select Case Cls_NSD_FFTmp1.Int_SourceStyle
-                                        Case NSD_PG_SOURCE_STYLE.STYLE_SOURCE       ' コピー元
+                                        Case CYRIBEX_PG_SOURCE_STYLE.STYLE_SOURCE       ' コピー元
                                             Cls_SDFileList.RemoveAt(IntLoopCnt)
-                                        Case NSD_PG_SOURCE_STYLE.STYLE_DESTINATION  ' コピー先
+                                        Case CYRIBEX_PG_SOURCE_STYLE.STYLE_DESTINATION  ' コピー先
                                     End Select
                             End Select
                         End If
                         Exit Do
                     End If
 
-                    Cls_NSD_FFTmp1 = CType(CType(Cls_SDFileList.Item(IntLoopCnt), NSDSort.Item_StringSort).Data, Form1.NSD_FileFolder_Item)
-                    Cls_Item_NSDTmp1 = CType(Cls_SDFileList.Item(IntLoopCnt + 1), NSDSort.Item_StringSort)
-                    Cls_NSD_FFTmp2 = CType(Cls_Item_NSDTmp1.Data, Form1.NSD_FileFolder_Item)
+                    Cls_NSD_FFTmp1 = CType(CType(Cls_SDFileList.Item(IntLoopCnt), CYRIBEXSort.Item_StringSort).Data, Form1.CYRIBEX_FileFolder_Item)
+                    Cls_Item_NSDTmp1 = CType(Cls_SDFileList.Item(IntLoopCnt + 1), CYRIBEXSort.Item_StringSort)
+                    Cls_NSD_FFTmp2 = CType(Cls_Item_NSDTmp1.Data, Form1.CYRIBEX_FileFolder_Item)
 
                     ' IntTmp is how far to advance. It is 0 after a removal, so TmpCnt falls and
                     ' the same index is examined again; 1 keeps one entry, and 2 keeps a pair.
                     Dim IntTmp As Integer = 0
                     Select Case Cls_NSD_FFTmp1.Int_SourceStyle
-                        Case NSD_PG_SOURCE_STYLE.STYLE_SOURCE       ' コピー元
+                        Case CYRIBEX_PG_SOURCE_STYLE.STYLE_SOURCE       ' コピー元
 
                             ' コピー元・先の順に並んでいる前提なのでファイルが同じフォルダパスならソート名２は同じになる
                             ' ソート名２が同じでない場合は同じフォルダ内のデータでない
                             Select Case Cls_NSD_FFTmp2.Int_SourceStyle
-                                Case NSD_PG_SOURCE_STYLE.STYLE_SOURCE       ' コピー元
+                                Case CYRIBEX_PG_SOURCE_STYLE.STYLE_SOURCE       ' コピー元
                                     ' 同じファイルが複数コピー元にあると両方のコピー元を比較するのでチェックする
                                     If BlnCls_SourceOnlyCheck = False Then  ' コピー元のみを拾う
                                         Cls_SDFileList.RemoveAt(IntLoopCnt)
@@ -198,7 +197,7 @@ Partial Public Class Form1
                                         ' 人の作業なので複数のコピー元にある同じファイルは現バージョンでは隣り合っているので次のファイルをスキップする
                                         IntTmp = 1
                                     End If
-                                Case NSD_PG_SOURCE_STYLE.STYLE_DESTINATION  ' コピー先
+                                Case CYRIBEX_PG_SOURCE_STYLE.STYLE_DESTINATION  ' コピー先
                                     ' 前のコピー元と後のコピー先がソート名２が同じならコピー元をそこそのコピー先を差分元にする
                                     If Cls_NSD_FFTmp1.SortName2 = Cls_NSD_FFTmp2.SortName2 Then
                                         ' A source and destination pair with the same SortName2 is
@@ -226,10 +225,10 @@ Partial Public Class Form1
                                         End If
                                     End If
                             End Select
-                        Case NSD_PG_SOURCE_STYLE.STYLE_DESTINATION  ' コピー先
+                        Case CYRIBEX_PG_SOURCE_STYLE.STYLE_DESTINATION  ' コピー先
 
                             Select Case Cls_NSD_FFTmp2.Int_SourceStyle
-                                Case NSD_PG_SOURCE_STYLE.STYLE_SOURCE       ' コピー元
+                                Case CYRIBEX_PG_SOURCE_STYLE.STYLE_SOURCE       ' コピー元
                                     ' 前のコピー先と後のコピー元がソート名２が同じならコピー先をそこそのコピー元を差分元にする
                                     If Cls_NSD_FFTmp1.SortName2 = Cls_NSD_FFTmp2.SortName2 Then
                                         If BlnCls_BothCheck = False Then        ' 両方を拾う場合
@@ -248,7 +247,7 @@ Partial Public Class Form1
                                             IntTmp = 1
                                         End If
                                     End If
-                                Case NSD_PG_SOURCE_STYLE.STYLE_DESTINATION  ' コピー先
+                                Case CYRIBEX_PG_SOURCE_STYLE.STYLE_DESTINATION  ' コピー先
                                     ' コピー先は１つのソート名２にコピー元先２つがあるはずない
                                     ' 人の作業なので１つのコピー先が２つのコピー先にあることは現状は有り得ない
                                     If BlnCls_DestinationOnlyCheck = False Then    ' コピー先のみを拾う場合
@@ -305,7 +304,7 @@ Partial Public Class Form1
                     If ForLoopCnt >= Integer.MaxValue Then
                         ForLoopCnt = 0
                     End If
-                    SetFormMsg(ForLoopCnt.ToString(), NSD_PG_FromMsg_Style.FileCount)
+                    SetFormMsg(ForLoopCnt.ToString(), CYRIBEX_PG_FromMsg_Style.FileCount)
 
                     IntCls_ProgressMsgCount += 1
                     Cls_FromMsg.ProgressCount = IntCls_ProgressMsgCount
@@ -314,9 +313,9 @@ Partial Public Class Form1
                         Exit Do
                     End If
 
-                    Dim Cls_NSD_FFTmp1      As NSD_FileFolder_Item = Nothing
-                    Dim Cls_Item_NSDTmp1    As NSDSort.Item_StringSort = Nothing
-                    Dim Cls_NSD_FFTmp2      As NSD_FileFolder_Item = Nothing
+                    Dim Cls_NSD_FFTmp1      As CYRIBEX_FileFolder_Item = Nothing
+                    Dim Cls_Item_NSDTmp1    As CYRIBEXSort.Item_StringSort = Nothing
+                    Dim Cls_NSD_FFTmp2      As CYRIBEX_FileFolder_Item = Nothing
 
                     ' Reached when at most one entry is left from IntLoopCnt on; this branch
                     ' always ends the loop. Example: [A source, A destination, B source] with the
@@ -335,10 +334,10 @@ Partial Public Class Form1
                         If IntLoopCnt > Cls_SDFileList.Count - 1 Then
                             IntLoopCnt = Cls_SDFileList.Count - 1
                         End If
-                        Cls_NSD_FFTmp1 = CType(CType(Cls_SDFileList.Item(IntLoopCnt), NSDSort.Item_StringSort).Data, Form1.NSD_FileFolder_Item)
+                        Cls_NSD_FFTmp1 = CType(CType(Cls_SDFileList.Item(IntLoopCnt), CYRIBEXSort.Item_StringSort).Data, Form1.CYRIBEX_FileFolder_Item)
                         If IntLoopCnt - 1 >= 0 Then
-                            Cls_Item_NSDTmp1 = CType(Cls_SDFileList.Item(IntLoopCnt - 1), NSDSort.Item_StringSort)
-                            Cls_NSD_FFTmp2 = CType(Cls_Item_NSDTmp1.Data, Form1.NSD_FileFolder_Item)
+                            Cls_Item_NSDTmp1 = CType(Cls_SDFileList.Item(IntLoopCnt - 1), CYRIBEXSort.Item_StringSort)
+                            Cls_NSD_FFTmp2 = CType(Cls_Item_NSDTmp1.Data, Form1.CYRIBEX_FileFolder_Item)
                         End If
                         Dim BlnTmp1 As Boolean = True
                         ' A last entry with the same SortName2 as the entry before it belongs to a
@@ -357,9 +356,9 @@ Partial Public Class Form1
                         Exit Do
                     End If
 
-                    Cls_NSD_FFTmp1 = CType(CType(Cls_SDFileList.Item(IntLoopCnt), NSDSort.Item_StringSort).Data, Form1.NSD_FileFolder_Item)
-                    Cls_Item_NSDTmp1 = CType(Cls_SDFileList.Item(IntLoopCnt + 1), NSDSort.Item_StringSort)
-                    Cls_NSD_FFTmp2 = CType(Cls_Item_NSDTmp1.Data, Form1.NSD_FileFolder_Item)
+                    Cls_NSD_FFTmp1 = CType(CType(Cls_SDFileList.Item(IntLoopCnt), CYRIBEXSort.Item_StringSort).Data, Form1.CYRIBEX_FileFolder_Item)
+                    Cls_Item_NSDTmp1 = CType(Cls_SDFileList.Item(IntLoopCnt + 1), CYRIBEXSort.Item_StringSort)
+                    Cls_NSD_FFTmp2 = CType(Cls_Item_NSDTmp1.Data, Form1.CYRIBEX_FileFolder_Item)
 
                     ' コピー元・先の順に並んでいる前提なのでファイルが同じフォルダパスならソート名２は同じになる
                     ' ソート名２が同じでない場合は同じフォルダ内のデータでない
@@ -371,10 +370,10 @@ Partial Public Class Form1
 
                         Dim BlnEqualFile As Boolean = False
                         Select Case DifferenceComparer(Cls_NSD_FFTmp1, Cls_NSD_FFTmp2, BlnEqualFile)
-                            Case NSD_PG_SOURCE_STYLE.STYLE_SOURCE            ' コピー元
+                            Case CYRIBEX_PG_SOURCE_STYLE.STYLE_SOURCE            ' コピー元
                                 ' The entry removed is the one on the losing side, whichever of
                                 ' the two indexes holds it.
-                                If Cls_NSD_FFTmp1.Int_SourceStyle = NSD_PG_SOURCE_STYLE.STYLE_SOURCE Then
+                                If Cls_NSD_FFTmp1.Int_SourceStyle = CYRIBEX_PG_SOURCE_STYLE.STYLE_SOURCE Then
                                     Cls_SDFileList.RemoveAt(IntLoopCnt + 1)
                                 Else
                                     Cls_SDFileList.RemoveAt(IntLoopCnt)
@@ -383,8 +382,8 @@ Partial Public Class Form1
                                 ' Steps past the survivor. TmpCnt has already fallen by one, so
                                 ' the next pair starts right after it.
                                 IntLoopCnt += 1
-                            Case NSD_PG_SOURCE_STYLE.STYLE_DESTINATION       ' コピー先
-                                If Cls_NSD_FFTmp2.Int_SourceStyle = NSD_PG_SOURCE_STYLE.STYLE_DESTINATION Then
+                            Case CYRIBEX_PG_SOURCE_STYLE.STYLE_DESTINATION       ' コピー先
+                                If Cls_NSD_FFTmp2.Int_SourceStyle = CYRIBEX_PG_SOURCE_STYLE.STYLE_DESTINATION Then
                                     Cls_SDFileList.RemoveAt(IntLoopCnt)
                                 Else
                                     Cls_SDFileList.RemoveAt(IntLoopCnt + 1)
@@ -426,27 +425,27 @@ Partial Public Class Form1
     '   機能説明        :
     '   備考            :
     '-------------------------------------------------------------------------------
-    Private Function DifferenceComparer(ByVal ClsVal_FolderInfo1 As NSD_FileFolder_Item, ByVal ClsVal_FolderInfo2 As NSD_FileFolder_Item, ByRef BlnRef_EqualFile As Boolean) As NSD_PG_SOURCE_STYLE
-        Dim Cls_FileInfo1  As NSDFile.NSDFileInfo
-        Dim Cls_FileInfo2  As NSDFile.NSDFileInfo
-        Dim Cls_NSDDateDiff As NSDDate.NSDDateDiff
+    Private Function DifferenceComparer(ByVal ClsVal_FolderInfo1 As CYRIBEX_FileFolder_Item, ByVal ClsVal_FolderInfo2 As CYRIBEX_FileFolder_Item, ByRef BlnRef_EqualFile As Boolean) As CYRIBEX_PG_SOURCE_STYLE
+        Dim Cls_FileInfo1  As CYRIBEXFile.CYRIBEXFileInfo
+        Dim Cls_FileInfo2  As CYRIBEXFile.CYRIBEXFileInfo
+        Dim Cls_NSDDateDiff As CYRIBEXDate.CYRIBEXDateDiff
         Dim StrTmp1 As String
         Dim StrTmp2 As String
 
-        DifferenceComparer = NSD_PG_SOURCE_STYLE.STYLE_UNKNOWN
+        DifferenceComparer = CYRIBEX_PG_SOURCE_STYLE.STYLE_UNKNOWN
 
         ' Any exception ends with STYLE_UNKNOWN, so the caller removes both entries of the pair.
         Try
-            StrTmp1 = Cls_NSDFile.GetRunOkFileName(ClsVal_FolderInfo1.FullPath)
-            StrTmp2 = Cls_NSDFile.GetRunOkFileName(ClsVal_FolderInfo2.FullPath)
+            StrTmp1 = Cls_CYRIBEXFile.GetRunOkFileName(ClsVal_FolderInfo1.FullPath)
+            StrTmp2 = Cls_CYRIBEXFile.GetRunOkFileName(ClsVal_FolderInfo2.FullPath)
 
             ' When the first entry is from the destination and the second from the source, the two
             ' paths are swapped. After this, StrTmp1, Cls_FileInfo1 and IsCopyOkFile(StrTmp1)
             ' always refer to the source side, so the returned STYLE_SOURCE or STYLE_DESTINATION
             ' names a side, not an argument position. Two entries from the same side are not
             ' swapped.
-            If ClsVal_FolderInfo1.Int_SourceStyle = NSD_PG_SOURCE_STYLE.STYLE_DESTINATION _
-            AndAlso ClsVal_FolderInfo2.Int_SourceStyle = NSD_PG_SOURCE_STYLE.STYLE_SOURCE Then
+            If ClsVal_FolderInfo1.Int_SourceStyle = CYRIBEX_PG_SOURCE_STYLE.STYLE_DESTINATION _
+            AndAlso ClsVal_FolderInfo2.Int_SourceStyle = CYRIBEX_PG_SOURCE_STYLE.STYLE_SOURCE Then
                 Dim StrTemp As String
                 StrTemp = StrTmp1.Clone()
                 StrTmp1 = StrTmp2.Clone()
@@ -454,10 +453,10 @@ Partial Public Class Form1
             End If
 
             ' ファイルのタイムスタンプ・サイズ・属性の読み込み
-            Cls_FileInfo1 = Cls_NSDFile.GetFileDataInfo(StrTmp1, True)
-            Cls_FileInfo2 = Cls_NSDFile.GetFileDataInfo(StrTmp2, True)
+            Cls_FileInfo1 = Cls_CYRIBEXFile.GetFileDataInfo(StrTmp1, True)
+            Cls_FileInfo2 = Cls_CYRIBEXFile.GetFileDataInfo(StrTmp2, True)
 
-            Cls_NSDDateDiff = New NSDDate.NSDDateDiff
+            Cls_NSDDateDiff = New CYRIBEXDate.CYRIBEXDateDiff
 
             ' 内容が同じ
             BlnRef_EqualFile = False
@@ -467,7 +466,7 @@ Partial Public Class Form1
             Dim BlnTimeStamp_Not2Second As Boolean = False
             Dim BlnFileSize             As Boolean = False
             Dim BlnFileAttributes       As Boolean = False
-            Dim IntFa_CheckStyle        As Cls_Main.NSD_DIFFERENCE_FILE_ATTRIBUTES_CHECK_STYLE = Cls_Main.NSD_DIFFERENCE_FILE_ATTRIBUTES_CHECK_STYLE.CHECK_ALL
+            Dim IntFa_CheckStyle        As Cls_Main.CYRIBEX_DIFFERENCE_FILE_ATTRIBUTES_CHECK_STYLE = Cls_Main.CYRIBEX_DIFFERENCE_FILE_ATTRIBUTES_CHECK_STYLE.CHECK_ALL
             ' ファイル属性チェック
             Dim Bln_FAReadOnly          As Boolean = False
             Dim Bln_FAHidden            As Boolean = False
@@ -476,7 +475,7 @@ Partial Public Class Form1
             Dim Bln_BINARY              As Boolean = False
 
             Select Case Mdl_Main.ClsPub_PgInfo.Cls_DIFF.Int_CompareWay
-                Case Cls_Main.NSD_DIFFERENCE_COMPARE_WAY.COMP_QUICK ' 標準[簡易]
+                Case Cls_Main.CYRIBEX_DIFFERENCE_COMPARE_WAY.COMP_QUICK ' 標準[簡易]
                     With Mdl_Main.ClsPub_PgInfo.Cls_DIFF
                         BlnTimeStamp = .Bln_CW_TimeStamp
                         BlnTimeStamp_Not2Second = .Bln_CW_TimeStamp_Not2Second
@@ -491,12 +490,12 @@ Partial Public Class Form1
                     End With
                 ' Binary mode ignores the user's settings: every check runs, all four attributes
                 ' are compared and the 2-second tolerance is off.
-                Case Cls_Main.NSD_DIFFERENCE_COMPARE_WAY.COMP_PERFECTION ' バイナリー
+                Case Cls_Main.CYRIBEX_DIFFERENCE_COMPARE_WAY.COMP_PERFECTION ' バイナリー
                     BlnTimeStamp = True
                     BlnTimeStamp_Not2Second = False
                     BlnFileSize = True
                     BlnFileAttributes = True
-                    IntFa_CheckStyle = Cls_Main.NSD_DIFFERENCE_FILE_ATTRIBUTES_CHECK_STYLE.CHECK_ALL
+                    IntFa_CheckStyle = Cls_Main.CYRIBEX_DIFFERENCE_FILE_ATTRIBUTES_CHECK_STYLE.CHECK_ALL
                     Bln_FAReadOnly = True
                     Bln_FAHidden = True
                     Bln_FACompressed = True
@@ -505,7 +504,7 @@ Partial Public Class Form1
             End Select
 
             ' 全ての属性をチェックする場合は全てtrue
-            If IntFa_CheckStyle = Cls_Main.NSD_DIFFERENCE_FILE_ATTRIBUTES_CHECK_STYLE.CHECK_ALL Then
+            If IntFa_CheckStyle = Cls_Main.CYRIBEX_DIFFERENCE_FILE_ATTRIBUTES_CHECK_STYLE.CHECK_ALL Then
                 Bln_FAReadOnly = True
                 Bln_FAHidden = True
                 Bln_FACompressed = True
@@ -515,8 +514,8 @@ Partial Public Class Form1
             ' Checks run cheapest first, and the first mismatch jumps to EqualFileFinish. The byte
             ' comparison therefore runs only when every enabled earlier check matched.
             If BlnTimeStamp = True Then
-                Dim DtTmp1 As DateTime = Cls_NSDFile.GetFileTime(NSDFile.NSD_FILE_TIME_KIND.KIND_LAST_WRITE, NSDFile.NSD_FILE_TIME_STYLE.STYLE_LOCAL, Cls_FileInfo1.Cls_FindData)
-                Dim DtTmp2 As DateTime = Cls_NSDFile.GetFileTime(NSDFile.NSD_FILE_TIME_KIND.KIND_LAST_WRITE, NSDFile.NSD_FILE_TIME_STYLE.STYLE_LOCAL, Cls_FileInfo2.Cls_FindData)
+                Dim DtTmp1 As DateTime = Cls_CYRIBEXFile.GetFileTime(CYRIBEXFile.CYRIBEX_FILE_TIME_KIND.KIND_LAST_WRITE, CYRIBEXFile.CYRIBEX_FILE_TIME_STYLE.STYLE_LOCAL, Cls_FileInfo1.Cls_FindData)
+                Dim DtTmp2 As DateTime = Cls_CYRIBEXFile.GetFileTime(CYRIBEXFile.CYRIBEX_FILE_TIME_KIND.KIND_LAST_WRITE, CYRIBEXFile.CYRIBEX_FILE_TIME_STYLE.STYLE_LOCAL, Cls_FileInfo2.Cls_FindData)
                 Dim ValSecond As Long = Cls_NSDDateDiff.DateDiff(DateInterval.Second, DtTmp1, DtTmp2, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
                 If ValSecond <> 0 Then
                     ' A nonzero difference of at most 2 seconds either way counts as a match only
@@ -572,7 +571,7 @@ Partial Public Class Form1
                 IntCls_ProgressMsgCount += 1
                 Cls_FromMsg.ProgressCount = IntCls_ProgressMsgCount
                 ' バイナリ内容が一致しているか？
-                If Cls_NSDFile.IsEqualFile(StrTmp1, StrTmp2, New NSDFile.FileComparerEventHandler(AddressOf Me.IsFileEqual_ComparerEventHandler)) = False Then
+                If Cls_CYRIBEXFile.IsEqualFile(StrTmp1, StrTmp2, New CYRIBEXFile.FileComparerEventHandler(AddressOf Me.IsFileEqual_ComparerEventHandler)) = False Then
                     GoTo EqualFileFinish
                 End If
             End If
@@ -590,61 +589,61 @@ EqualFileFinish:
                 ' ここの関数を2〜3回呼ぶ場所があり、その場所でもコピーできるファイル化のチェックを行っているが
                 ' コピー先を比較元にしておきながらコピー元にファイルが無く
                 ' ソースがコピー先のためにどちらもコピーできないなどのことがある
-                Dim ComparerFrom As NSD_PG_SOURCE_STYLE = NSD_PG_SOURCE_STYLE.STYLE_UNKNOWN
+                Dim ComparerFrom As CYRIBEX_PG_SOURCE_STYLE = CYRIBEX_PG_SOURCE_STYLE.STYLE_UNKNOWN
                 Dim BlnCopyOkFile1 As Boolean = IsCopyOkFile(StrTmp1)
                 Dim BlnCopyOkFile2 As Boolean = IsCopyOkFile(StrTmp2)
                 If BlnCopyOkFile1 = True Then
                     If BlnCopyOkFile2 = True Then
                         Select Case Mdl_Main.ClsPub_PgInfo.Cls_DIFF.Int_GetWay
-                            Case Cls_Main.NSD_DIFFERENCE_GET_WAY.GET_NEW_TIME_STAMP, Cls_Main.NSD_DIFFERENCE_GET_WAY.GET_OLD_TIME_STAMP ' [値取得]新しい方を上 / 古い方を上
-                                Dim DtTmp1 As DateTime = Cls_NSDFile.GetFileTime(NSDFile.NSD_FILE_TIME_KIND.KIND_LAST_WRITE, NSDFile.NSD_FILE_TIME_STYLE.STYLE_LOCAL, Cls_FileInfo1.Cls_FindData)
-                                Dim DtTmp2 As DateTime = Cls_NSDFile.GetFileTime(NSDFile.NSD_FILE_TIME_KIND.KIND_LAST_WRITE, NSDFile.NSD_FILE_TIME_STYLE.STYLE_LOCAL, Cls_FileInfo2.Cls_FindData)
+                            Case Cls_Main.CYRIBEX_DIFFERENCE_GET_WAY.GET_NEW_TIME_STAMP, Cls_Main.CYRIBEX_DIFFERENCE_GET_WAY.GET_OLD_TIME_STAMP ' [値取得]新しい方を上 / 古い方を上
+                                Dim DtTmp1 As DateTime = Cls_CYRIBEXFile.GetFileTime(CYRIBEXFile.CYRIBEX_FILE_TIME_KIND.KIND_LAST_WRITE, CYRIBEXFile.CYRIBEX_FILE_TIME_STYLE.STYLE_LOCAL, Cls_FileInfo1.Cls_FindData)
+                                Dim DtTmp2 As DateTime = Cls_CYRIBEXFile.GetFileTime(CYRIBEXFile.CYRIBEX_FILE_TIME_KIND.KIND_LAST_WRITE, CYRIBEXFile.CYRIBEX_FILE_TIME_STYLE.STYLE_LOCAL, Cls_FileInfo2.Cls_FindData)
                                 Dim ValSecond As Long = Cls_NSDDateDiff.DateDiff(DateInterval.Second, DtTmp1, DtTmp2, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
                                 ' Equal timestamps go to the source side under both the newer and
                                 ' the older rule. A positive ValSecond is taken to mean the
                                 ' destination side is newer.
                                 If ValSecond = 0 Then
-                                    ComparerFrom = NSD_PG_SOURCE_STYLE.STYLE_SOURCE
+                                    ComparerFrom = CYRIBEX_PG_SOURCE_STYLE.STYLE_SOURCE
                                 ElseIf ValSecond > 0 Then
                                     Select Case Mdl_Main.ClsPub_PgInfo.Cls_DIFF.Int_GetWay
-                                        Case Cls_Main.NSD_DIFFERENCE_GET_WAY.GET_NEW_TIME_STAMP ' [値取得]新しい方を上
-                                            ComparerFrom = NSD_PG_SOURCE_STYLE.STYLE_DESTINATION
-                                        Case Cls_Main.NSD_DIFFERENCE_GET_WAY.GET_OLD_TIME_STAMP ' [値取得]古い方を上
-                                            ComparerFrom = NSD_PG_SOURCE_STYLE.STYLE_SOURCE
+                                        Case Cls_Main.CYRIBEX_DIFFERENCE_GET_WAY.GET_NEW_TIME_STAMP ' [値取得]新しい方を上
+                                            ComparerFrom = CYRIBEX_PG_SOURCE_STYLE.STYLE_DESTINATION
+                                        Case Cls_Main.CYRIBEX_DIFFERENCE_GET_WAY.GET_OLD_TIME_STAMP ' [値取得]古い方を上
+                                            ComparerFrom = CYRIBEX_PG_SOURCE_STYLE.STYLE_SOURCE
                                     End Select
                                 Else
                                     Select Case Mdl_Main.ClsPub_PgInfo.Cls_DIFF.Int_GetWay
-                                        Case Cls_Main.NSD_DIFFERENCE_GET_WAY.GET_NEW_TIME_STAMP ' [値取得]新しい方を上
-                                            ComparerFrom = NSD_PG_SOURCE_STYLE.STYLE_SOURCE
-                                        Case Cls_Main.NSD_DIFFERENCE_GET_WAY.GET_OLD_TIME_STAMP ' [値取得]古い方を上
-                                            ComparerFrom = NSD_PG_SOURCE_STYLE.STYLE_DESTINATION
+                                        Case Cls_Main.CYRIBEX_DIFFERENCE_GET_WAY.GET_NEW_TIME_STAMP ' [値取得]新しい方を上
+                                            ComparerFrom = CYRIBEX_PG_SOURCE_STYLE.STYLE_SOURCE
+                                        Case Cls_Main.CYRIBEX_DIFFERENCE_GET_WAY.GET_OLD_TIME_STAMP ' [値取得]古い方を上
+                                            ComparerFrom = CYRIBEX_PG_SOURCE_STYLE.STYLE_DESTINATION
                                     End Select
                                 End If
-                            Case Cls_Main.NSD_DIFFERENCE_GET_WAY.GET_SOURCE ' [値取得]コピー元優先
-                                ComparerFrom = NSD_PG_SOURCE_STYLE.STYLE_SOURCE
-                            Case Cls_Main.NSD_DIFFERENCE_GET_WAY.GET_DESTINATION ' [値取得]コピー先優先
-                                ComparerFrom = NSD_PG_SOURCE_STYLE.STYLE_DESTINATION
-                            Case Cls_Main.NSD_DIFFERENCE_GET_WAY.GET_LARGE_SIZE ' [値取得]大きい方を上
+                            Case Cls_Main.CYRIBEX_DIFFERENCE_GET_WAY.GET_SOURCE ' [値取得]コピー元優先
+                                ComparerFrom = CYRIBEX_PG_SOURCE_STYLE.STYLE_SOURCE
+                            Case Cls_Main.CYRIBEX_DIFFERENCE_GET_WAY.GET_DESTINATION ' [値取得]コピー先優先
+                                ComparerFrom = CYRIBEX_PG_SOURCE_STYLE.STYLE_DESTINATION
+                            Case Cls_Main.CYRIBEX_DIFFERENCE_GET_WAY.GET_LARGE_SIZE ' [値取得]大きい方を上
                                 ' Equal sizes go to the source side under both the larger and the
                                 ' smaller rule.
                                 If Cls_FileInfo1.Length >= Cls_FileInfo2.Length Then
-                                    ComparerFrom = NSD_PG_SOURCE_STYLE.STYLE_SOURCE
+                                    ComparerFrom = CYRIBEX_PG_SOURCE_STYLE.STYLE_SOURCE
                                 Else
-                                    ComparerFrom = NSD_PG_SOURCE_STYLE.STYLE_DESTINATION
+                                    ComparerFrom = CYRIBEX_PG_SOURCE_STYLE.STYLE_DESTINATION
                                 End If
-                            Case Cls_Main.NSD_DIFFERENCE_GET_WAY.GET_SMALL_SIZE ' [値取得]小さい方を上
+                            Case Cls_Main.CYRIBEX_DIFFERENCE_GET_WAY.GET_SMALL_SIZE ' [値取得]小さい方を上
                                 If Cls_FileInfo1.Length <= Cls_FileInfo2.Length Then
-                                    ComparerFrom = NSD_PG_SOURCE_STYLE.STYLE_SOURCE
+                                    ComparerFrom = CYRIBEX_PG_SOURCE_STYLE.STYLE_SOURCE
                                 Else
-                                    ComparerFrom = NSD_PG_SOURCE_STYLE.STYLE_DESTINATION
+                                    ComparerFrom = CYRIBEX_PG_SOURCE_STYLE.STYLE_DESTINATION
                                 End If
                         End Select
                     Else
-                        ComparerFrom = NSD_PG_SOURCE_STYLE.STYLE_SOURCE
+                        ComparerFrom = CYRIBEX_PG_SOURCE_STYLE.STYLE_SOURCE
                     End If
                 Else
                     If BlnCopyOkFile2 = True Then
-                        ComparerFrom = NSD_PG_SOURCE_STYLE.STYLE_DESTINATION
+                        ComparerFrom = CYRIBEX_PG_SOURCE_STYLE.STYLE_DESTINATION
                     End If
                 End If
 
@@ -684,9 +683,9 @@ EqualFileFinish:
                 End If
             Else
                 Select Case Mdl_Main.ClsPub_PgInfo.Cls_DIFF.Int_CopyFolderAnyStyle ' コピー先の指定方法
-                    Case Cls_Main.NSD_DIFFERENCE_COPY_FOLDER_STYLE.STYLE_ONE_FOLDER ' １台所[差分1]
+                    Case Cls_Main.CYRIBEX_DIFFERENCE_COPY_FOLDER_STYLE.STYLE_ONE_FOLDER ' １台所[差分1]
                         Select Case Mdl_Main.ClsPub_PgInfo.Cls_DIFF.Int_EqualCopyStyle ' 中身が同じファイル/フォルダは？
-                            Case Cls_Main.NSD_DIFFERENCE_FOLDER_STYLE.STYLE_ANY_FOLDER
+                            Case Cls_Main.CYRIBEX_DIFFERENCE_FOLDER_STYLE.STYLE_ANY_FOLDER
                                 ' コピー元のフォルダ情報を取得
                                 With Mdl_Main.ClsPub_PgInfo.Cls_DIFF.Cls_CopySourceFolders
                                     ' 数分ループ
@@ -705,12 +704,12 @@ EqualFileFinish:
                                         End If
                                     Next
                                 End With
-                            Case Cls_Main.NSD_DIFFERENCE_FOLDER_STYLE.STYLE_ONE_FOLDER
+                            Case Cls_Main.CYRIBEX_DIFFERENCE_FOLDER_STYLE.STYLE_ONE_FOLDER
                                 If IsNotConnectFolder(Mdl_Main.ClsPub_PgInfo.Cls_DIFF.Str_CopyFolder1) = False Then
                                     IsOk_DifferenceDestinationFolder = True
                                 End If
                         End Select
-                    Case Cls_Main.NSD_DIFFERENCE_COPY_FOLDER_STYLE.STYLE_DIVIDE_FOLDER ' 日付分け[差分2]
+                    Case Cls_Main.CYRIBEX_DIFFERENCE_COPY_FOLDER_STYLE.STYLE_DIVIDE_FOLDER ' 日付分け[差分2]
                         ' Both dated folders must be reachable. The second is not checked when the
                         ' first fails.
                         If IsNotConnectFolder(Mdl_Main.ClsPub_PgInfo.Cls_DIFF.Str_DevideCopyFolder1) = False _

@@ -7,27 +7,27 @@ Imports System.Security.AccessControl
 Imports System.Security
 Imports System.Runtime.InteropServices.Marshal
 
-Partial Public Class NSDFile
+Partial Public Class CYRIBEXFile
     Implements IDisposable
 
-    Public Enum NSD_FILE_TIME_KIND
+    Public Enum CYRIBEX_FILE_TIME_KIND
         KIND_CREATE
         KIND_LAST_ACESS
         KIND_LAST_WRITE
     End Enum
 
-    Public Enum NSD_File_Run_Style
+    Public Enum CYRIBEX_File_Run_Style
         NotRunning
         Running
     End Enum
 
-    Public Enum NSD_File_Folder_Style
+    Public Enum CYRIBEX_File_Folder_Style
         Style_UnKnown
         Style_File
         Style_Folder
     End Enum
 
-    Public Enum NSD_FileList_Sort_Style
+    Public Enum CYRIBEX_FileList_Sort_Style
         UnKnown = 0
         ''' <summary>
         ''' NotSort shares the value 0 with UnKnown, so the two cannot be told apart at run time,
@@ -46,7 +46,7 @@ Partial Public Class NSDFile
         LastSort = 2
     End Enum
 
-    Public Enum NSD_FolderList_Sort_Style
+    Public Enum CYRIBEX_FolderList_Sort_Style
         UnKnown = 0
         NotSort = 0
 
@@ -61,19 +61,19 @@ Partial Public Class NSDFile
         LastSort = 2
     End Enum
 
-    Public Enum NSD_FILE_TIME_STYLE
+    Public Enum CYRIBEX_FILE_TIME_STYLE
         STYLE_UTC
         STYLE_LOCAL
     End Enum
 
-    Public Enum NSD_WIN_API_ERR
+    Public Enum CYRIBEX_WIN_API_ERR
         ERROR_ACCESS_DENIED = 5
     End Enum
 
     ''' <summary>
     ''' These values exclude each other; pass exactly one, never an Or of several.
     ''' </summary>
-    Public Enum NSD_FILE_CREATION_DISPOSITION
+    Public Enum CYRIBEX_FILE_CREATION_DISPOSITION
         CREATE_NEW = 1
         CREATE_ALWAYS = 2
         OPEN_EXISTING = 3
@@ -82,13 +82,13 @@ Partial Public Class NSDFile
 
     End Enum
 
-    Public Enum NSD_FILE_SHARE
+    Public Enum CYRIBEX_FILE_SHARE
         FILE_SHARE_READ = &H1
         FILE_SHARE_WRITE = &H2
         FILE_SHARE_DELETE = &H4
     End Enum
 
-    Public Enum NSD_GENERIC
+    Public Enum CYRIBEX_GENERIC
         ''' <summary>
         ''' These hex literals exceed Int32.MaxValue, so GENERIC_READ is stored as a negative
         ''' Integer; combine the rights with Or.
@@ -99,7 +99,7 @@ Partial Public Class NSDFile
         GENERIC_ALL = &H10000000
     End Enum
 
-    Public Enum NSD_FILE_FLAG As Int32
+    Public Enum CYRIBEX_FILE_FLAG As Int32
         FILE_FLAG_WRITE_THROUGH = &H80000000
         FILE_FLAG_OVERLAPPED = &H40000000
         FILE_FLAG_NO_BUFFERING = &H20000000
@@ -112,7 +112,7 @@ Partial Public Class NSDFile
         FILE_FLAG_OPEN_NO_RECALL = &H100000
     End Enum
 
-    Private Structure NSD_SECURITY_ATTRIBUTES
+    Private Structure CYRIBEX_SECURITY_ATTRIBUTES
         ''' <summary>
         ''' nLength must be set to the structure's marshalled size before the structure is passed.
         ''' </summary>
@@ -121,7 +121,7 @@ Partial Public Class NSDFile
         Public bInheritHandle As Boolean
     End Structure
 
-    Public Enum NSD_MAX_PATH
+    Public Enum CYRIBEX_MAX_PATH
         ''' <summary>
         ''' The 260 limit counts the terminating null. 248 is 260 less 12, leaving room for an 8.3
         ''' file name inside the folder.

@@ -6,12 +6,12 @@ Imports System.Runtime.InteropServices
 Imports Microsoft.VisualBasic.ControlChars
 Imports System.ComponentModel
 
-Imports NSD_Get_Data
-Imports NSD_Enum_Interop_Data
-Imports NSD_Arg_Interop_Data
+Imports CYRIBEX_Get_Data
+Imports CYRIBEX_Enum_Interop_Data
+Imports CYRIBEX_Arg_Interop_Data
 
 
-Partial Public Class NSDFile
+Partial Public Class CYRIBEXFile
     Implements IDisposable
 
 
@@ -51,7 +51,7 @@ Partial Public Class NSDFile
             Dim StrFolderName As String = StrFolderPath.Substring(0, StrFolderPath.Length - 1)
             Dim IntPtr_FolderHandle As IntPtr = New IntPtr(-1)
             Dim ClsFolderFindData As FindDataW = New FindDataW
-            Dim ClsFolderInfo As NSDFileInfo = New NSDFileInfo
+            Dim ClsFolderInfo As CYRIBEXFileInfo = New CYRIBEXFileInfo
             Dim ClsFindData As FindDataW
             Dim StrWork As String
 
@@ -68,9 +68,9 @@ Partial Public Class NSDFile
                         .Cls_FindData = ClsFolderFindData
                         .Str_FullPath = StrFolderName
                         .Str_Name = ClsFolderFindData.fileName
-                        .CreationTime = GetFileTime(NSD_FILE_TIME_STYLE.STYLE_LOCAL, .Cls_FindData.creationTime_lowDateTime, .Cls_FindData.creationTime_highDateTime)
-                        .LastWriteTime = GetFileTime(NSD_FILE_TIME_STYLE.STYLE_LOCAL, .Cls_FindData.lastWriteTime_lowDateTime, .Cls_FindData.lastWriteTime_highDateTime)
-                        .LastAccessTime = GetFileTime(NSD_FILE_TIME_STYLE.STYLE_LOCAL, .Cls_FindData.lastAccessTime_lowDateTime, .Cls_FindData.lastAccessTime_highDateTime)
+                        .CreationTime = GetFileTime(CYRIBEX_FILE_TIME_STYLE.STYLE_LOCAL, .Cls_FindData.creationTime_lowDateTime, .Cls_FindData.creationTime_highDateTime)
+                        .LastWriteTime = GetFileTime(CYRIBEX_FILE_TIME_STYLE.STYLE_LOCAL, .Cls_FindData.lastWriteTime_lowDateTime, .Cls_FindData.lastWriteTime_highDateTime)
+                        .LastAccessTime = GetFileTime(CYRIBEX_FILE_TIME_STYLE.STYLE_LOCAL, .Cls_FindData.lastAccessTime_lowDateTime, .Cls_FindData.lastAccessTime_highDateTime)
                         .Length = GetFileSize(.Cls_FindData.nFileSizeLow, .Cls_FindData.nFileSizeHigh)
                     End With
                 End If
@@ -122,15 +122,15 @@ Partial Public Class NSDFile
                         If StrWork <> "." AndAlso StrWork <> ".." _
                         AndAlso (ClsFindData.fileAttributes And FileAttributes.Directory) = 0 Then
 
-                            Dim ClsFileInfo As NSDFileInfo = New NSDFileInfo
+                            Dim ClsFileInfo As CYRIBEXFileInfo = New CYRIBEXFileInfo
 
                             With ClsFileInfo
                                 CopyFindDataw(ClsFindData, .Cls_FindData)
                                 .Str_FullPath = StrFolderPath & .Cls_FindData.fileName
                                 .Str_Name = .Cls_FindData.fileName
-                                .CreationTime = GetFileTime(NSD_FILE_TIME_STYLE.STYLE_LOCAL, ClsFindData.creationTime_lowDateTime, ClsFindData.creationTime_highDateTime)
-                                .LastWriteTime = GetFileTime(NSD_FILE_TIME_STYLE.STYLE_LOCAL, ClsFindData.lastWriteTime_lowDateTime, ClsFindData.lastWriteTime_highDateTime)
-                                .LastAccessTime = GetFileTime(NSD_FILE_TIME_STYLE.STYLE_LOCAL, ClsFindData.lastAccessTime_lowDateTime, ClsFindData.lastAccessTime_highDateTime)
+                                .CreationTime = GetFileTime(CYRIBEX_FILE_TIME_STYLE.STYLE_LOCAL, ClsFindData.creationTime_lowDateTime, ClsFindData.creationTime_highDateTime)
+                                .LastWriteTime = GetFileTime(CYRIBEX_FILE_TIME_STYLE.STYLE_LOCAL, ClsFindData.lastWriteTime_lowDateTime, ClsFindData.lastWriteTime_highDateTime)
+                                .LastAccessTime = GetFileTime(CYRIBEX_FILE_TIME_STYLE.STYLE_LOCAL, ClsFindData.lastAccessTime_lowDateTime, ClsFindData.lastAccessTime_highDateTime)
                                 .Length = GetFileSize(ClsFindData.nFileSizeLow, ClsFindData.nFileSizeHigh)
                             End With
 
@@ -143,7 +143,7 @@ Partial Public Class NSDFile
                             If ClsVal_FileGetInfo.Bln_AddRange Then
 
                                 Select Case IntCls_GetFileList_SortStyle
-                                    Case NSD_FileList_Sort_Style.UnKnown, NSD_FileList_Sort_Style.LastSort
+                                    Case CYRIBEX_FileList_Sort_Style.UnKnown, CYRIBEX_FileList_Sort_Style.LastSort
                                         Cls_FileInfo.Add(ClsFileInfo)
                                 End Select
 
@@ -215,9 +215,9 @@ Partial Public Class NSDFile
 
                                             Select Case ClsVal_FileGetInfo.Int_GetFileList_GetDate_Kind
                                                 Case 0
-                                                    DateFileTime = GetFileTime(NSD_FILE_TIME_KIND.KIND_LAST_WRITE, NSD_FILE_TIME_STYLE.STYLE_UTC, ClsFindData)
+                                                    DateFileTime = GetFileTime(CYRIBEX_FILE_TIME_KIND.KIND_LAST_WRITE, CYRIBEX_FILE_TIME_STYLE.STYLE_UTC, ClsFindData)
                                                 Case 1
-                                                    DateFileTime = GetFileTime(NSD_FILE_TIME_KIND.KIND_CREATE, NSD_FILE_TIME_STYLE.STYLE_UTC, ClsFindData)
+                                                    DateFileTime = GetFileTime(CYRIBEX_FILE_TIME_KIND.KIND_CREATE, CYRIBEX_FILE_TIME_STYLE.STYLE_UTC, ClsFindData)
                                             End Select
 
                                             Select Case ClsVal_FileGetInfo.Int_GetFileList_GetDate_Style
@@ -230,7 +230,7 @@ Partial Public Class NSDFile
                                                     ' days, and style 2 with an explicit start and end
                                                     ' date.
                                                     Dim DateStart As Date = DateAdd(DateInterval.Month, ClsVal_FileGetInfo.Int_GetFileList_GetDate_Style_Month * -1, ClsVal_FileGetInfo.Date_GetFileList_GetDate_StdYMD)
-                                                    Dim ClsDateDiff As NSDDate.NSDDateDiff = New NSDDate.NSDDateDiff
+                                                    Dim ClsDateDiff As CYRIBEXDate.CYRIBEXDateDiff = New CYRIBEXDate.CYRIBEXDateDiff
                                                     If ClsDateDiff.DateDiff(DateInterval.Day, DateStart, DateFileTime, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) < 0 _
                                                     OrElse ClsDateDiff.DateDiff(DateInterval.Day, DateFileTime, ClsVal_FileGetInfo.Date_GetFileList_GetDate_StdYMD, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) < 0 Then
                                                         BlnCheck = False
@@ -238,14 +238,14 @@ Partial Public Class NSDFile
                                                     ClsDateDiff = Nothing
                                                 Case 1
                                                     Dim DateStart As Date = DateAdd(DateInterval.Day, ClsVal_FileGetInfo.Int_GetFileList_GetDate_Style_Day * -1, ClsVal_FileGetInfo.Date_GetFileList_GetDate_StdYMD)
-                                                    Dim ClsDateDiff As NSDDate.NSDDateDiff = New NSDDate.NSDDateDiff
+                                                    Dim ClsDateDiff As CYRIBEXDate.CYRIBEXDateDiff = New CYRIBEXDate.CYRIBEXDateDiff
                                                     If ClsDateDiff.DateDiff(DateInterval.Day, DateStart, DateFileTime, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) < 0 _
                                                     OrElse ClsDateDiff.DateDiff(DateInterval.Day, DateFileTime, ClsVal_FileGetInfo.Date_GetFileList_GetDate_StdYMD, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) < 0 Then
                                                         BlnCheck = False
                                                     End If
                                                     ClsDateDiff = Nothing
                                                 Case 2
-                                                    Dim ClsDateDiff As NSDDate.NSDDateDiff = New NSDDate.NSDDateDiff
+                                                    Dim ClsDateDiff As CYRIBEXDate.CYRIBEXDateDiff = New CYRIBEXDate.CYRIBEXDateDiff
                                                     If 0 > ClsDateDiff.DateDiff(DateInterval.Day, ClsVal_FileGetInfo.Date_GetFileList_GetDate_Style_StartYMD, DateFileTime, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) _
                                                     OrElse 0 < ClsDateDiff.DateDiff(DateInterval.Day, ClsVal_FileGetInfo.Date_GetFileList_GetDate_Style_EndYMD, DateFileTime, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) Then
                                                         BlnCheck = False
@@ -266,9 +266,9 @@ Partial Public Class NSDFile
                             If BlnAdd Then
 
                                 Select Case IntCls_GetFileList_SortStyle
-                                    Case NSD_FileList_Sort_Style.UnKnown, NSD_FileList_Sort_Style.LastSort
+                                    Case CYRIBEX_FileList_Sort_Style.UnKnown, CYRIBEX_FileList_Sort_Style.LastSort
                                         Cls_FileInfo.Add(ClsFileInfo)
-                                    Case NSD_FileList_Sort_Style.SortOn
+                                    Case CYRIBEX_FileList_Sort_Style.SortOn
                                         ' SortedList.Add uses the entry itself as the key, so
                                         ' entries must be comparable, and a duplicate key throws
                                         ' ArgumentException. Such a throw lands in the outer
@@ -278,15 +278,15 @@ Partial Public Class NSDFile
                                 End Select
 
                                 If IntCls_Instance_Event_GetFileListOneAdd IsNot Nothing Then
-                                    Dim NsdfileEvent As NSDFileFolderListEventArgs = Nothing
+                                    Dim NsdfileEvent As CYRIBEXFileFolderListEventArgs = Nothing
                                     Select Case IntCls_GetFileList_SortStyle
-                                        Case NSD_FileList_Sort_Style.UnKnown, NSD_FileList_Sort_Style.LastSort
+                                        Case CYRIBEX_FileList_Sort_Style.UnKnown, CYRIBEX_FileList_Sort_Style.LastSort
                                             ' The event argument carries the whole result list,
                                             ' not just the new entry, along with the new entry's
                                             ' path.
-                                            NsdfileEvent = New NSDFileFolderListEventArgs(Cls_FileInfo, ClsFileInfo.FullPath)
-                                        Case NSD_FileList_Sort_Style.SortOn
-                                            NsdfileEvent = New NSDFileFolderListEventArgs(Cls_SFileInfo, ClsFileInfo.FullPath)
+                                            NsdfileEvent = New CYRIBEXFileFolderListEventArgs(Cls_FileInfo, ClsFileInfo.FullPath)
+                                        Case CYRIBEX_FileList_Sort_Style.SortOn
+                                            NsdfileEvent = New CYRIBEXFileFolderListEventArgs(Cls_SFileInfo, ClsFileInfo.FullPath)
                                     End Select
                                     NsdfileEvent.SenderObject = ClsVal_FileGetInfo.Obj_Sender
                                     RaiseEvent Event_GetFileListOneAdd(ClsVal_FileGetInfo.Obj_Sender, NsdfileEvent)
@@ -313,20 +313,20 @@ Partial Public Class NSDFile
                 ' still fires for it.
                 If Not BlnSearchStop Then
                     Select Case IntCls_GetFileList_SortStyle
-                        Case NSD_FileList_Sort_Style.UnKnown, NSD_FileList_Sort_Style.LastSort
+                        Case CYRIBEX_FileList_Sort_Style.UnKnown, CYRIBEX_FileList_Sort_Style.LastSort
                             Cls_FolderInfo.Add(ClsFolderInfo)
-                        Case NSD_FileList_Sort_Style.SortOn
+                        Case CYRIBEX_FileList_Sort_Style.SortOn
                             Cls_SFolderInfo.Add(ClsFolderInfo, ClsFolderInfo)
                     End Select
                 End If
 
                 If IntCls_Instance_Event_GetFileListOneFolderEnd IsNot Nothing Then
-                    Dim NsdfileEvent As NSDFileFolderListEventArgs = Nothing
+                    Dim NsdfileEvent As CYRIBEXFileFolderListEventArgs = Nothing
                     Select Case IntCls_GetFileList_SortStyle
-                        Case NSD_FileList_Sort_Style.UnKnown, NSD_FileList_Sort_Style.LastSort
-                            NsdfileEvent = New NSDFileFolderListEventArgs(Cls_FolderInfo, ClsFolderInfo.FullPath)
-                        Case NSD_FileList_Sort_Style.SortOn
-                            NsdfileEvent = New NSDFileFolderListEventArgs(Cls_SFolderInfo, ClsFolderInfo.FullPath)
+                        Case CYRIBEX_FileList_Sort_Style.UnKnown, CYRIBEX_FileList_Sort_Style.LastSort
+                            NsdfileEvent = New CYRIBEXFileFolderListEventArgs(Cls_FolderInfo, ClsFolderInfo.FullPath)
+                        Case CYRIBEX_FileList_Sort_Style.SortOn
+                            NsdfileEvent = New CYRIBEXFileFolderListEventArgs(Cls_SFolderInfo, ClsFolderInfo.FullPath)
                     End Select
                     NsdfileEvent.SenderObject = ClsVal_FileGetInfo.Obj_Sender
                     RaiseEvent Event_GetFileListOneFolderEnd(ClsVal_FileGetInfo.Obj_Sender, NsdfileEvent)
@@ -342,12 +342,12 @@ Partial Public Class NSDFile
                     OrElse GetFileListSub(ClsVal_FileGetInfo, ClsFolderInfo.FullPath) Then
 
                         If IntCls_Instance_Event_GetFileListOneAllFolderEnd IsNot Nothing Then
-                            Dim NsdfileEvent As NSDFileFolderListEventArgs = Nothing
+                            Dim NsdfileEvent As CYRIBEXFileFolderListEventArgs = Nothing
                             Select Case IntCls_GetFileList_SortStyle
-                                Case NSD_FileList_Sort_Style.UnKnown, NSD_FileList_Sort_Style.LastSort
-                                    NsdfileEvent = New NSDFileFolderListEventArgs(Cls_FolderInfo, ClsFolderInfo.FullPath)
-                                Case NSD_FileList_Sort_Style.SortOn
-                                    NsdfileEvent = New NSDFileFolderListEventArgs(Cls_SFolderInfo, ClsFolderInfo.FullPath)
+                                Case CYRIBEX_FileList_Sort_Style.UnKnown, CYRIBEX_FileList_Sort_Style.LastSort
+                                    NsdfileEvent = New CYRIBEXFileFolderListEventArgs(Cls_FolderInfo, ClsFolderInfo.FullPath)
+                                Case CYRIBEX_FileList_Sort_Style.SortOn
+                                    NsdfileEvent = New CYRIBEXFileFolderListEventArgs(Cls_SFolderInfo, ClsFolderInfo.FullPath)
                             End Select
                             NsdfileEvent.SenderObject = ClsVal_FileGetInfo.Obj_Sender
                             RaiseEvent Event_GetFileListOneAllFolderEnd(ClsVal_FileGetInfo.Obj_Sender, NsdfileEvent)
@@ -387,10 +387,10 @@ Partial Public Class NSDFile
 
             Dim ObjSender As Object = Nothing
             Dim ClsLoc_FileGetInfo As FILE_GET_INFO = Nothing
-            Dim NsdfileEvent As NSDFileFolderListEventArgs
+            Dim NsdfileEvent As CYRIBEXFileFolderListEventArgs
 
             Try
-                Dim ClsLoc_GetInfo2 As NSDFILE_GET_INFO_2 = CType(Ar.AsyncState, NSDFILE_GET_INFO_2)
+                Dim ClsLoc_GetInfo2 As CYRIBEXFILE_GET_INFO_2 = CType(Ar.AsyncState, CYRIBEXFILE_GET_INFO_2)
                 ClsLoc_FileGetInfo = ClsLoc_GetInfo2.ClsFileGetInfo
                 ' EndInvoke completes the asynchronous delegate call and rethrows anything the
                 ' background run threw. Both outcomes are swallowed here so the end event is still
@@ -404,17 +404,17 @@ Partial Public Class NSDFile
             ' LastSort sorts only when the run was not stopped, so a stopped run delivers its list
             ' unsorted. A sort style outside these three leaves the event argument as Nothing.
             Select Case IntCls_GetFileList_SortStyle
-                Case NSD_FileList_Sort_Style.UnKnown
-                    NsdfileEvent = New NSDFileFolderListEventArgs(Cls_FileInfo, Nothing)
-                Case NSD_FileList_Sort_Style.LastSort
+                Case CYRIBEX_FileList_Sort_Style.UnKnown
+                    NsdfileEvent = New CYRIBEXFileFolderListEventArgs(Cls_FileInfo, Nothing)
+                Case CYRIBEX_FileList_Sort_Style.LastSort
                     If Not BlnCls_StopGetFileList Then
-                        Using ClsLoc_Sort As NSDFileListSort = New NSDFileListSort
-                            ClsLoc_Sort.SortFileList(Cls_FileInfo, CType(IntCls_GetFileList_SortType, NSDFileListSort.NSD_FILE_SEARCH_SORT_STYLE), IntCls_StringComparison)
+                        Using ClsLoc_Sort As CYRIBEXFileListSort = New CYRIBEXFileListSort
+                            ClsLoc_Sort.SortFileList(Cls_FileInfo, CType(IntCls_GetFileList_SortType, CYRIBEXFileListSort.CYRIBEX_FILE_SEARCH_SORT_STYLE), IntCls_StringComparison)
                         End Using
                     End If
-                    NsdfileEvent = New NSDFileFolderListEventArgs(Cls_FileInfo, Nothing)
-                Case NSD_FileList_Sort_Style.SortOn
-                    NsdfileEvent = New NSDFileFolderListEventArgs(Cls_SFileInfo, Nothing)
+                    NsdfileEvent = New CYRIBEXFileFolderListEventArgs(Cls_FileInfo, Nothing)
+                Case CYRIBEX_FileList_Sort_Style.SortOn
+                    NsdfileEvent = New CYRIBEXFileFolderListEventArgs(Cls_SFileInfo, Nothing)
             End Select
 
             If ClsLoc_FileGetInfo IsNot Nothing Then
@@ -436,7 +436,7 @@ Partial Public Class NSDFile
         Finally
 
             ' The Finally resets the running state even when the end event or a handler throws.
-            IntCls_GetFileListRun = NSD_File_Run_Style.NotRunning
+            IntCls_GetFileListRun = CYRIBEX_File_Run_Style.NotRunning
 
         End Try
 
@@ -446,9 +446,9 @@ Partial Public Class NSDFile
 
 #Region "IsGetFolderRunning"
 
-    Public ReadOnly Property IsGetFolderRunning() As NSD_File_Run_Style
+    Public ReadOnly Property IsGetFolderRunning() As CYRIBEX_File_Run_Style
         Get
-            Return CType(IntCls_GetFolderListRun, NSD_File_Run_Style)
+            Return CType(IntCls_GetFolderListRun, CYRIBEX_File_Run_Style)
         End Get
     End Property
 
@@ -499,11 +499,11 @@ Partial Public Class NSDFile
 
 #Region "GetFolderList_SortStyle"
 
-    Public Property GetFolderList_SortStyle() As NSD_FolderList_Sort_Style
+    Public Property GetFolderList_SortStyle() As CYRIBEX_FolderList_Sort_Style
         Get
             Return IntCls_GetFolderList_SortStyle
         End Get
-        Set(ByVal Value As NSD_FolderList_Sort_Style)
+        Set(ByVal Value As CYRIBEX_FolderList_Sort_Style)
             IntCls_GetFolderList_SortStyle = Value
         End Set
     End Property
@@ -512,11 +512,11 @@ Partial Public Class NSDFile
 
 #Region "GetFolderList_SortType"
 
-    Public Property GetFolderList_SortType() As NSD_FILE_SEARCH_DATA_INFO.NSD_FILE_SEARCH_SORT_STYLE
+    Public Property GetFolderList_SortType() As CYRIBEX_FILE_SEARCH_DATA_INFO.CYRIBEX_FILE_SEARCH_SORT_STYLE
         Get
             Return IntCls_GetFolderList_SortType
         End Get
-        Set(ByVal Value As NSD_FILE_SEARCH_DATA_INFO.NSD_FILE_SEARCH_SORT_STYLE)
+        Set(ByVal Value As CYRIBEX_FILE_SEARCH_DATA_INFO.CYRIBEX_FILE_SEARCH_SORT_STYLE)
             IntCls_GetFolderList_SortType = Value
         End Set
     End Property
@@ -689,7 +689,7 @@ Partial Public Class NSDFile
         Dim BlnReturnValue As Boolean = False
         ' The running state is set before any check is made; on failure, the Finally below resets
         ' it.
-        IntCls_GetFolderListRun = NSD_File_Run_Style.Running
+        IntCls_GetFolderListRun = CYRIBEX_File_Run_Style.Running
         BlnCls_StopGetFolderList = False
 
         Dim BlnGetFolderListAllStart As Boolean = False
@@ -706,7 +706,7 @@ Partial Public Class NSDFile
 
                 Select Case IntCls_GetFolderList_SortStyle
 
-                    Case NSD_FolderList_Sort_Style.UnKnown, NSD_FolderList_Sort_Style.LastSort
+                    Case CYRIBEX_FolderList_Sort_Style.UnKnown, CYRIBEX_FolderList_Sort_Style.LastSort
 
                         ' Results are kept in shared instance lists that are cleared, not
                         ' replaced, at the start of each run. Any reference kept from an earlier
@@ -717,7 +717,7 @@ Partial Public Class NSDFile
                             Cls_FolderInfo = New Collections.ArrayList
                         End If
 
-                    Case NSD_FolderList_Sort_Style.SortOn
+                    Case CYRIBEX_FolderList_Sort_Style.SortOn
 
                         If Cls_SFolderInfo IsNot Nothing Then
                             Cls_SFolderInfo.Clear()
@@ -758,20 +758,20 @@ Partial Public Class NSDFile
 
                     If BlnCls_UseMAXPATH OrElse StrVal_Path.Length < 248 Then
 
-                        Dim ClsLoc_File_Info As NSDFileInfo = _
+                        Dim ClsLoc_File_Info As CYRIBEXFileInfo = _
                         GetFileDataInfo(StrVal_Path, False)
 
                         If ClsLoc_File_Info IsNot Nothing Then
-                            Dim NsdfileEvent As NSDFileFolderListEventArgs = Nothing
+                            Dim NsdfileEvent As CYRIBEXFileFolderListEventArgs = Nothing
                             Select Case IntCls_GetFolderList_SortStyle
-                                Case NSD_FolderList_Sort_Style.UnKnown, NSD_FolderList_Sort_Style.LastSort
+                                Case CYRIBEX_FolderList_Sort_Style.UnKnown, CYRIBEX_FolderList_Sort_Style.LastSort
                                     Cls_FolderInfo.Add(ClsLoc_File_Info)
-                                    NsdfileEvent = New NSDFileFolderListEventArgs(Cls_FolderInfo, ClsLoc_File_Info.Str_FullPath)
-                                Case NSD_FolderList_Sort_Style.SortOn
+                                    NsdfileEvent = New CYRIBEXFileFolderListEventArgs(Cls_FolderInfo, ClsLoc_File_Info.Str_FullPath)
+                                Case CYRIBEX_FolderList_Sort_Style.SortOn
                                     ' SortedList keys the entry by itself, so adding a duplicate
                                     ' throws and sends control to the Catch below.
                                     Cls_SFolderInfo.Add(ClsLoc_File_Info, ClsLoc_File_Info)
-                                    NsdfileEvent = New NSDFileFolderListEventArgs(Cls_SFolderInfo, ClsLoc_File_Info.Str_FullPath)
+                                    NsdfileEvent = New CYRIBEXFileFolderListEventArgs(Cls_SFolderInfo, ClsLoc_File_Info.Str_FullPath)
                             End Select
                             NsdfileEvent.SenderObject = ClsLoc_FileGetInfo.Obj_Sender
                             ' Unlike the file-list events, this event passes Me as the sender; the
@@ -847,7 +847,7 @@ Partial Public Class NSDFile
                     GetFolderList_Dispose(-1)
                 End If
 
-                IntCls_GetFolderListRun = NSD_File_Run_Style.NotRunning
+                IntCls_GetFolderListRun = CYRIBEX_File_Run_Style.NotRunning
 
             End If
 

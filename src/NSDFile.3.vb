@@ -4,7 +4,7 @@ Imports Microsoft.VisualBasic.FileIO
 Imports System.Runtime.InteropServices
 Imports System.Security.AccessControl
 
-Partial Public Class NSDFile
+Partial Public Class CYRIBEXFile
     Implements IDisposable
 
 #Region "getFilesList変数"
@@ -91,7 +91,7 @@ Partial Public Class NSDFile
         Dim StrLib_CopyFullPath As String
         Dim StrLib_CopyTargetFolder As String
         Dim StrLib_SearchPatternFull As String
-        Dim Cls_ArgsF As NSDFileFolderListEventArgs = Nothing
+        Dim Cls_ArgsF As CYRIBEXFileFolderListEventArgs = Nothing
 
         Try
             StrLib_BaseString = StrVal_Path
@@ -147,7 +147,7 @@ Partial Public Class NSDFile
                         StrLib_SearchPatternFolder = StrLib_CopyTargetFolder & GetFolderStructure.fileName
                         StrLib_SearchPatternPath = StrLib_CopyFullPath & GetFolderStructure.fileName
 
-                        Cls_ArgsF = New NSDFileFolderListEventArgs(Cls_FolderInfo, StrLib_SearchPatternPath)
+                        Cls_ArgsF = New CYRIBEXFileFolderListEventArgs(Cls_FolderInfo, StrLib_SearchPatternPath)
                         Cls_ArgsF.SenderObject = ClsVal_FolderGetInfo.Obj_Sender
                         ' A handler can set SearchStop on any entry. That marks the whole listing
                         ' as stopped, and no further subfolder is descended into once the
@@ -185,14 +185,14 @@ Partial Public Class NSDFile
                                                     ' event is raised and it is not descended into.
                                                     If IsAccessFolder(StrLib_SearchPatternFolder) = False Then
                                                         '**********
-                                                        Using Cls_ProcessPrivilege As New NSDProcess
-                                                            Cls_ProcessPrivilege.AdjustToken(NSDProcess.NSD_SE_NO.SE_BACKUP_NAME, 0)
-                                                            Cls_ProcessPrivilege.AdjustToken(NSDProcess.NSD_SE_NO.SE_RESTORE_NAME, 0)
+                                                        Using Cls_ProcessPrivilege As New CYRIBEXProcess
+                                                            Cls_ProcessPrivilege.AdjustToken(CYRIBEXProcess.CYRIBEX_SE_NO.SE_BACKUP_NAME, 0)
+                                                            Cls_ProcessPrivilege.AdjustToken(CYRIBEXProcess.CYRIBEX_SE_NO.SE_RESTORE_NAME, 0)
                                                             'ReadACL権取得
-                                                            Cls_ProcessPrivilege.AdjustToken(NSDProcess.NSD_SE_NO.SE_SECURITY_NAME, 0)
+                                                            Cls_ProcessPrivilege.AdjustToken(CYRIBEXProcess.CYRIBEX_SE_NO.SE_SECURITY_NAME, 0)
 
                                                             'オーナー権権取得
-                                                            Cls_ProcessPrivilege.AdjustToken(NSDProcess.NSD_SE_NO.SE_TAKE_OWNERSHIP_NAME, 0)
+                                                            Cls_ProcessPrivilege.AdjustToken(CYRIBEXProcess.CYRIBEX_SE_NO.SE_TAKE_OWNERSHIP_NAME, 0)
                                                             If IsAccessFolder(StrLib_SearchPatternFolder) = False Then
                                                                 Continue Do
                                                             End If
@@ -212,19 +212,19 @@ Partial Public Class NSDFile
                                             ' set. The check measures the plain path, not the
                                             ' API-form path.
                                             If Me.BlnCls_UseMAXPATH = True OrElse StrLib_SearchPatternPath.Length < 248 Then
-                                                Dim Cls_Arg As NSDFileFolderListEventArgs = Nothing
-                                                Dim Cls_Info As New NSDFileInfo
+                                                Dim Cls_Arg As CYRIBEXFileFolderListEventArgs = Nothing
+                                                Dim Cls_Info As New CYRIBEXFileInfo
                                                 With Cls_Info
                                                     CopyFindDataw(GetFolderStructure, .Cls_FindData)
                                                     .Str_FullPath = StrLib_SearchPatternPath                    'フルパス
                                                     .Str_Name = .Cls_FindData.fileName                        'ファイル名
                                                     ' Each time is rebuilt from the low and high 32-bit
                                                     ' halves of the FILETIME and shown as local time.
-                                                    .CreationTime = GetFileTime(NSD_FILE_TIME_STYLE.STYLE_LOCAL, GetFolderStructure.creationTime_lowDateTime, GetFolderStructure.creationTime_highDateTime)
+                                                    .CreationTime = GetFileTime(CYRIBEX_FILE_TIME_STYLE.STYLE_LOCAL, GetFolderStructure.creationTime_lowDateTime, GetFolderStructure.creationTime_highDateTime)
                                                     '.LastWriteTimeに保持している更新日時をセット
-                                                    .LastWriteTime = GetFileTime(NSD_FILE_TIME_STYLE.STYLE_LOCAL, GetFolderStructure.lastWriteTime_lowDateTime, GetFolderStructure.lastWriteTime_highDateTime)
+                                                    .LastWriteTime = GetFileTime(CYRIBEX_FILE_TIME_STYLE.STYLE_LOCAL, GetFolderStructure.lastWriteTime_lowDateTime, GetFolderStructure.lastWriteTime_highDateTime)
                                                     '.LastAccessTimeに保持しているアクセス日時をセット
-                                                    .LastAccessTime = GetFileTime(NSD_FILE_TIME_STYLE.STYLE_LOCAL, GetFolderStructure.lastAccessTime_lowDateTime, GetFolderStructure.lastAccessTime_highDateTime)
+                                                    .LastAccessTime = GetFileTime(CYRIBEX_FILE_TIME_STYLE.STYLE_LOCAL, GetFolderStructure.lastAccessTime_lowDateTime, GetFolderStructure.lastAccessTime_highDateTime)
                                                     '.nFileSizeHighに保持しているファイルサイズ(上位)と.nFileSizeLowに保持しているファイルサイズ(下位)から容量を計算
                                                     .Length = GetFileSize(GetFolderStructure.nFileSizeLow, GetFolderStructure.nFileSizeHigh)
                                                 End With
@@ -236,12 +236,12 @@ Partial Public Class NSDFile
                                                 ' ArgumentException, and the outer Catch then ends
                                                 ' this folder's enumeration.
                                                 Select Case IntCls_GetFolderList_SortStyle
-                                                    Case NSD_FolderList_Sort_Style.UnKnown, NSD_FolderList_Sort_Style.LastSort
+                                                    Case CYRIBEX_FolderList_Sort_Style.UnKnown, CYRIBEX_FolderList_Sort_Style.LastSort
                                                         Cls_FolderInfo.Add(Cls_Info)
-                                                        Cls_Arg = New NSDFileFolderListEventArgs(Cls_FolderInfo, Cls_Info.Str_FullPath)
-                                                    Case NSD_FolderList_Sort_Style.SortOn
+                                                        Cls_Arg = New CYRIBEXFileFolderListEventArgs(Cls_FolderInfo, Cls_Info.Str_FullPath)
+                                                    Case CYRIBEX_FolderList_Sort_Style.SortOn
                                                         Cls_SFolderInfo.Add(Cls_Info, Cls_Info)
-                                                        Cls_Arg = New NSDFileFolderListEventArgs(Cls_SFolderInfo, Cls_Info.Str_FullPath)
+                                                        Cls_Arg = New CYRIBEXFileFolderListEventArgs(Cls_SFolderInfo, Cls_Info.Str_FullPath)
                                                 End Select
                                                 Cls_Arg.SenderObject = ClsVal_FolderGetInfo.Obj_Sender
                                                 RaiseEvent Event_GetFolderListOneAdd(Me, Cls_Arg)
@@ -326,7 +326,7 @@ Partial Public Class NSDFile
     ''' here. End handlers in Windows Forms must marshal to the UI thread before touching controls.
     ''' </summary>
     Private Sub GetFolderListSubCallBack(ByVal Ar As IAsyncResult)
-        Dim Cls_ArgsF As NSDFileFolderListEventArgs = Nothing
+        Dim Cls_ArgsF As CYRIBEXFileFolderListEventArgs = Nothing
 
         Try
             Try
@@ -338,10 +338,10 @@ Partial Public Class NSDFile
             Cls_ArgsF = Nothing
 
             Select Case IntCls_GetFolderList_SortStyle
-                Case NSD_FolderList_Sort_Style.UnKnown, NSD_FolderList_Sort_Style.LastSort
-                    Cls_ArgsF = New NSDFileFolderListEventArgs(Cls_FolderInfo, Nothing)
-                Case NSD_FolderList_Sort_Style.SortOn
-                    Cls_ArgsF = New NSDFileFolderListEventArgs(Cls_SFolderInfo, Nothing)
+                Case CYRIBEX_FolderList_Sort_Style.UnKnown, CYRIBEX_FolderList_Sort_Style.LastSort
+                    Cls_ArgsF = New CYRIBEXFileFolderListEventArgs(Cls_FolderInfo, Nothing)
+                Case CYRIBEX_FolderList_Sort_Style.SortOn
+                    Cls_ArgsF = New CYRIBEXFileFolderListEventArgs(Cls_SFolderInfo, Nothing)
             End Select
 
             ' The End event carries the same collection the per-folder events filled, chosen by
@@ -378,7 +378,7 @@ Partial Public Class NSDFile
     ''' GetFileFolderCount の稼働状態を示す値を返します。
     ''' </returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property IsGetFileFolderCountRunning() As NSD_File_Run_Style
+    Public ReadOnly Property IsGetFileFolderCountRunning() As CYRIBEX_File_Run_Style
         Get
             Return IntCls_GetFileFolderCountRun
         End Get
@@ -454,7 +454,7 @@ Partial Public Class NSDFile
                                        ByVal EventVal_GetFileFolderCountEnd As FileFolderCountEventHandler) As Boolean
 
         Dim BoolLocalVal_Start As Boolean = False
-        IntCls_GetFileFolderCountRun = NSD_File_Run_Style.Running
+        IntCls_GetFileFolderCountRun = CYRIBEX_File_Run_Style.Running
         BlnCls_StopGetFileFolderCount = False
         ' Both counters are reset before the background count starts, so reading them mid-run
         ' gives partial totals.
@@ -528,7 +528,7 @@ Partial Public Class NSDFile
 
         Catch ex As Exception
         Finally
-            IntCls_GetFileFolderCountRun = NSD_File_Run_Style.NotRunning
+            IntCls_GetFileFolderCountRun = CYRIBEX_File_Run_Style.NotRunning
         End Try
 
         Return BoolLocalVal_Start

@@ -4,7 +4,7 @@ Imports System.Threading
 Imports System.ComponentModel
 
 
-Partial Public Class NSDFile
+Partial Public Class CYRIBEXFile
 	Implements IDisposable
 
 #Region "値を取得"
@@ -107,7 +107,7 @@ SkipGetFiles:
 
 								'ファイルの数を数える
 								IntCls_GetFileFolderCount_FileCount += 1
-								Dim ClsEve As New NSDFileFolderCountEventArgs(IntCls_GetFileFolderCount_FileCount, IntCls_GetFileFolderCount_FolderCount)
+								Dim ClsEve As New CYRIBEXFileFolderCountEventArgs(IntCls_GetFileFolderCount_FileCount, IntCls_GetFileFolderCount_FolderCount)
 								RaiseEvent Event_GetFileFolderCountOneAdd(Nothing, ClsEve)
 								' A handler can set SearchStop to end the whole walk after this
 								' file.
@@ -129,7 +129,7 @@ SkipFiles:
 
 			'フォルダの数を数える
 			IntCls_GetFileFolderCount_FolderCount += 1
-			Dim ClsEve2 As New NSDFileFolderCountEventArgs(IntCls_GetFileFolderCount_FileCount, IntCls_GetFileFolderCount_FolderCount)
+			Dim ClsEve2 As New CYRIBEXFileFolderCountEventArgs(IntCls_GetFileFolderCount_FileCount, IntCls_GetFileFolderCount_FolderCount)
 			RaiseEvent Event_GetFileFolderCountOneFolderEnd(Nothing, ClsEve2)
 			ClsEve2 = Nothing
 			If BlnStop = False AndAlso BlnCls_StopGetFileFolderCount = False Then
@@ -178,7 +178,7 @@ SkipFiles:
 
 			End Try
 
-			Dim ClsEve As New NSDFileFolderCountEventArgs(IntCls_GetFileFolderCount_FileCount, IntCls_GetFileFolderCount_FolderCount)
+			Dim ClsEve As New CYRIBEXFileFolderCountEventArgs(IntCls_GetFileFolderCount_FileCount, IntCls_GetFileFolderCount_FolderCount)
 			RaiseEvent Event_GetFileFolderCountEnd(Nothing, ClsEve)
 			ClsEve = Nothing
 
@@ -193,7 +193,7 @@ SkipFiles:
 
 		Finally
 			' The run state is reset here even when the end event or handler removal fails.
-			IntCls_GetFileFolderCountRun = NSD_File_Run_Style.NotRunning
+			IntCls_GetFileFolderCountRun = CYRIBEX_File_Run_Style.NotRunning
 		End Try
 
 	End Sub
@@ -362,7 +362,7 @@ SkipFiles:
 		Dim LngRet As Long = -1
 		Try
 			If String.IsNullOrEmpty(StrVal_Path) = False Then
-				If Cls_DriveInfo Is Nothing Then Cls_DriveInfo = New NSDDriveInfo
+				If Cls_DriveInfo Is Nothing Then Cls_DriveInfo = New CYRIBEXDriveInfo
 				Dim StrRunPath As String = Nothing
 				If IsFile(StrVal_Path) = True Then
 					StrRunPath = GetFolderPathName(StrVal_Path, False)
@@ -372,7 +372,7 @@ SkipFiles:
 					'ドライブを調べる文字列（ファイル名・フォルダ名ではなさそうという場合である）
 					If StrVal_Path.IndexOf(Path.VolumeSeparatorChar) = -1 Then
 						Dim BlnFind As Boolean = False
-						For Each Cls As DriveInfo In DriveInfo.GetDrives()
+						For Each Cls As DriveInfo In IO.DriveInfo.GetDrives()
 							' A bare drive letter such as "d" is matched case-insensitively
 							' against names like "D:\".
 							If Cls.Name.ToUpper = StrVal_Path.Trim.ToUpper & Path.VolumeSeparatorChar & Path.DirectorySeparatorChar Then
@@ -592,7 +592,7 @@ SkipFiles:
 								' Levels that already exist are skipped, so a retry resumes at the
 								' first missing level.
 								If IsFolder(StrToFolder) = False Then
-									Dim ClsSecAttr As New NSD_SECURITY_ATTRIBUTES
+									Dim ClsSecAttr As New CYRIBEX_SECURITY_ATTRIBUTES
 									ClsSecAttr.nLength = Marshal.SizeOf(ClsSecAttr)
 									ClsSecAttr.lpSecurityDescriptor = IntPtr.Zero
 									' A zero security descriptor gives the new folder the default

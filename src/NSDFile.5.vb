@@ -3,28 +3,28 @@ Option Explicit On
 Imports System.Runtime.InteropServices
 Imports System.IO
 
-Imports Const_Asy = DCopy9.NSDFile.NSD_Asynchronization_DispControl
+Imports Const_Asy = DCopy9.CYRIBEXFile.CYRIBEX_Asynchronization_DispControl
 
-Imports DCopy9.NSDFile.NSD_Asynchronization_DispControl
-Imports DCopy9.NSDFile.NSD_File_Run_Style
+Imports DCopy9.CYRIBEXFile.CYRIBEX_Asynchronization_DispControl
+Imports DCopy9.CYRIBEXFile.CYRIBEX_File_Run_Style
 
 
-Partial Public Class NSDFile
+Partial Public Class CYRIBEXFile
     Implements IDisposable
 
     ''' <summary>
     ''' This pairs a result list with the FILE_GET_INFO that produced it, so a caller can tell which
     ''' request a list answers.
     ''' </summary>
-    Public Class NSDFILE_GET_INFO_2
+    Public Class CYRIBEXFILE_GET_INFO_2
         ''' <summary>
         ''' ファイルやフォルダーの一覧
         ''' </summary>
-        Public FileList As DCopy9.NSDFile.GetFileListAll
+        Public FileList As DCopy9.CYRIBEXFile.GetFileListAll
         ''' <summary>
         ''' ファイルやフォルダーの取得に使われたインストラクション
         ''' </summary>
-        Public ClsFileGetInfo As DCopy9.NSDFile.FILE_GET_INFO
+        Public ClsFileGetInfo As DCopy9.CYRIBEXFile.FILE_GET_INFO
     End Class
 
     ''' <summary>
@@ -91,11 +91,11 @@ Partial Public Class NSDFile
     ''' ドライブの情報を取得するクラス
     ''' </summary>
     ''' <remarks></remarks>
-    Public Class NSDDriveInfo
+    Public Class CYRIBEXDriveInfo
         ''' <summary>
         ''' ドライブの形式
         ''' </summary>
-        Public DriveType As NSD_DRIVE_TYPE = NSD_DRIVE_TYPE.Unknown
+        Public DriveType As CYRIBEX_DRIVE_TYPE = CYRIBEX_DRIVE_TYPE.Unknown
         ''' <summary>
         ''' フォーマット(例 NTFS)
         ''' </summary>
@@ -111,7 +111,7 @@ Partial Public Class NSDFile
     ''' ファイルの情報を持つクラス&lt;br/&gt;
     ''' .NetFrameWork2のFileInfoクラスは遅すぎる
     ''' </summary>
-    Public Class NSDFileInfo
+    Public Class CYRIBEXFileInfo
         ''' <summary>
         ''' ファイル情報
         ''' </summary>
@@ -205,7 +205,7 @@ Partial Public Class NSDFile
     ''' <summary>
     ''' Every member reads the FullPath field of FileSystemInfo. This class itself never sets it.
     ''' </summary>
-    Public Class NSDFileInfoEx
+    Public Class CYRIBEXFileInfoEx
         Inherits FileSystemInfo
 
         ''' <summary>
@@ -226,8 +226,8 @@ Partial Public Class NSDFile
                 Dim LngLoc_Length As Long = -1
                 ' Each read of this property creates and disposes its own NSDFile, so calling it
                 ' in a loop repeats that cost per file.
-                Using NSDFile_Work As New NSDFile
-                    LngLoc_Length = NSDFile_Work.GetFileSize(FullPath)
+                Using CYRIBEXFile_Work As New CYRIBEXFile
+                    LngLoc_Length = CYRIBEXFile_Work.GetFileSize(FullPath)
                 End Using
                 Return LngLoc_Length
             End Get
@@ -312,7 +312,7 @@ Partial Public Class NSDFile
     ''' <summary>
     ''' フォルダーのサイズを取得するクラス Ver 9.0 追加
     ''' </summary>
-    Partial Public Class NSDFolderSize
+    Partial Public Class CYRIBEXFolderSize
         Implements System.IDisposable
 
         ''' <summary>
@@ -343,12 +343,12 @@ Partial Public Class NSDFile
         ''' フォルダーのサイズを取得する処理の際ファイルの有無を調べるために使用&lt;br/&gt;
         ''' つまり内部処理専用
         ''' </summary>
-        Private Cls_File As New NSDFile
+        Private Cls_File As New CYRIBEXFile
         ''' <summary>
         ''' フォルダーのサイズを取得する処理においてフォルダーの中のファイルなどのリストを取得する場合に使用&lt;br/&gt;
         ''' つまり内部処理専用
         ''' </summary>
-        Private Cls_FileAndFolder_GetList As NSDFile = Nothing
+        Private Cls_FileAndFolder_GetList As CYRIBEXFile = Nothing
 
         ''' <summary>
         ''' フォルダーサイズを計算中かを表す&lt;br/&gt;
@@ -381,7 +381,7 @@ Partial Public Class NSDFile
         ''' <summary>
         ''' フォルダーサイズを取得するメソッドが終了する際どのような終了かを表す
         ''' </summary>
-        Private IntCls_EndStyle As NSDFolderSize_EndStyle = NSDFolderSize_EndStyle.NoErr
+        Private IntCls_EndStyle As CYRIBEXFolderSize_EndStyle = CYRIBEXFolderSize_EndStyle.NoErr
 
 
         Public Sub New()
@@ -408,11 +408,11 @@ Partial Public Class NSDFile
         ''' <summary>
         ''' フォルダーサイズを計算中かどうか
         ''' </summary>
-        Public ReadOnly Property IsGetFolderSizeRunning() As NSD_File_Run_Style
+        Public ReadOnly Property IsGetFolderSizeRunning() As CYRIBEX_File_Run_Style
             Get
                 ' The raw value is 0 when idle, 1 while counting and 3 while stopping, cast
                 ' straight to the enum.
-                Return CType(IntCls_GetFolderSizeRun, NSD_File_Run_Style)
+                Return CType(IntCls_GetFolderSizeRun, CYRIBEX_File_Run_Style)
             End Get
         End Property
 
@@ -433,21 +433,21 @@ Partial Public Class NSDFile
         ''' </summary>
         ''' <param name="IntVal_EndStyle">終了の仕方</param>
         ''' <returns>メッセージ</returns>
-        Public Function GetEndStyleMsg(ByVal IntVal_EndStyle As NSDFolderSize_EndStyle) As String
+        Public Function GetEndStyleMsg(ByVal IntVal_EndStyle As CYRIBEXFolderSize_EndStyle) As String
             ' Any value not listed below, including a future enum member, returns this default
             ' message.
             Dim StrLoc_Return As String = "不明なエラーで終了しました。"
             Try
                 Select Case IntVal_EndStyle
-                    Case NSDFolderSize_EndStyle.NoErr
+                    Case CYRIBEXFolderSize_EndStyle.NoErr
                         StrLoc_Return = "フォルダーサイズを取得しました。"
-                    Case NSDFolderSize_EndStyle.Running
+                    Case CYRIBEXFolderSize_EndStyle.Running
                         StrLoc_Return = "フォルダーサイズの取得中です。"
-                    Case NSDFolderSize_EndStyle.ErrStop
+                    Case CYRIBEXFolderSize_EndStyle.ErrStop
                         StrLoc_Return = "フォルダーサイズの取得中にエラーが発生しました。"
-                    Case NSDFolderSize_EndStyle.UserStop
+                    Case CYRIBEXFolderSize_EndStyle.UserStop
                         StrLoc_Return = "フォルダーサイズの取得を中止しました。"
-                    Case NSDFolderSize_EndStyle.NotSourceFolder
+                    Case CYRIBEXFolderSize_EndStyle.NotSourceFolder
                         StrLoc_Return = "サイズを取得するフォルダーがありません。"
                 End Select
             Catch ExpLoc As Exception
@@ -478,12 +478,12 @@ Partial Public Class NSDFile
             ' request made before this call is always discarded.
             IntCls_GetFolderSizeRun = 1
             BlnCls_StopGetFolderSize = False
-            IntCls_EndStyle = NSDFolderSize_EndStyle.NoErr
+            IntCls_EndStyle = CYRIBEXFolderSize_EndStyle.NoErr
             Try
                 ' A missing folder skips the counter reset, so the end event raised for it carries
                 ' whatever counts were left over from the last run.
                 If Cls_File.IsFolder(StrVal_Folder) = False Then
-                    IntCls_EndStyle = NSDFolderSize_EndStyle.NotSourceFolder
+                    IntCls_EndStyle = CYRIBEXFolderSize_EndStyle.NotSourceFolder
                 Else
                     ' The counters are reset only once the folder is known to exist.
                     LngCls_FolderSize = 0
@@ -501,20 +501,20 @@ Partial Public Class NSDFile
                         Cls_FileAndFolder_GetList.Dispose()
                         Cls_FileAndFolder_GetList = Nothing
                     End If
-                    Cls_FileAndFolder_GetList = New NSDFile
+                    Cls_FileAndFolder_GetList = New CYRIBEXFile
                     ' GetFileList does the actual walk and reports each file, each folder and the
                     ' end through the three callbacks of this class, which then feed the user's
                     ' handlers registered above.
                     BlnLoc_Return = Cls_FileAndFolder_GetList.GetFileList(StrVal_Folder, CType(Nothing, String), BlnVal_SubFolder, CType(0, FileAttributes), CType(0, FileAttributes), FileAttributes.System, New FileListEventHandler(AddressOf GetFolderSize_OneFileCallBack), New FileListEventHandler(AddressOf GetFolderSize_OneFolderCallBack), New FileListEventHandler(AddressOf GetFolderSize_EndCallBack), False)
                 End If
             Catch ExpLoc As Exception
-                IntCls_EndStyle = NSDFolderSize_EndStyle.ErrStop
+                IntCls_EndStyle = CYRIBEXFolderSize_EndStyle.ErrStop
             Finally
                 ' On success nothing is cleared here: the handlers, the running state and the
                 ' lister are all left set.
                 If BlnLoc_Return = False Then
-                    If IntCls_EndStyle = NSDFolderSize_EndStyle.NoErr Then
-                        IntCls_EndStyle = NSDFolderSize_EndStyle.ErrStop
+                    If IntCls_EndStyle = CYRIBEXFolderSize_EndStyle.NoErr Then
+                        IntCls_EndStyle = CYRIBEXFolderSize_EndStyle.ErrStop
                     End If
                     ' The lister is still Nothing only if the method failed before it was created,
                     ' either because the folder is missing or because of an exception up to that
@@ -524,7 +524,7 @@ Partial Public Class NSDFile
                         ' In the missing-folder path the handlers were never added above, so the
                         ' end handler is added here so the caller still gets an end event.
                         AddHandler_Event_GetFolderSizeEnd(EventVal_GetFolderSizeEnd)
-                        Dim FolderSizeEventArgs_Cls As New NSDFolderSizeEventArgs(LngCls_FileCount, 0, LngCls_FolderCount, LngCls_FolderSize, IntCls_EndStyle)
+                        Dim FolderSizeEventArgs_Cls As New CYRIBEXFolderSizeEventArgs(LngCls_FileCount, 0, LngCls_FolderCount, LngCls_FolderSize, IntCls_EndStyle)
                         RaiseEvent Event_GetFolderSizeEnd(Me, FolderSizeEventArgs_Cls)
                         FolderSizeEventArgs_Cls = Nothing
                     End If
@@ -626,7 +626,7 @@ Partial Public Class NSDFile
                             Dim DblLoc_ReadSize1 As Long
                             Dim DblLoc_ReadSize2 As Long
                             Dim LngLoc_ReadSize As Integer
-                            Dim FletComparerEventArgs_Cls As NSDFileComparerEventArgs
+                            Dim FletComparerEventArgs_Cls As CYRIBEXFileComparerEventArgs
 
                             Do
                                 If LngLoc_FileSize1 = 0 Then
@@ -662,7 +662,7 @@ Partial Public Class NSDFile
                                 ' file 1. The loop then stops at the top when the count reaches
                                 ' exactly 0, which gives True.
                                 LngLoc_FileSize1 = LngLoc_FileSize1 - DblLoc_ReadSize1
-                                FletComparerEventArgs_Cls = New NSDFileComparerEventArgs(StrVal_FileName1, StrVal_FileName2, Me)
+                                FletComparerEventArgs_Cls = New CYRIBEXFileComparerEventArgs(StrVal_FileName1, StrVal_FileName2, Me)
                                 RaiseEvent Event_FileComparerOneCheck(Me, FletComparerEventArgs_Cls)
                                 ' CheckStop is ignored after the final chunk. A stop requested on
                                 ' the last chunk still gives True, and a stop requested earlier
@@ -809,7 +809,7 @@ Partial Public Class NSDFile
                         Dim IntLoc_ReadBufferSize2 As Integer
                         Dim IntLoc_ReadSize2 As Integer
 
-                        Dim FletComparerEventArgs_Cls As NSDFileComparerEventArgs
+                        Dim FletComparerEventArgs_Cls As CYRIBEXFileComparerEventArgs
                         ' The buffer here is a fixed 4096 bytes, whatever the file size. A 1 MB
                         ' file therefore takes 256 passes and raises 256 events.
                         Do
@@ -849,7 +849,7 @@ Partial Public Class NSDFile
                             ' final read of 1000 bytes subtracts 1000, not 4096.
                             LngLoc_FileSize1 = LngLoc_FileSize1 - IntLoc_ReadSize1
 
-                            FletComparerEventArgs_Cls = New NSDFileComparerEventArgs(StrVal_FileName1, StrVal_FileName2, Me)
+                            FletComparerEventArgs_Cls = New CYRIBEXFileComparerEventArgs(StrVal_FileName1, StrVal_FileName2, Me)
                             RaiseEvent Event_FileComparerOneCheck(Me, FletComparerEventArgs_Cls)
                             ' The same stop rule as in IsEqualFile applies: a stop on the final
                             ' chunk still yields True.

@@ -6,10 +6,10 @@ Imports System.ComponentModel
 Imports System.Security.Permissions
 Imports DCopy9.ClsStatic
 
-Partial Public Class NSDFile
+Partial Public Class CYRIBEXFile
  Implements System.IDisposable
 #Region " コピー(フォルダごと)  クラス"
-    Partial Public Class NSDCopyFolder
+    Partial Public Class CYRIBEXCopyFolder
         Implements IDisposable
 
 #Region " イベント"
@@ -19,18 +19,18 @@ Partial Public Class NSDFile
         ''' The handler can set SearchStop to stop the copy, or SkipFile to skip the file, and the
         ''' raiser reads both values back after the call.
         ''' </summary>
-        Public Class NSDCopyFolderEventArgs
+        Public Class CYRIBEXCopyFolderEventArgs
             Inherits EventArgs
 
             Private Bln_Stop As Boolean = False
             Private StrCls_CopyFile_SourceName As String = Nothing
             Private StrCls_CopyFile_DestinationName As String = Nothing
-            Private IntCls_EndStyle As NSDCopyFile.NSDFileCopy_EndStyle
+            Private IntCls_EndStyle As CYRIBEXCopyFile.CYRIBEXFileCopy_EndStyle
             Private BlnCls_SkipFile As Boolean = False
 
             Public Sub New(ByVal StrVal_SorceName As String, _
                            ByVal StrVal_DestinationName As String, _
-                           ByVal IntVal_EndStyle As NSDCopyFile.NSDFileCopy_EndStyle)
+                           ByVal IntVal_EndStyle As CYRIBEXCopyFile.CYRIBEXFileCopy_EndStyle)
                 Try
                     StrCls_CopyFile_SourceName = StrVal_SorceName
                     StrCls_CopyFile_DestinationName = StrVal_DestinationName
@@ -64,7 +64,7 @@ Partial Public Class NSDFile
             End Property
 
             ' ファイルコピーの状態を取得する
-            Public ReadOnly Property EndStyle() As NSDCopyFile.NSDFileCopy_EndStyle
+            Public ReadOnly Property EndStyle() As CYRIBEXCopyFile.CYRIBEXFileCopy_EndStyle
                 Get
                     Return IntCls_EndStyle
                 End Get
@@ -81,19 +81,18 @@ Partial Public Class NSDFile
             End Property
         End Class
 
-        Public Delegate Sub CopyFolderEventHandler(sender As Object, e As NSDCopyFolderEventArgs)
+        Public Delegate Sub CopyFolderEventHandler(sender As Object, e As CYRIBEXCopyFolderEventArgs)
 
 #End Region
 
-        Public Enum NSD_CREATE_FOLDER_STYLE
+        Public Enum CYRIBEX_CREATE_FOLDER_STYLE
             CreateAll
             CreateFileFolder
         End Enum
 
 #Region " Cls_DispControl"
 
-        Public Delegate Sub SetControlCopyFolderHandler(ByVal Val_FolderCopyInfo As NSDCopyFolder.NSD_CopyFolderInfo)
-        Private Cls_DispControl As NSD_Asynchronization_DispControl
+        Public Delegate Sub SetControlCopyFolderHandler(ByVal Val_FolderCopyInfo As CYRIBEXCopyFolder.CYRIBEX_CopyFolderInfo)
 
 #Region " コントロールへの表示(フォルダのコピーの時)"
 
@@ -102,7 +101,7 @@ Partial Public Class NSDFile
         ''' against Int_AllFileCount. Int_SetNo 1 tells SetControl_CopyFolder_Sub to take the bar's
         ''' Maximum from the total.
         ''' </summary>
-        Public Class NSD_CopyFolderInfo
+        Public Class CYRIBEX_CopyFolderInfo
 
             Public Int_SetNo As Integer
             Public Int_FileCount As Integer
@@ -122,21 +121,21 @@ Partial Public Class NSDFile
             End Sub
         End Class
 
-        Public Sub SetControl_CopyFolder_Sub(ByVal ClsVal_FolderInfo As NSD_CopyFolderInfo)
+        Public Sub SetControl_CopyFolder_Sub(ByVal ClsVal_FolderInfo As CYRIBEX_CopyFolderInfo)
             Try
                 ' If Cls_DispControl is Nothing, the exception is swallowed and no control
                 ' changes.
                 Dim Obj_AddControl As ArrayList = Cls_DispControl.Control
                 For Int_Count As Integer = 0 To Obj_AddControl.Count - 1
-                    Dim Cls_Control As NSD_DispControl = Obj_AddControl.Item(Int_Count)
+                    Dim Cls_Control As CYRIBEX_DispControl = Obj_AddControl.Item(Int_Count)
                     ' Registered entries without a control are skipped. Only the NoSet and
                     ' SelectCopyFolder kinds are updated by this method.
                     If Cls_Control.Obj_Control IsNot Nothing = True Then
                         Select Case Cls_Control.Int_ControlKind
-                            Case NSD_DispControl_ControlKind.NoSet, _
-                                 NSD_DispControl_ControlKind.SelectCopyFolder
+                            Case CYRIBEX_DispControl_ControlKind.NoSet, _
+                                 CYRIBEX_DispControl_ControlKind.SelectCopyFolder
                                 Select Case Cls_Control.Int_ControlStyle
-                                    Case NSD_DispControl_Style.ProgressBar
+                                    Case CYRIBEX_DispControl_Style.ProgressBar
                                         ' With Int_SetNo 1 the bar takes its Maximum from
                                         ' Int_AllFileCount. Any other value only raises Maximum
                                         ' when the processed count goes past it.
@@ -173,8 +172,8 @@ Partial Public Class NSDFile
                                                 Obj_ProgressBar.Value = ClsVal_FolderInfo.Int_FileCount + ClsVal_FolderInfo.Int_SkipFileCount + ClsVal_FolderInfo.Int_CopyErrFileCount
                                             End If
                                         End If
-                                    Case NSD_DispControl_Style.ChangeText
-                                        Dim Style As NSD_DispControl_TextStyle = NSD_DispControl_TextStyle.CopyFile_NotText
+                                    Case CYRIBEX_DispControl_Style.ChangeText
+                                        Dim Style As CYRIBEX_DispControl_TextStyle = CYRIBEX_DispControl_TextStyle.CopyFile_NotText
                                         Dim Str_FileCount As String = Cls_Control.GetDisp_Text(ClsVal_FolderInfo.Int_FileCount, Style)
                                         Dim Str_SkipFileCount As String = Cls_Control.GetDisp_Text(ClsVal_FolderInfo.Int_SkipFileCount, Style)
                                         Dim Str_CopyErrFileCount As String = Cls_Control.GetDisp_Text(ClsVal_FolderInfo.Int_CopyErrFileCount, Style)
@@ -183,13 +182,13 @@ Partial Public Class NSDFile
                                         ' If it is still CopyFile_NotText, no case matches and the
                                         ' control text is left as it was.
                                         Select Case Style
-                                            Case NSD_DispControl_TextStyle.CopyFolder_FileCountAndAllFileCount
+                                            Case CYRIBEX_DispControl_TextStyle.CopyFolder_FileCountAndAllFileCount
                                                 CType(Cls_Control.Obj_Control, Control).Text = Cls_Control.Str_SourceText & Cls_Control.Str_AddBeforeText & Str_FileCount & "/" & Str_AllFileCount & Cls_Control.Str_AddAfterText
-                                            Case NSD_DispControl_TextStyle.CopyFolder_FileCount
+                                            Case CYRIBEX_DispControl_TextStyle.CopyFolder_FileCount
                                                 CType(Cls_Control.Obj_Control, Control).Text = Cls_Control.Str_SourceText & Cls_Control.Str_AddBeforeText & Str_FileCount & Cls_Control.Str_AddAfterText
-                                            Case NSD_DispControl_TextStyle.CopyFolder_AllFileCount
+                                            Case CYRIBEX_DispControl_TextStyle.CopyFolder_AllFileCount
                                                 CType(Cls_Control.Obj_Control, Control).Text = Cls_Control.Str_SourceText & Cls_Control.Str_AddBeforeText & Str_AllFileCount & Cls_Control.Str_AddAfterText
-                                            Case NSD_DispControl_TextStyle.CopyFolder_Parsent
+                                            Case CYRIBEX_DispControl_TextStyle.CopyFolder_Parsent
                                                 ' The percentage counts copied, skipped and failed
                                                 ' files as done. For example, 3 copied, 1 skipped
                                                 ' and 1 failed out of 8 gives 5 / 8 * 100 = 62.5,
@@ -202,7 +201,7 @@ Partial Public Class NSDFile
                                             ' stored order. Each entry gives DispName followed by
                                             ' its count, joined by "/". With a copy entry "C:" and
                                             ' a total entry "T:", the result is "C:3/T:8".
-                                            Case NSD_DispControl_TextStyle.CopyFolder_SelectFileCount
+                                            Case CYRIBEX_DispControl_TextStyle.CopyFolder_SelectFileCount
                                                 Dim Str_FileCountText As String = Nothing
                                                 If Cls_Control.Obj_OtherInfo IsNot Nothing = True Then
                                                     For Int_Count2 As Integer = 0 To Cls_Control.Obj_OtherInfo.Length - 1
@@ -211,16 +210,16 @@ Partial Public Class NSDFile
                                                         ' is not NSD_DispControl_FileCount, throws into the
                                                         ' outer Try and stops all remaining updates.
                                                         Dim obj As Object = Cls_Control.Obj_OtherInfo(Int_Count2)
-                                                        If obj.Int_Style = NSD_DISPCONTROL_COUNT_INFO_STYLE.FileCountBeforeName Then
+                                                        If obj.Int_Style = CYRIBEX_DISPCONTROL_COUNT_INFO_STYLE.FileCountBeforeName Then
                                                             If obj.Item IsNot Nothing = True Then
                                                                 For Int_Count3 As Integer = 0 To obj.Item.Length - 1
-                                                                    Dim Cls_FielCountInfo As NSD_DispControl_FileCount = obj.Item(Int_Count3)
+                                                                    Dim Cls_FielCountInfo As CYRIBEX_DispControl_FileCount = obj.Item(Int_Count3)
                                                                     Select Case Cls_FielCountInfo.FileCountStyle
 
-                                                                        Case NSD_DISPCONTROL_FILECOUNT_STYLE.CopyFileCount,
-                                                                             NSD_DISPCONTROL_FILECOUNT_STYLE.ErrFileCount,
-                                                                             NSD_DISPCONTROL_FILECOUNT_STYLE.SkipFileCount,
-                                                                             NSD_DISPCONTROL_FILECOUNT_STYLE.AllFileCount
+                                                                        Case CYRIBEX_DISPCONTROL_FILECOUNT_STYLE.CopyFileCount,
+                                                                             CYRIBEX_DISPCONTROL_FILECOUNT_STYLE.ErrFileCount,
+                                                                             CYRIBEX_DISPCONTROL_FILECOUNT_STYLE.SkipFileCount,
+                                                                             CYRIBEX_DISPCONTROL_FILECOUNT_STYLE.AllFileCount
                                                                             ' The separator goes in only between recognised
                                                                             ' counts, so the text never starts with "/". Entries
                                                                             ' of other styles add nothing.
@@ -229,13 +228,13 @@ Partial Public Class NSDFile
                                                                             End If
                                                                     End Select
                                                                     Select Case Cls_FielCountInfo.FileCountStyle
-                                                                        Case NSD_DISPCONTROL_FILECOUNT_STYLE.CopyFileCount
+                                                                        Case CYRIBEX_DISPCONTROL_FILECOUNT_STYLE.CopyFileCount
                                                                             Str_FileCountText &= Cls_FielCountInfo.DispName & Str_FileCount
-                                                                        Case NSD_DISPCONTROL_FILECOUNT_STYLE.ErrFileCount
+                                                                        Case CYRIBEX_DISPCONTROL_FILECOUNT_STYLE.ErrFileCount
                                                                             Str_FileCountText &= Cls_FielCountInfo.DispName & Str_CopyErrFileCount
-                                                                        Case NSD_DISPCONTROL_FILECOUNT_STYLE.SkipFileCount
+                                                                        Case CYRIBEX_DISPCONTROL_FILECOUNT_STYLE.SkipFileCount
                                                                             Str_FileCountText &= Cls_FielCountInfo.DispName & Str_SkipFileCount
-                                                                        Case NSD_DISPCONTROL_FILECOUNT_STYLE.AllFileCount
+                                                                        Case CYRIBEX_DISPCONTROL_FILECOUNT_STYLE.AllFileCount
                                                                             Str_FileCountText &= Cls_FielCountInfo.DispName & Str_AllFileCount
                                                                     End Select
                                                                 Next
@@ -261,17 +260,17 @@ Partial Public Class NSDFile
         ''' labels get their source text. Errors are swallowed in the same way as in
         ''' SetControl_CopyFolder_Sub.
         ''' </summary>
-        Public Sub SetControlInit_CopyFolder_Sub(ByVal ClsVal_FolderInfo As NSD_CopyFolderInfo)
+        Public Sub SetControlInit_CopyFolder_Sub(ByVal ClsVal_FolderInfo As CYRIBEX_CopyFolderInfo)
             Try
                 Dim Obj_AddControl As ArrayList = Cls_DispControl.Control
                 For Int_Count As Integer = 0 To Obj_AddControl.Count - 1
-                    Dim Cls_Control As NSD_DispControl = Obj_AddControl.Item(Int_Count)
+                    Dim Cls_Control As CYRIBEX_DispControl = Obj_AddControl.Item(Int_Count)
                     If Cls_Control.Obj_Control IsNot Nothing = True Then
                         Select Case Cls_Control.Int_ControlKind
-                            Case NSD_DispControl_ControlKind.NoSet, _
-                                 NSD_DispControl_ControlKind.SelectCopyFolder
+                            Case CYRIBEX_DispControl_ControlKind.NoSet, _
+                                 CYRIBEX_DispControl_ControlKind.SelectCopyFolder
                                 Select Case Cls_Control.Int_ControlStyle
-                                    Case NSD_DispControl_Style.ProgressBar
+                                    Case CYRIBEX_DispControl_Style.ProgressBar
                                         ' Value is set to 0 before Maximum is set to 1, so Value
                                         ' never lies above the new Maximum while the range
                                         ' changes.
@@ -280,7 +279,7 @@ Partial Public Class NSDFile
                                             .Value = 0
                                             .Maximum = 1
                                         End With
-                                    Case NSD_DispControl_Style.ChangeText
+                                    Case CYRIBEX_DispControl_Style.ChangeText
                                         ' The text is reset to the source text alone, without the
                                         ' before and after additions used during the copy.
                                         Cls_Control.Obj_Control.Text = Cls_Control.Str_SourceText
@@ -302,10 +301,10 @@ Partial Public Class NSDFile
 
 #Region " NSD_FILE_SEARCH_DATA_INFO"
 
-    Public Class NSD_FILE_SEARCH_DATA_INFO
+    Public Class CYRIBEX_FILE_SEARCH_DATA_INFO
         Implements IComparer
 
-        Public Enum NSD_FILE_SEARCH_SORT_STYLE
+        Public Enum CYRIBEX_FILE_SEARCH_SORT_STYLE
             FullPathName
             FileName
             FileName_FileSize
@@ -313,7 +312,7 @@ Partial Public Class NSDFile
             FileSize
         End Enum
 
-        Public Enum NSD_FILE_SEARCH_SORT_TYPE
+        Public Enum CYRIBEX_FILE_SEARCH_SORT_TYPE
             ASC
             DESC
         End Enum
@@ -326,9 +325,9 @@ Partial Public Class NSDFile
         Private Int_Y_Small() As Integer
         Private Int_ComparisonType As StringComparison = StringComparison.Ordinal
 
-        Private IntPrv_SortType() As NSD_FILE_SEARCH_SORT_TYPE
-        Private Int_IDSortType As NSD_FILE_SEARCH_SORT_TYPE = NSD_FILE_SEARCH_SORT_TYPE.ASC
-        Private Int_SortStyle As NSD_FILE_SEARCH_SORT_STYLE = NSD_FILE_SEARCH_SORT_STYLE.FullPathName
+        Private IntPrv_SortType() As CYRIBEX_FILE_SEARCH_SORT_TYPE
+        Private Int_IDSortType As CYRIBEX_FILE_SEARCH_SORT_TYPE = CYRIBEX_FILE_SEARCH_SORT_TYPE.ASC
+        Private Int_SortStyle As CYRIBEX_FILE_SEARCH_SORT_STYLE = CYRIBEX_FILE_SEARCH_SORT_STYLE.FullPathName
 
         Public Property ComparisonType() As StringComparison
             Get
@@ -339,29 +338,29 @@ Partial Public Class NSDFile
             End Set
         End Property
 
-        Public Property SortStyle() As NSD_FILE_SEARCH_SORT_STYLE
+        Public Property SortStyle() As CYRIBEX_FILE_SEARCH_SORT_STYLE
             Get
                 Return Int_SortStyle
             End Get
-            Set(ByVal Value As NSD_FILE_SEARCH_SORT_STYLE)
+            Set(ByVal Value As CYRIBEX_FILE_SEARCH_SORT_STYLE)
                 Int_SortStyle = Value
             End Set
         End Property
 
         ' 昇順、降順プロパティ
-        Public Property IDSortType() As NSD_FILE_SEARCH_SORT_TYPE
+        Public Property IDSortType() As CYRIBEX_FILE_SEARCH_SORT_TYPE
             Get
                 Return Int_IDSortType
             End Get
-            Set(ByVal Value As NSD_FILE_SEARCH_SORT_TYPE)
+            Set(ByVal Value As CYRIBEX_FILE_SEARCH_SORT_TYPE)
                 ' This only updates the ID pair. Compare uses the per-level arrays set by
                 ' SetSortType.
                 Int_IDSortType = Value
                 Select Case Int_IDSortType
-                    Case NSD_FILE_SEARCH_SORT_TYPE.ASC
+                    Case CYRIBEX_FILE_SEARCH_SORT_TYPE.ASC
                         Int_X_ID_Small = -1
                         Int_Y_ID_Small = 1
-                    Case NSD_FILE_SEARCH_SORT_TYPE.DESC
+                    Case CYRIBEX_FILE_SEARCH_SORT_TYPE.DESC
                         Int_X_ID_Small = 1
                         Int_Y_ID_Small = -1
                 End Select
@@ -374,7 +373,7 @@ Partial Public Class NSDFile
         ''' old setting. An empty array returns True but leaves zero-length arrays that Compare
         ''' cannot index.
         ''' </summary>
-        Public Function SetSortType(ByVal IntVal_SortType() As NSD_FILE_SEARCH_SORT_TYPE) As Boolean
+        Public Function SetSortType(ByVal IntVal_SortType() As CYRIBEX_FILE_SEARCH_SORT_TYPE) As Boolean
             Dim RtnVal As Boolean = False
             Try
                 If IntVal_SortType IsNot Nothing = True Then
@@ -384,10 +383,10 @@ Partial Public Class NSDFile
                     For Int_Count As Integer = 0 To IntPrv_SortType.Length - 1
                         IntPrv_SortType(Int_Count) = IntVal_SortType(Int_Count)
                         Select Case IntPrv_SortType(Int_Count)
-                            Case NSD_FILE_SEARCH_SORT_TYPE.ASC
+                            Case CYRIBEX_FILE_SEARCH_SORT_TYPE.ASC
                                 Int_X_Small(Int_Count) = -1
                                 Int_Y_Small(Int_Count) = 1
-                            Case NSD_FILE_SEARCH_SORT_TYPE.DESC
+                            Case CYRIBEX_FILE_SEARCH_SORT_TYPE.DESC
                                 Int_X_Small(Int_Count) = 1
                                 Int_Y_Small(Int_Count) = -1
                         End Select
@@ -403,7 +402,7 @@ Partial Public Class NSDFile
         ''' The caller gets the stored array itself, not a copy. Changing its entries does not
         ''' update Int_X_Small or Int_Y_Small, so a new order must go through SetSortType.
         ''' </summary>
-        Public Function GetSortType(ByRef IntRef_SortType() As NSD_FILE_SEARCH_SORT_TYPE) As Boolean
+        Public Function GetSortType(ByRef IntRef_SortType() As CYRIBEX_FILE_SEARCH_SORT_TYPE) As Boolean
             Dim RtnVal As Boolean = False
             Try
                 IntRef_SortType = IntPrv_SortType
@@ -435,7 +434,7 @@ Partial Public Class NSDFile
 
             Select Case Int_SortStyle
 
-                Case NSD_FILE_SEARCH_SORT_STYLE.FullPathName
+                Case CYRIBEX_FILE_SEARCH_SORT_STYLE.FullPathName
 
                     'フルパス名で比較
                     Int_Rtn = [String].Compare(x.FullName, y.FullName, Int_ComparisonType)
@@ -443,7 +442,7 @@ Partial Public Class NSDFile
                         Return Int_Rtn
                     End If
 
-                Case NSD_FILE_SEARCH_SORT_STYLE.FileName
+                Case CYRIBEX_FILE_SEARCH_SORT_STYLE.FileName
 
                     'ファイル名で比較
                     Int_Rtn = [String].Compare(x.Name, y.Name, Int_ComparisonType)
@@ -453,7 +452,7 @@ Partial Public Class NSDFile
 
                 ' This case compares FullName first, and only equal paths fall through to the size
                 ' step, which uses the second sort type entry.
-                Case NSD_FILE_SEARCH_SORT_STYLE.FileName_FileSize
+                Case CYRIBEX_FILE_SEARCH_SORT_STYLE.FileName_FileSize
 
                     'まずフルパス名で比較
                     Int_Rtn = [String].Compare(x.FullName, y.FullName, Int_ComparisonType)
@@ -471,7 +470,7 @@ Partial Public Class NSDFile
                         Return Int_X_Small(1)
                     End If
 
-                Case NSD_FILE_SEARCH_SORT_STYLE.FileSize
+                Case CYRIBEX_FILE_SEARCH_SORT_STYLE.FileSize
 
                     'ファイルサイズで比較
                     If x.Length > y.Length Then
@@ -498,7 +497,7 @@ Partial Public Class NSDFile
 
 #Region " NSD_FILE_SEARCH_DATA_INFO_FullPathName"
 
-    Public Class NSD_FILE_SEARCH_DATA_INFO_FullPathName
+    Public Class CYRIBEX_FILE_SEARCH_DATA_INFO_FullPathName
         Implements IComparer
 
         Private Int_ComparisonType As StringComparison = StringComparison.Ordinal
@@ -541,7 +540,7 @@ Partial Public Class NSDFile
 
 #Region "   ファイルサイズの比較  クラス"
 
-    Public Class NSD_FILE_SEARCH_DATA_INFO_FileSize
+    Public Class CYRIBEX_FILE_SEARCH_DATA_INFO_FileSize
         Implements IComparer
 
 #Region " IComparer メンバ"
@@ -578,7 +577,7 @@ Partial Public Class NSDFile
 
 #Region " NSDFolderSearchDataInfo"
 
-    Partial Public Class NSD_FOLDER_SEARCH_DATA_INFO
+    Partial Public Class CYRIBEX_FOLDER_SEARCH_DATA_INFO
         Implements IComparer
 
         ' 常にデフォルト値(-1,1)に設定する
@@ -589,9 +588,9 @@ Partial Public Class NSDFile
         Private Int_Y_Small() As Integer
         Private Int_ComparisonType As StringComparison = StringComparison.Ordinal
 
-        Private IntPrv_SortType() As NSD_FOLDER_SEARCH_SORT_TYPE
-        Private Int_IDSortType As NSD_FOLDER_SEARCH_SORT_TYPE = NSD_FOLDER_SEARCH_SORT_TYPE.ASC
-        Private Int_SortStyle As NSD_FOLDER_SEARCH_SORT_STYLE = NSD_FOLDER_SEARCH_SORT_STYLE.FullName
+        Private IntPrv_SortType() As CYRIBEX_FOLDER_SEARCH_SORT_TYPE
+        Private Int_IDSortType As CYRIBEX_FOLDER_SEARCH_SORT_TYPE = CYRIBEX_FOLDER_SEARCH_SORT_TYPE.ASC
+        Private Int_SortStyle As CYRIBEX_FOLDER_SEARCH_SORT_STYLE = CYRIBEX_FOLDER_SEARCH_SORT_STYLE.FullName
 
         Public Property ComparisonType() As StringComparison
             Get
@@ -603,17 +602,17 @@ Partial Public Class NSDFile
         End Property
 
         ' 昇順、降順プロパティ
-        Public Property IDSortType() As NSD_FOLDER_SEARCH_SORT_TYPE
+        Public Property IDSortType() As CYRIBEX_FOLDER_SEARCH_SORT_TYPE
             Get
                 Return Int_IDSortType
             End Get
-            Set(ByVal Value As NSD_FOLDER_SEARCH_SORT_TYPE)
+            Set(ByVal Value As CYRIBEX_FOLDER_SEARCH_SORT_TYPE)
                 Int_IDSortType = Value
                 Select Case Int_IDSortType
-                    Case NSD_FOLDER_SEARCH_SORT_TYPE.ASC
+                    Case CYRIBEX_FOLDER_SEARCH_SORT_TYPE.ASC
                         Int_X_ID_Small = -1
                         Int_Y_ID_Small = 1
-                    Case NSD_FOLDER_SEARCH_SORT_TYPE.DESC
+                    Case CYRIBEX_FOLDER_SEARCH_SORT_TYPE.DESC
                         Int_X_ID_Small = 1
                         Int_Y_ID_Small = -1
                 End Select
@@ -624,7 +623,7 @@ Partial Public Class NSDFile
         ''' Same rule as the file comparer: ASC stores (-1, 1) and DESC stores (1, -1) per level.
         ''' Nothing returns False and leaves the previous arrays in place.
         ''' </summary>
-        Public Function SetSortType(ByVal IntVal_SortType() As NSD_FOLDER_SEARCH_SORT_TYPE) As Boolean
+        Public Function SetSortType(ByVal IntVal_SortType() As CYRIBEX_FOLDER_SEARCH_SORT_TYPE) As Boolean
             Dim RtnVal As Boolean = False
             Try
                 If IntVal_SortType IsNot Nothing = True Then
@@ -634,10 +633,10 @@ Partial Public Class NSDFile
                     For Int_Count As Integer = 0 To IntPrv_SortType.Length - 1
                         IntPrv_SortType(Int_Count) = IntVal_SortType(Int_Count)
                         Select Case IntPrv_SortType(Int_Count)
-                            Case NSD_FOLDER_SEARCH_SORT_TYPE.ASC
+                            Case CYRIBEX_FOLDER_SEARCH_SORT_TYPE.ASC
                                 Int_X_Small(Int_Count) = -1
                                 Int_Y_Small(Int_Count) = 1
-                            Case NSD_FOLDER_SEARCH_SORT_TYPE.DESC
+                            Case CYRIBEX_FOLDER_SEARCH_SORT_TYPE.DESC
                                 Int_X_Small(Int_Count) = 1
                                 Int_Y_Small(Int_Count) = -1
                         End Select
@@ -653,7 +652,7 @@ Partial Public Class NSDFile
         ''' This returns the stored array by reference, so edits to it bypass the per-level
         ''' direction arrays.
         ''' </summary>
-        Public Function GetSortType(ByRef IntRef_SortType() As NSD_FOLDER_SEARCH_SORT_TYPE) As Boolean
+        Public Function GetSortType(ByRef IntRef_SortType() As CYRIBEX_FOLDER_SEARCH_SORT_TYPE) As Boolean
             Dim RtnVal As Boolean = False
             Try
                 IntRef_SortType = IntPrv_SortType

@@ -1,10 +1,10 @@
 Imports System.IO
 
-Partial Public Class NSDFile
+Partial Public Class CYRIBEXFile
     Implements IDisposable
 
 #Region "ファイル一覧表示ソート処理クラス"
-    Partial Public Class NSD_FOLDER_SEARCH_DATA_INFO
+    Partial Public Class CYRIBEX_FOLDER_SEARCH_DATA_INFO
         Implements IComparer
 
         ''' <summary>
@@ -24,7 +24,7 @@ Partial Public Class NSDFile
             Else
 
                 Select Case Int_SortStyle
-                    Case NSD_FOLDER_SEARCH_SORT_STYLE.FullName
+                    Case CYRIBEX_FOLDER_SEARCH_SORT_STYLE.FullName
                         ' Name and FullName are resolved at run time on Object, so both items must
                         ' expose them.
                         Dim ITemp As Integer = String.Compare(x.FullName, _
@@ -36,7 +36,7 @@ Partial Public Class NSDFile
                             GoTo End_Compare_Sub
 
                         End If
-                    Case NSD_FOLDER_SEARCH_SORT_STYLE.FolderName
+                    Case CYRIBEX_FOLDER_SEARCH_SORT_STYLE.FolderName
                         Dim ITemp As Integer = String.Compare(x.Name, _
                                                               y.Name, _
                                                               Int_ComparisonType)
@@ -59,24 +59,24 @@ End_Compare_Sub:
 
         End Function
 
-        Public Enum NSD_FOLDER_SEARCH_SORT_TYPE
+        Public Enum CYRIBEX_FOLDER_SEARCH_SORT_TYPE
             ASC = 0
             DESC = 1
         End Enum
 
-        Public Enum NSD_FOLDER_SEARCH_SORT_STYLE
+        Public Enum CYRIBEX_FOLDER_SEARCH_SORT_STYLE
             FullName = 0
             FolderName = 1
         End Enum
 
     End Class
 
-    Public Class NSDFileListSort
+    Public Class CYRIBEXFileListSort
         Implements IDisposable
 
         Private Cls_FileInfo As ArrayList = Nothing
-        Private IntCls_SortStyle As NSD_FILE_SEARCH_SORT_STYLE _
-                              = NSD_FILE_SEARCH_SORT_STYLE.FileName_FileSize
+        Private IntCls_SortStyle As CYRIBEX_FILE_SEARCH_SORT_STYLE _
+                              = CYRIBEX_FILE_SEARCH_SORT_STYLE.FileName_FileSize
         Private IntCls_ComparisonType As StringComparison = StringComparison.Ordinal
 
 
@@ -104,7 +104,7 @@ End_Compare_Sub:
         ''' unchanged.
         ''' </summary>
         Friend Sub SortFileList(ByRef ClsRef_FileInfo As ArrayList, _
-                                ByVal IntVal_SortStyle As NSD_FILE_SEARCH_SORT_STYLE, _
+                                ByVal IntVal_SortStyle As CYRIBEX_FILE_SEARCH_SORT_STYLE, _
                                 ByVal IntVal_ComparisonType As StringComparison)
 
             Try
@@ -185,13 +185,13 @@ End_Compare_Sub:
 
                                 Select Case IntCls_SortStyle
 
-                                    Case NSD_FILE_SEARCH_SORT_STYLE.FileName
+                                    Case CYRIBEX_FILE_SEARCH_SORT_STYLE.FileName
                                         IntTemp_CompareStatus _
                                                   = String.Compare(Cls_FileInfo.Item(IntTemp_SearchMinIndex).Name, _
                                                                    FileInfo_TempCenter.Name, _
                                                                    IntCls_ComparisonType)
 
-                                    Case NSD_FILE_SEARCH_SORT_STYLE.FullPathName
+                                    Case CYRIBEX_FILE_SEARCH_SORT_STYLE.FullPathName
                                         IntTemp_CompareStatus _
                                                   = String.Compare(Cls_FileInfo.Item(IntTemp_SearchMinIndex).FullName, _
                                                                    FileInfo_TempCenter.FullName, _
@@ -199,7 +199,7 @@ End_Compare_Sub:
 
                                     ' Only a name result below zero is replaced by the size test.
                                     ' A zero or positive name result is kept as it is.
-                                    Case NSD_FILE_SEARCH_SORT_STYLE.FileName_FileSize
+                                    Case CYRIBEX_FILE_SEARCH_SORT_STYLE.FileName_FileSize
 
                                         IntTemp_CompareStatus _
                                                   = String.Compare(Cls_FileInfo.Item(IntTemp_SearchMinIndex).Name, _
@@ -222,7 +222,7 @@ End_Compare_Sub:
 
                                         End If
 
-                                    Case NSD_FILE_SEARCH_SORT_STYLE.FullPathName_FileSize
+                                    Case CYRIBEX_FILE_SEARCH_SORT_STYLE.FullPathName_FileSize
 
                                         IntTemp_CompareStatus _
                                                   = String.Compare(Cls_FileInfo.Item(IntTemp_SearchMinIndex).FullName, _
@@ -247,7 +247,7 @@ End_Compare_Sub:
                                     ' scans stop on ties and the elements are swapped. Example:
                                     ' sizes 5, 5, 5 swap indexes 0 and 2, the scans then meet at
                                     ' 1, and neither side recurses.
-                                    Case NSD_FILE_SEARCH_SORT_STYLE.FileSize
+                                    Case CYRIBEX_FILE_SEARCH_SORT_STYLE.FileSize
                                         If Cls_FileInfo.Item(IntTemp_SearchMinIndex).Length _
                                                < FileInfo_TempCenter.Length Then
 
@@ -296,19 +296,19 @@ Search_Min_Index_Done:
 
                                 Select Case IntCls_SortStyle
 
-                                    Case NSD_FILE_SEARCH_SORT_STYLE.FileName
+                                    Case CYRIBEX_FILE_SEARCH_SORT_STYLE.FileName
                                         IntTemp_CompareStatus _
                                                   = String.Compare(Cls_FileInfo.Item(IntTemp_SearchMaxIndex).Name, _
                                                                    FileInfo_TempCenter.Name, _
                                                                    IntCls_ComparisonType)
 
-                                    Case NSD_FILE_SEARCH_SORT_STYLE.FullPathName
+                                    Case CYRIBEX_FILE_SEARCH_SORT_STYLE.FullPathName
                                         IntTemp_CompareStatus _
                                                   = String.Compare(Cls_FileInfo.Item(IntTemp_SearchMaxIndex).FullName, _
                                                                    FileInfo_TempCenter.FullName, _
                                                                    IntCls_ComparisonType)
 
-                                    Case NSD_FILE_SEARCH_SORT_STYLE.FileName_FileSize
+                                    Case CYRIBEX_FILE_SEARCH_SORT_STYLE.FileName_FileSize
 
                                         IntTemp_CompareStatus _
                                                   = String.Compare(Cls_FileInfo.Item(IntTemp_SearchMaxIndex).Name, _
@@ -330,7 +330,7 @@ Search_Min_Index_Done:
 
                                         End If
 
-                                    Case NSD_FILE_SEARCH_SORT_STYLE.FullPathName_FileSize
+                                    Case CYRIBEX_FILE_SEARCH_SORT_STYLE.FullPathName_FileSize
 
                                         IntTemp_CompareStatus _
                                                   = String.Compare(Cls_FileInfo.Item(IntTemp_SearchMaxIndex).FullName, _
@@ -350,7 +350,7 @@ Search_Min_Index_Done:
 
                                         End If
 
-                                    Case NSD_FILE_SEARCH_SORT_STYLE.FileSize
+                                    Case CYRIBEX_FILE_SEARCH_SORT_STYLE.FileSize
                                         If Cls_FileInfo.Item(IntTemp_SearchMaxIndex).Length > FileInfo_TempCenter.Length Then
 
                                             IntTemp_CompareStatus = 1
@@ -430,7 +430,7 @@ Search_Min_Index_Done:
 
         End Sub
 
-        Public Enum NSD_FILE_SEARCH_SORT_STYLE
+        Public Enum CYRIBEX_FILE_SEARCH_SORT_STYLE
             FullPathName = 0
             FileName = 1
             FileName_FileSize = 2
@@ -443,7 +443,7 @@ Search_Min_Index_Done:
 
 #Region "ファイル、ディレクトリーリスト処理イベントデータクラス"
     'イベントデータを定義するクラス
-    Public Class NSDFileFolderListEventArgs
+    Public Class CYRIBEXFileFolderListEventArgs
         Inherits EventArgs
 
         Private Bln_Stop As Boolean = False
@@ -556,7 +556,7 @@ Search_Min_Index_Done:
     End Class
 
     'イベントデータを定義するクラス
-    Public Class NSDFileFolderCountEventArgs
+    Public Class CYRIBEXFileFolderCountEventArgs
         Inherits EventArgs
 
         Private Bln_Stop As Boolean = False
@@ -607,15 +607,15 @@ Search_Min_Index_Done:
 #End Region
 
 #Region "フォルダー削除処理クラス"
-    Partial Public Class NSDDeleteFolder
+    Partial Public Class CYRIBEXDeleteFolder
         Implements IDisposable
 
-        Private Cls_File As NSDFile = New NSDFile
-        Private Cls_FileAndFolder_GetList As NSDFile = Nothing
-        Private IntCls_DeleteFolderRun As NSD_File_Run_Style = NSD_File_Run_Style.NotRunning
+        Private Cls_File As CYRIBEXFile = New CYRIBEXFile
+        Private Cls_FileAndFolder_GetList As CYRIBEXFile = Nothing
+        Private IntCls_DeleteFolderRun As CYRIBEX_File_Run_Style = CYRIBEX_File_Run_Style.NotRunning
         Private BlnCls_StopDeleteFolder As Boolean = False
         Private BlnCls_DeleteFolderEnd_Events As Boolean = False
-        Private IntCls_EndStyle As NSDDeleteFolder_EndStyle = NSDDeleteFolder_EndStyle.NoErr
+        Private IntCls_EndStyle As CYRIBEXDeleteFolder_EndStyle = CYRIBEXDeleteFolder_EndStyle.NoErr
         Private BlnCls_RootDelete As Boolean = True
         Private StrCls_RootFolder As String = Nothing
         Private IntCls_Instance_Event_DeleteFolderOneFile As DeleteFolderEventHandler = Nothing
@@ -655,7 +655,7 @@ Search_Min_Index_Done:
         End Sub
 
         'フォルダー削除処理中か？
-        Public ReadOnly Property IsDeleteFolderRunning() As NSD_File_Run_Style
+        Public ReadOnly Property IsDeleteFolderRunning() As CYRIBEX_File_Run_Style
             Get
                 Return IntCls_DeleteFolderRun
             End Get
@@ -687,7 +687,7 @@ Search_Min_Index_Done:
         End Property
 
         '終了状態のメッセージを取得
-        Public Function GetEndStyleMsg(ByVal IntVal_EndStyle As NSDDeleteFolder_EndStyle) As String
+        Public Function GetEndStyleMsg(ByVal IntVal_EndStyle As CYRIBEXDeleteFolder_EndStyle) As String
 
             ' Any end style not listed below returns this unknown-error message.
             Dim StrRetVal As String = "不明なエラーで終了しました。"
@@ -696,19 +696,19 @@ Search_Min_Index_Done:
 
                 Select Case IntVal_EndStyle
 
-                    Case NSDDeleteFolder_EndStyle.NoErr
+                    Case CYRIBEXDeleteFolder_EndStyle.NoErr
                         StrRetVal = "削除が終了しました。"
 
-                    Case NSDDeleteFolder_EndStyle.Running
+                    Case CYRIBEXDeleteFolder_EndStyle.Running
                         StrRetVal = "削除中です。"
 
-                    Case NSDDeleteFolder_EndStyle.ErrStop
+                    Case CYRIBEXDeleteFolder_EndStyle.ErrStop
                         StrRetVal = "削除中にエラーが発生しました。"
 
-                    Case NSDDeleteFolder_EndStyle.UserStop
+                    Case CYRIBEXDeleteFolder_EndStyle.UserStop
                         StrRetVal = "削除を中止しました。"
 
-                    Case NSDDeleteFolder_EndStyle.NotDeleteFolder
+                    Case CYRIBEXDeleteFolder_EndStyle.NotDeleteFolder
                         StrRetVal = "削除フォルダーがありません。"
 
                 End Select
@@ -762,7 +762,7 @@ Search_Min_Index_Done:
         End Function
 
         Private Sub Event_DeleteFolderEnd_S(ByVal sender As Object, _
-                                            ByVal e As NSDDeleteFolderEventArgs)
+                                            ByVal e As CYRIBEXDeleteFolderEventArgs)
 
             Try
                 BlnCls_DeleteFolderEnd_Events = True
@@ -782,9 +782,9 @@ Search_Min_Index_Done:
 
             ' The run state, stop flag and end style are reset before the Try, so every call
             ' starts from Running, not stopped and NoErr, even if it fails at once.
-            IntCls_DeleteFolderRun = NSD_File_Run_Style.Running
+            IntCls_DeleteFolderRun = CYRIBEX_File_Run_Style.Running
             BlnCls_StopDeleteFolder = False
-            IntCls_EndStyle = NSDDeleteFolder_EndStyle.NoErr
+            IntCls_EndStyle = CYRIBEXDeleteFolder_EndStyle.NoErr
 
             Try
 
@@ -808,7 +808,7 @@ Search_Min_Index_Done:
 
                     End If
 
-                    Cls_FileAndFolder_GetList = New NSDFile
+                    Cls_FileAndFolder_GetList = New CYRIBEXFile
 
                     BlnRetVal _
                      = Cls_FileAndFolder_GetList.GetFileList(StrVal_FolderPath, _
@@ -823,13 +823,13 @@ Search_Min_Index_Done:
 
                 Else
 
-                    IntCls_EndStyle = NSDDeleteFolder_EndStyle.NotDeleteFolder
+                    IntCls_EndStyle = CYRIBEXDeleteFolder_EndStyle.NotDeleteFolder
 
                 End If
 
             Catch ex As Exception
 
-                IntCls_EndStyle = NSDDeleteFolder_EndStyle.ErrStop
+                IntCls_EndStyle = CYRIBEXDeleteFolder_EndStyle.ErrStop
 
             Finally
 
@@ -842,7 +842,7 @@ Search_Min_Index_Done:
 
                         ' A failure with no recorded reason has an end style of numeric 0. It is
                         ' reported as ErrStop so a failed start never carries that value.
-                        IntCls_EndStyle = NSDDeleteFolder_EndStyle.ErrStop
+                        IntCls_EndStyle = CYRIBEXDeleteFolder_EndStyle.ErrStop
 
                     End If
 
@@ -855,8 +855,8 @@ Search_Min_Index_Done:
                         AddHandler_Event_DeleteFolderEnd(EventVal_DeleteFolderEnd)
 
                         'イベントデータを作成
-                        Dim EventArgs_DeleteFolderEnd As NSDDeleteFolderEventArgs _
-                                       = New NSDDeleteFolderEventArgs(Nothing, IntCls_EndStyle)
+                        Dim EventArgs_DeleteFolderEnd As CYRIBEXDeleteFolderEventArgs _
+                                       = New CYRIBEXDeleteFolderEventArgs(Nothing, IntCls_EndStyle)
                         ' The sender and the first event-data argument are both Nothing, because
                         ' no listing ran.
                         RaiseEvent Event_DeleteFolderEnd(Nothing, _
@@ -872,7 +872,7 @@ Search_Min_Index_Done:
                     RemoveHandler_Event_DeleteFolderEnd()
 
                     ' Running is cleared only on failure.
-                    IntCls_DeleteFolderRun = NSD_File_Run_Style.NotRunning
+                    IntCls_DeleteFolderRun = CYRIBEX_File_Run_Style.NotRunning
 
                 End If
 

@@ -1,12 +1,12 @@
-Partial Public Class NSDFile
+Partial Public Class CYRIBEXFile
     Implements System.IDisposable
 
-    Partial Public Class NSDDeleteFolder
+    Partial Public Class CYRIBEXDeleteFolder
         Implements System.IDisposable
 
-        Public Event Event_DeleteFolderEnd As DCopy9.NSDFile.NSDDeleteFolder.DeleteFolderEventHandler
+        Public Event Event_DeleteFolderEnd As DCopy9.CYRIBEXFile.CYRIBEXDeleteFolder.DeleteFolderEventHandler
 
-        Private Sub AddHandler_Event_DeleteFolderOneFile(ByVal Ev As DCopy9.NSDFile.NSDDeleteFolder.DeleteFolderEventHandler)
+        Private Sub AddHandler_Event_DeleteFolderOneFile(ByVal Ev As DCopy9.CYRIBEXFile.CYRIBEXDeleteFolder.DeleteFolderEventHandler)
             Try
                 If Ev IsNot Nothing Then
                     ' Only the last handler given is remembered, so the matching RemoveHandler
@@ -17,7 +17,7 @@ Partial Public Class NSDFile
             Catch ex As Exception
             End Try
         End Sub
-        Private Sub AddHandler_Event_DeleteFolderOneFolder(ByVal Ev As DCopy9.NSDFile.NSDDeleteFolder.DeleteFolderEventHandler)
+        Private Sub AddHandler_Event_DeleteFolderOneFolder(ByVal Ev As DCopy9.CYRIBEXFile.CYRIBEXDeleteFolder.DeleteFolderEventHandler)
             Try
                 If Ev IsNot Nothing Then
                     IntCls_Instance_Event_DeleteFolderOneFolder = Ev
@@ -26,7 +26,7 @@ Partial Public Class NSDFile
             Catch ex As Exception
             End Try
         End Sub
-        Private Sub AddHandler_Event_DeleteFolderEnd(ByVal Ev As DCopy9.NSDFile.NSDDeleteFolder.DeleteFolderEventHandler)
+        Private Sub AddHandler_Event_DeleteFolderEnd(ByVal Ev As DCopy9.CYRIBEXFile.CYRIBEXDeleteFolder.DeleteFolderEventHandler)
             Try
                 If Ev IsNot Nothing Then
                     IntCls_Instance_Event_DeleteFolderEnd = Ev
@@ -63,10 +63,10 @@ Partial Public Class NSDFile
             End Try
         End Sub
 
-        Private Sub DeleteFolder_OneFileCallBack(ByVal sender As Object, ByVal e As DCopy9.NSDFile.NSDFileFolderListEventArgs)
+        Private Sub DeleteFolder_OneFileCallBack(ByVal sender As Object, ByVal e As DCopy9.CYRIBEXFile.CYRIBEXFileFolderListEventArgs)
             Try
                 If Me.BlnCls_StopDeleteFolder = False Then
-                    Dim Cls_DEA As New NSDFile.NSDDeleteFolder.NSDDeleteFolderEventArgs(e.AddPath, DCopy9.NSDFile.NSDDeleteFolder.NSDDeleteFolder_EndStyle.Running)
+                    Dim Cls_DEA As New CYRIBEXFile.CYRIBEXDeleteFolder.CYRIBEXDeleteFolderEventArgs(e.AddPath, DCopy9.CYRIBEXFile.CYRIBEXDeleteFolder.CYRIBEXDeleteFolder_EndStyle.Running)
                     ' Handlers always get Nothing as sender, and the path is in DeleteName.
                     RaiseEvent Event_DeleteFolderOneFile(Nothing, Cls_DEA)
                     ' A handler that sets DeleteStop leaves this item in place and stops the
@@ -74,7 +74,7 @@ Partial Public Class NSDFile
                     If Cls_DEA.DeleteStop = True Then
                         e.SearchStop = True
                         Me.BlnCls_StopDeleteFolder = True
-                        IntCls_EndStyle = NSDFile.NSDDeleteFolder.NSDDeleteFolder_EndStyle.UserStop
+                        IntCls_EndStyle = CYRIBEXFile.CYRIBEXDeleteFolder.CYRIBEXDeleteFolder_EndStyle.UserStop
                     Else
                         ' A failed delete is swallowed, so the walk goes on with the file left
                         ' behind.
@@ -83,21 +83,21 @@ Partial Public Class NSDFile
                     Cls_DEA = Nothing
                 Else
                     e.SearchStop = True
-                    IntCls_EndStyle = NSDFile.NSDDeleteFolder.NSDDeleteFolder_EndStyle.UserStop
+                    IntCls_EndStyle = CYRIBEXFile.CYRIBEXDeleteFolder.CYRIBEXDeleteFolder_EndStyle.UserStop
                 End If
             Catch ex As Exception
             End Try
         End Sub
 
-        Private Sub DeleteFolder_OneAllFolderCallBack(ByVal sender As Object, ByVal e As DCopy9.NSDFile.NSDFileFolderListEventArgs)
+        Private Sub DeleteFolder_OneAllFolderCallBack(ByVal sender As Object, ByVal e As DCopy9.CYRIBEXFile.CYRIBEXFileFolderListEventArgs)
             Try
                 If Me.BlnCls_StopDeleteFolder = False Then
-                    Dim Cls_DEA As New NSDFile.NSDDeleteFolder.NSDDeleteFolderEventArgs(e.AddPath, DCopy9.NSDFile.NSDDeleteFolder.NSDDeleteFolder_EndStyle.Running)
+                    Dim Cls_DEA As New CYRIBEXFile.CYRIBEXDeleteFolder.CYRIBEXDeleteFolderEventArgs(e.AddPath, DCopy9.CYRIBEXFile.CYRIBEXDeleteFolder.CYRIBEXDeleteFolder_EndStyle.Running)
                     RaiseEvent Event_DeleteFolderOneFolder(Nothing, Cls_DEA)
                     If Cls_DEA.DeleteStop = True Then
                         e.SearchStop = True
                         Me.BlnCls_StopDeleteFolder = True
-                        IntCls_EndStyle = NSDFile.NSDDeleteFolder.NSDDeleteFolder_EndStyle.UserStop
+                        IntCls_EndStyle = CYRIBEXFile.CYRIBEXDeleteFolder.CYRIBEXDeleteFolder_EndStyle.UserStop
                     Else
                         Dim BlnLc_Delete As Boolean = True
                         ' With root delete off, the root folder itself is kept. The match ignores
@@ -125,17 +125,17 @@ Partial Public Class NSDFile
                     Cls_DEA = Nothing
                 Else
                     e.SearchStop = True
-                    IntCls_EndStyle = NSDFile.NSDDeleteFolder.NSDDeleteFolder_EndStyle.UserStop
+                    IntCls_EndStyle = CYRIBEXFile.CYRIBEXDeleteFolder.CYRIBEXDeleteFolder_EndStyle.UserStop
                 End If
             Catch ex As Exception
             End Try
         End Sub
 
-        Private Sub DeleteFolder_EndCallBack(ByVal sender As Object, ByVal e As DCopy9.NSDFile.NSDFileFolderListEventArgs)
+        Private Sub DeleteFolder_EndCallBack(ByVal sender As Object, ByVal e As DCopy9.CYRIBEXFile.CYRIBEXFileFolderListEventArgs)
             Try
                 ' The end event has no path. It carries the final style and whether a stop was
                 ' requested.
-                Dim Cls_DEA As New NSDFile.NSDDeleteFolder.NSDDeleteFolderEventArgs(Nothing, IntCls_EndStyle)
+                Dim Cls_DEA As New CYRIBEXFile.CYRIBEXDeleteFolder.CYRIBEXDeleteFolderEventArgs(Nothing, IntCls_EndStyle)
                 Cls_DEA.DeleteStop = Me.BlnCls_StopDeleteFolder
                 RaiseEvent Event_DeleteFolderEnd(Nothing, Cls_DEA)
                 Cls_DEA = Nothing
@@ -153,7 +153,7 @@ Partial Public Class NSDFile
         ''' Running goes with every per-file and per-folder event, and the end event carries the
         ''' final style.
         ''' </summary>
-        Public Enum NSDDeleteFolder_EndStyle As Integer
+        Public Enum CYRIBEXDeleteFolder_EndStyle As Integer
             NoErr = 0
             Running = 1
             ErrStop = 2
@@ -162,7 +162,7 @@ Partial Public Class NSDFile
             NotDeleteFolder = 6
         End Enum
 
-        Public Class NSDDeleteFolderEventArgs
+        Public Class CYRIBEXDeleteFolderEventArgs
             Inherits EventArgs
 
             Private Bln_Stop As Boolean = False
@@ -172,7 +172,7 @@ Partial Public Class NSDFile
             ''' </summary>
             Private IntCls_EndStyle As Integer = Nothing
 
-            Public Sub New(ByVal StrVal_DeleteName As String, ByVal IntVal_EndStyle As NSDDeleteFolder_EndStyle)
+            Public Sub New(ByVal StrVal_DeleteName As String, ByVal IntVal_EndStyle As CYRIBEXDeleteFolder_EndStyle)
                 Try
                     StrCls_DeletePath = StrVal_DeleteName
                     IntCls_EndStyle = IntVal_EndStyle
@@ -185,7 +185,7 @@ Partial Public Class NSDFile
                 End Get
             End Property
 
-            Public ReadOnly Property EndStyle As NSDDeleteFolder_EndStyle
+            Public ReadOnly Property EndStyle As CYRIBEXDeleteFolder_EndStyle
                 Get
                     Return IntCls_EndStyle
                 End Get
@@ -203,10 +203,10 @@ Partial Public Class NSDFile
             End Property
         End Class
 
-        Public Delegate Sub DeleteFolderEventHandler(ByVal sender As Object, ByVal e As NSDFile.NSDDeleteFolder.NSDDeleteFolderEventArgs)
+        Public Delegate Sub DeleteFolderEventHandler(ByVal sender As Object, ByVal e As CYRIBEXFile.CYRIBEXDeleteFolder.CYRIBEXDeleteFolderEventArgs)
     End Class
 
-    Public Class NSDFileComparerEventArgs
+    Public Class CYRIBEXFileComparerEventArgs
         Inherits EventArgs
 
         Private BlnCls_Stop As Boolean = False
@@ -254,11 +254,10 @@ Partial Public Class NSDFile
         End Property
     End Class
 
-    Partial Public Class NSDTextFile
+    Partial Public Class CYRIBEXTextFile
         Implements System.IDisposable
 
-        Private Cls_File As New NSDFile
-        Private Cls_Sw As IO.StreamWriter = Nothing
+        Private Cls_File As New CYRIBEXFile
         Private BlnCls_StreamOpen As Boolean = False
         Private Cls_WFs As IO.FileStream = Nothing
         Private StrCls_FileName As String = Nothing

@@ -3,12 +3,12 @@ Imports Microsoft.Win32.SafeHandles
 Imports System.Security.Cryptography
 Imports System.Runtime.InteropServices
 
-Partial Public Class NSDFile
+Partial Public Class CYRIBEXFile
     Implements IDisposable
 
 #Region "列挙型・型など"
 
-    Public Enum NSD_DISPCONTROL_FILECOUNT_STYLE
+    Public Enum CYRIBEX_DISPCONTROL_FILECOUNT_STYLE
         CopyFileCount = 0
         ErrFileCount = 1
         SkipFileCount = 2
@@ -19,7 +19,7 @@ Partial Public Class NSDFile
     ''' デバイスタイプ(WIN32対応)
     ''' </summary>
     ''' <remarks>Win32のDRIVE_TYPEには一対一で対応する</remarks>
-    Public Enum NSD_DRIVE_TYPE
+    Public Enum CYRIBEX_DRIVE_TYPE
         ''' <summary>
         ''' These values run from 0 to 6 in the same order as the Win32 drive type results, so a
         ''' result can be cast directly.
@@ -33,7 +33,7 @@ Partial Public Class NSDFile
         Ram = 6
     End Enum
 
-    Public Enum NSD_BOM_Style As Integer
+    Public Enum CYRIBEX_BOM_Style As Integer
         ''' <summary>
         ''' BOMを付加する
         ''' </summary>
@@ -52,7 +52,7 @@ Partial Public Class NSDFile
         CheckAndNewSet_BOM = 3
     End Enum
 
-    Public Enum NSD_DISPCONTROL_COUNT_INFO_STYLE As Integer
+    Public Enum CYRIBEX_DISPCONTROL_COUNT_INFO_STYLE As Integer
         FileCountBeforeName = 1
 
     End Enum
@@ -60,19 +60,19 @@ Partial Public Class NSDFile
     ''' <summary>
     ''' 数表示コントロールの動作種別を指す列挙
     ''' </summary>
-    Public Enum NSD_DispControl_ControlKind As Integer
+    Public Enum CYRIBEX_DispControl_ControlKind As Integer
         NotSelect = 0
         SelectCopyFile = 1
         SelectCopyFolder = 2
 
     End Enum
 
-    Public Enum NSD_DispControl_Style As Integer
+    Public Enum CYRIBEX_DispControl_Style As Integer
         ProgressBar = 0
         ChangeText = 1
     End Enum
 
-    Public Enum NSD_DispControl_TextStyle As Integer
+    Public Enum CYRIBEX_DispControl_TextStyle As Integer
 
         ''ファイルコピー時に使われるNSDDispControlのテキストスタイル指定
         CopyFile_NotText = 0
@@ -113,7 +113,7 @@ Partial Public Class NSDFile
     ''' フォルダのアイコン取得関数。ForderIconプロパティにフォルダアイコンが格納されます。
     ''' </summary>
     ''' <remarks></remarks>
-    Public Class NSDFileFolderIcon
+    Public Class CYRIBEXFileFolderIcon
         Implements IDisposable
 
         ''' <summary>
@@ -204,7 +204,7 @@ Partial Public Class NSDFile
                                                                                                           ByVal fIcon As Integer, _
                                                                                                           ByVal dwVer As Integer) As IntPtr
 
-        Public Enum NSD_CSIDL As Integer
+        Public Enum CYRIBEX_CSIDL As Integer
             DESKTOP = 0
             INTERNET = 1
             PROGRAMS = 2
@@ -251,7 +251,7 @@ Partial Public Class NSDFile
             ADMINTOOLS = &H30
             CONNECTIONS = &H31
         End Enum
-        Public Enum NSD_RT As Integer
+        Public Enum CYRIBEX_RT As Integer
             RT_CURSOR = 1
             RT_BITMAP = 2
             RT_ICON = 3
@@ -278,7 +278,7 @@ Partial Public Class NSDFile
             RT_MANIFEST = 24
         End Enum
 
-        Public Enum NSD_ILD As Integer
+        Public Enum CYRIBEX_ILD As Integer
             NORMAL = &H0
             TRANSPARENT = &H1
             BLEND25 = &H2
@@ -297,7 +297,7 @@ Partial Public Class NSDFile
         ''' アイコン取得時に使用するSHGetFileInfoの引数列挙。詳細はMSDNサイト参照。
         ''' </summary>
         ''' <remarks></remarks>
-        Public Enum NSD_SHGFI As Integer
+        Public Enum CYRIBEX_SHGFI As Integer
             ICON = &H100&
             ''' <summary>
             ''' LARGEICON is 0, so Or-ing it in changes nothing. A large icon is what you get
@@ -328,7 +328,7 @@ Partial Public Class NSDFile
         ''' This object is shared between NSDExtractIcon and MyEnumResNameProc through a GCHandle.
         ''' It records either an ID (IsID) or a Name for the group icon that was found.
         ''' </summary>
-        Public Class NSD_ExtractIconData
+        Public Class CYRIBEX_ExtractIconData
             Public Index As Integer = 0
             Public NowPos As Integer = 0
             Public Found As Boolean = False
@@ -533,7 +533,7 @@ Partial Public Class NSDFile
                     Dim shfi As SHFILEINFO
                     shfi = New SHFILEINFO()
                     Dim flags As Integer
-                    flags = (NSD_SHGFI.ICON Or NSD_SHGFI.SMALLICON Or NSD_SHGFI.DISPLAYNAME Or NSD_SHGFI.TYPENAME)
+                    flags = (CYRIBEX_SHGFI.ICON Or CYRIBEX_SHGFI.SMALLICON Or CYRIBEX_SHGFI.DISPLAYNAME Or CYRIBEX_SHGFI.TYPENAME)
 
                     ' The size passed is the marshaled size of SHFILEINFO, including the 260- and
                     ' 80-character buffers. A non-zero result means success.
@@ -566,7 +566,7 @@ Partial Public Class NSDFile
                                 '実ファイルのリソースから取得するべきアイコンである場合
                                 'リソースファイルからアイコンを取得する
                                 Const EXTRACT_ICON_SMALL As Boolean = True
-                                IntPtr_hIconSource = NSDExtractIcon(StrVal_FullPath, IntVal_GetIconInfo, EXTRACT_ICON_SMALL)
+                                IntPtr_hIconSource = CYRIBEXExtractIcon(StrVal_FullPath, IntVal_GetIconInfo, EXTRACT_ICON_SMALL)
                                 ' If the resource path yields no icon, the icon already fetched
                                 ' from the shell is used, so a valid shfi.hIcon always produces a
                                 ' result.
@@ -591,7 +591,7 @@ Partial Public Class NSDFile
                             Dim shfi_sil As SHFILEINFO
                             shfi_sil = New SHFILEINFO()
                             Dim sil_flags As Integer
-                            sil_flags = (NSD_SHGFI.ICON Or NSD_SHGFI.SMALLICON)
+                            sil_flags = (CYRIBEX_SHGFI.ICON Or CYRIBEX_SHGFI.SMALLICON)
 
                             If Not SHGetFileInfo(StrVal_FullPath, 0, shfi_sil, CType(System.Runtime.InteropServices.Marshal.SizeOf(shfi_sil), UInteger), CType(sil_flags, UInteger)).Equals(IntPtr.Zero) Then
                                 If Not shfi_sil.hIcon = CType(0, IntPtr) Then
@@ -623,10 +623,10 @@ Partial Public Class NSDFile
                 ' allocated. That handle is freed as soon as EnumResourceNames returns, so this
                 ' callback is only valid while that call is running.
                 Dim gch As GCHandle = GCHandle.FromIntPtr(lParam)
-                Dim idata As NSDFileFolderIcon.NSD_ExtractIconData = Nothing
+                Dim idata As CYRIBEXFileFolderIcon.CYRIBEX_ExtractIconData = Nothing
 
 
-                idata = DirectCast(gch.Target, NSDFileFolderIcon.NSD_ExtractIconData)
+                idata = DirectCast(gch.Target, CYRIBEXFileFolderIcon.CYRIBEX_ExtractIconData)
                 If idata.NowPos = idata.Index Then
                     idata.Found = True
                     ' A resource name whose upper 16 bits are zero is an integer ID held in the
@@ -656,14 +656,14 @@ Partial Public Class NSDFile
             Return True
         End Function
 
-        Private Function NSDExtractIcon(ByVal StrVal_PathName As String, _
+        Private Function CYRIBEXExtractIcon(ByVal StrVal_PathName As String, _
                                          ByVal IndexOrID As Integer, _
                                          ByVal BlnVal_SmallIcon As Boolean) As IntPtr
 
             Dim retIcon As IntPtr = IntPtr.Zero
 
             Dim dllInst As IntPtr = IntPtr.Zero
-            Dim idata As NSD_ExtractIconData = Nothing
+            Dim idata As CYRIBEX_ExtractIconData = Nothing
             Dim gch As GCHandle = Nothing
             Dim res As IntPtr = IntPtr.Zero
             Dim resIcon As IntPtr = IntPtr.Zero
@@ -678,7 +678,7 @@ Partial Public Class NSDFile
                 ' resources and none of its code runs. The Finally block frees it on every path.
                 dllInst = LoadLibraryEx(StrVal_PathName, IntPtr.Zero, &HA)
                 If dllInst <> System.IntPtr.Zero Then
-                    idata = New NSD_ExtractIconData()
+                    idata = New CYRIBEX_ExtractIconData()
                     ' A negative value selects by resource ID, so -5 looks up ID 5. Zero and
                     ' positive values are zero-based positions among the RT_GROUP_ICON entries.
                     If IndexOrID < 0 Then
@@ -700,7 +700,7 @@ Partial Public Class NSDFile
                             ' enumeration throws.
                             gch = GCHandle.Alloc(idata)
                             EnumResourceNames(dllInst, _
-                                              CType(NSD_RT.RT_GROUP_ICON, IntPtr), _
+                                              CType(CYRIBEX_RT.RT_GROUP_ICON, IntPtr), _
                                                New EnumResNameProc(AddressOf MyEnumResNameProc), _
                                                CType(gch, IntPtr))
                         Catch ex As Exception
@@ -720,11 +720,11 @@ Partial Public Class NSDFile
                     If idata.IsID Then
                         res = FindResource(dllInst, _
                                             CType(idata.ID, IntPtr), _
-                                            CType(NSD_RT.RT_GROUP_ICON, IntPtr))
+                                            CType(CYRIBEX_RT.RT_GROUP_ICON, IntPtr))
                     Else
                         res = FindResource(dllInst, _
                                             idata.Name, _
-                                            CType(NSD_RT.RT_GROUP_ICON, IntPtr))
+                                            CType(CYRIBEX_RT.RT_GROUP_ICON, IntPtr))
                     End If
                     If Not res.Equals(IntPtr.Zero) Then
                         hres = LoadResource(dllInst, res)
@@ -746,7 +746,7 @@ Partial Public Class NSDFile
                             If Not idata.ID = 0 Then
                                 resIcon = FindResource(dllInst, _
                                                 CType(idata.ID, IntPtr), _
-                                                CType(NSDFileFolderIcon.NSD_RT.RT_ICON, IntPtr))
+                                                CType(CYRIBEXFileFolderIcon.CYRIBEX_RT.RT_ICON, IntPtr))
                                 himg = LockResource(LoadResource(dllInst, resIcon))
                                 ' CreateIconFromResource takes 1 for icon and &H30000 as the
                                 ' format version. It builds a new icon from the bits, which has to
@@ -801,14 +801,14 @@ Partial Public Class NSDFile
     ''' <summary>
     ''' These are the low and high 32-bit halves of a 64-bit FILETIME, in that order.
     ''' </summary>
-    Public Structure NSD_FILETIME
+    Public Structure CYRIBEX_FILETIME
         Public dwLowDateTime As Integer
         Public dwHighDateTime As Integer
 
     End Structure
 
 
-    Public Enum NSD_FILECOPY_ERROR_STYLE As Integer
+    Public Enum CYRIBEX_FILECOPY_ERROR_STYLE As Integer
         ''' <summary>
         ''' -1 means no error, which keeps it apart from the copy-stage values 0 and 1.
         ''' </summary>
@@ -819,9 +819,9 @@ Partial Public Class NSDFile
 
 #End Region
 
-    Public Delegate Sub FileListEventHandler(ByVal sender As Object, ByVal e As NSDFileFolderListEventArgs)
-    Public Delegate Sub FileFolderCountEventHandler(ByVal sender As Object, ByVal e As NSDFileFolderCountEventArgs)
-    Public Delegate Sub FileComparerEventHandler(ByVal sender As Object, ByVal e As NSDFileComparerEventArgs)
-    Public Delegate Function GetFileListAll(ByVal ClsVal_FileGetInfo As NSDFile.FILE_GET_INFO, ByVal StrVal_Path As String) As Boolean
-    Public Delegate Function GetFolderListAll(ByVal ClsVal_FileGetInfo As NSDFile.FILE_GET_INFO, ByVal StrVal_Path As String, ByVal StrVal_RootPath As String) As Boolean
+    Public Delegate Sub FileListEventHandler(ByVal sender As Object, ByVal e As CYRIBEXFileFolderListEventArgs)
+    Public Delegate Sub FileFolderCountEventHandler(ByVal sender As Object, ByVal e As CYRIBEXFileFolderCountEventArgs)
+    Public Delegate Sub FileComparerEventHandler(ByVal sender As Object, ByVal e As CYRIBEXFileComparerEventArgs)
+    Public Delegate Function GetFileListAll(ByVal ClsVal_FileGetInfo As CYRIBEXFile.FILE_GET_INFO, ByVal StrVal_Path As String) As Boolean
+    Public Delegate Function GetFolderListAll(ByVal ClsVal_FileGetInfo As CYRIBEXFile.FILE_GET_INFO, ByVal StrVal_Path As String, ByVal StrVal_RootPath As String) As Boolean
 End Class

@@ -7,7 +7,7 @@ Imports System.Runtime.InteropServices 'Add 2023/09/14
 Imports System.Threading 'Add 2023/09/14
 Imports System.Management
 
-Partial Public Class NSDFile
+Partial Public Class CYRIBEXFile
 	Implements IDisposable
 
 	Private StrCls_SearchPatterndelimiter As String = "|" 'Add 2023/05/01
@@ -15,7 +15,7 @@ Partial Public Class NSDFile
 	''' The Win32 failure value for CreateFileW and FindFirstFileW handles, compared as IntPtr.
 	''' </summary>
 	Private Const INVALID_HANDLE_VALUE As Integer = -1
-	Private Cls_DriveInfo As NSDDriveInfo = Nothing
+	Private Cls_DriveInfo As CYRIBEXDriveInfo = Nothing
 	Private BlnCls_SetSubFolderCheckCount As Boolean = False '2023/01/15 add
 	Private IntCls_SubFolderCheckCount As Integer = 0 '2023/01/15 add
 	Private BlnCls_UseMAXPATH As Boolean = True ' Add 2023/09/14
@@ -25,38 +25,16 @@ Partial Public Class NSDFile
 	Private StrCls_ApiAddPath As String = Path.DirectorySeparatorChar & Path.DirectorySeparatorChar & _
 	"?" & Path.DirectorySeparatorChar
 
-	Public Cls_FileInfo As ArrayList
-	Public Cls_SFileInfo As SortedList
 	Public Cls_GetFileListAr As IAsyncResult = Nothing
 	Public IntCls_StringComparison As StringComparison = StringComparison.Ordinal
-	Public BlnCls_GetFileList_SelectFileSize As Boolean = False
-	Public IntCls_GetFileList_SelectFileSize_Style As Integer = 0
 	Public IntCls_GetFileList_SelectFileSize_Size As Integer = 1024
-	Public BlnCls_GetFileList_GetDate As Boolean = False
-	Public IntCls_GetFileList_GetDate_Kind As Integer = 0
-	Public IntCls_GetFileList_GetDate_Style As Integer = 0
 	Public IntCls_GetFileList_GetDate_Style_Month As Integer = 1
 	Public IntCls_GetFileList_GetDate_Style_Day As Integer = 1
 	Public DateCls_GetFileList_GetDate_Style_StartYMD As Date = Date.Today
 	Public DateCls_GetFileList_GetDate_Style_EndYMD As Date = Date.Today
-	Public ObjCls_Sender As Object = Nothing
-	Private IntCls_GetFileListRun As NSD_File_Run_Style = NSD_File_Run_Style.NotRunning
-	Private IntCls_GetFileList_SortStyle As NSD_FileList_Sort_Style = NSD_FileList_Sort_Style.UnKnown
-	Private IntCls_GetFileList_SortType As NSD_FILE_SEARCH_DATA_INFO.NSD_FILE_SEARCH_SORT_STYLE = NSD_FILE_SEARCH_DATA_INFO.NSD_FILE_SEARCH_SORT_STYLE.FullPathName
-	Private BlnCls_StopGetFileList As Boolean = False
-	Public Event Event_GetFileListOneAdd As FileListEventHandler
-	Public Event Event_GetFileListOneFolderEnd As FileListEventHandler
-	Public Event Event_GetFileListOneAllFolderEnd As FileListEventHandler
-	Public Event Event_GetFileListEnd As FileListEventHandler
-	Private IntCls_Instance_Event_GetFileListOneAdd As FileListEventHandler = Nothing
-	Private IntCls_Instance_Event_GetFileListOneFolderEnd As FileListEventHandler = Nothing
-	Private IntCls_Instance_Event_GetFileListOneAllFolderEnd As FileListEventHandler = Nothing
-	Private IntCls_Instance_Event_GetFileListEnd As FileListEventHandler = Nothing
 
-	Public Cls_FolderInfo As ArrayList
-	Public Cls_SFolderInfo As SortedList
-	Private IntCls_GetFolderList_SortStyle As NSD_FolderList_Sort_Style = NSD_FolderList_Sort_Style.UnKnown
-	Private IntCls_GetFolderList_SortType As NSD_FILE_SEARCH_DATA_INFO.NSD_FILE_SEARCH_SORT_STYLE = NSD_FILE_SEARCH_DATA_INFO.NSD_FILE_SEARCH_SORT_STYLE.FullPathName
+	Private IntCls_GetFolderList_SortStyle As CYRIBEX_FolderList_Sort_Style = CYRIBEX_FolderList_Sort_Style.UnKnown
+	Private IntCls_GetFolderList_SortType As CYRIBEX_FILE_SEARCH_DATA_INFO.CYRIBEX_FILE_SEARCH_SORT_STYLE = CYRIBEX_FILE_SEARCH_DATA_INFO.CYRIBEX_FILE_SEARCH_SORT_STYLE.FullPathName
 	Private BlnCls_GetFolderList_SubFolderClassNoCheck As Boolean = False
 	Private IntCls_GetFolderList_SubFolderClassNo As Integer = 0
 	Private IntCls_GetFolderListRun As Integer = 0
@@ -68,7 +46,7 @@ Partial Public Class NSDFile
 	Private IntCls_Instance_Event_GetFolderListEnd As FileListEventHandler = Nothing
 	Private IntCls_Instance_Event_OneSearchFile As FileListEventHandler = Nothing
 
-	Private IntCls_GetFileFolderCountRun As NSD_File_Run_Style = NSD_File_Run_Style.NotRunning
+	Private IntCls_GetFileFolderCountRun As CYRIBEX_File_Run_Style = CYRIBEX_File_Run_Style.NotRunning
 	Private BlnCls_StopGetFileFolderCount As Boolean = False
 	Private StrCls_SearchPatterndelimiter_FileFolderCount As String = "|"
 	Public IntCls_GetFileFolderCount_FileCount As Integer
@@ -89,26 +67,7 @@ Partial Public Class NSDFile
 	Private Shared Function memcmp(ByVal b1 As Byte(), ByVal b2 As Byte(), ByVal count As UIntPtr) As Integer
 	End Function
 
-	Private Declare Auto Function CreateFileW Lib "kernel32.dll" ( _
-		ByVal lpFileName As String, _
-		ByVal dwDesiredAccess As Integer, _
-		ByVal dwShareMode As Integer, _
-		ByRef lpSecurityAttributes As NSD_SECURITY_ATTRIBUTES, _
-		ByVal dwCreationDisposition As Integer, _
-		ByVal dwFlagsAndAttributes As Integer, _
-		ByVal hTemplateFile As IntPtr) As IntPtr
 
-	''' <summary>
-	''' This overload takes IntPtr so that IntPtr.Zero can pass no security attributes.
-	''' </summary>
-	Private Declare Auto Function CreateFileW Lib "kernel32.dll" ( _
-		ByVal lpFileName As String, _
-		ByVal dwDesiredAccess As Integer, _
-		ByVal dwShareMode As Integer, _
-		ByVal lpSecurityAttributes As IntPtr, _
-		ByVal dwCreationDisposition As Integer, _
-		ByVal dwFlagsAndAttributes As Integer, _
-		ByVal hTemplateFile As IntPtr) As IntPtr
 
 	Private Declare Auto Function ReadFile Lib "kernel32.dll" ( _
 		ByVal hFile As IntPtr, _
@@ -117,20 +76,7 @@ Partial Public Class NSDFile
 		ByRef lpNumberOfBytesRead As Integer, _
 		ByVal lpOverlapped As IntPtr) As Boolean
 
-	Private Declare Unicode Function SetFileTime Lib "kernel32.dll" ( _
-		ByVal hFile As IntPtr, _
-		ByVal lpCreationTime As NSD_FILETIME, _
-		ByVal lpLastAccessTime As NSD_FILETIME, _
-		ByVal lpLastWriteTime As NSD_FILETIME) As Boolean
 
-	''' <summary>
-	''' This overload takes IntPtr so that IntPtr.Zero leaves that time unchanged.
-	''' </summary>
-	Private Declare Unicode Function SetFileTime Lib "kernel32.dll" ( _
-		ByVal hFile As IntPtr, _
-		ByVal lpCreationTime As IntPtr, _
-		ByVal lpLastAccessTime As IntPtr, _
-		ByVal lpLastWriteTime As IntPtr) As Boolean
 
 	''' <summary>
 	''' Returns the low 32 bits of the size; the high 32 bits come back in lpFileSizeHigh.
@@ -145,11 +91,7 @@ Partial Public Class NSDFile
 	Private Declare Unicode Function RemoveDirectoryW Lib "kernel32.dll" ( _
 		ByVal lpFileName As String) As Integer
 
-	Private Declare Unicode Function CloseHandle Lib "kernel32.dll" ( _
-		ByVal hObject As IntPtr) As Boolean
 
-	Private Declare Unicode Function FindClose Lib "kernel32.dll" ( _
-		ByVal hFindFile As IntPtr) As Boolean
 
 	Private Declare Unicode Function GetFileAttributesW Lib "kernel32.dll" ( _
 		ByVal fileName As String) As Integer
@@ -160,14 +102,8 @@ Partial Public Class NSDFile
 
 	Private Declare Unicode Function CreateDirectoryW Lib "kernel32.dll" ( _
 		ByVal lpPathName As String, _
-		ByRef lpSecurityAttributes As NSD_SECURITY_ATTRIBUTES) As Integer
+		ByRef lpSecurityAttributes As CYRIBEX_SECURITY_ATTRIBUTES) As Integer
 
-	''' <summary>
-	''' Same low and high split as GetFileSize, for the size on disk.
-	''' </summary>
-	Private Declare Unicode Function GetCompressedFileSizeW Lib "kernel32.dll" ( _
-		ByVal lpFileName As String, _
-		ByRef lpFileSizeHigh As Integer) As Integer
 
 	Private Declare Auto Function GetPrivateProfileString Lib "kernel32" ( _
 		<MarshalAs(UnmanagedType.LPTStr)> ByVal lpApplicationName As String, _
@@ -223,7 +159,7 @@ Partial Public Class NSDFile
 					RemoveHandler_Event_GetFileListEnd()
 					Exit Do
 				End If
-				If IsGetFileRunning <> NSD_File_Run_Style.Running Then
+				If IsGetFileRunning <> CYRIBEX_File_Run_Style.Running Then
 					Exit Do
 				End If
 				StopGetFileList = True
@@ -250,7 +186,7 @@ Partial Public Class NSDFile
 					RemoveHandler_Event_OneSearchFile()
 					Exit Do
 				End If
-				If IsGetFolderRunning <> NSD_File_Run_Style.Running Then
+				If IsGetFolderRunning <> CYRIBEX_File_Run_Style.Running Then
 					Exit Do
 				End If
 				StopGetFolderList = True
@@ -263,11 +199,11 @@ Partial Public Class NSDFile
 	End Sub
 '2023/07/22 Add Ed
 
-	Public Property DriveInfo As NSDDriveInfo
+	Public Property DriveInfo As CYRIBEXDriveInfo
 		Get
 			Return Cls_DriveInfo
 		End Get
-		Set(value As NSDDriveInfo)
+		Set(value As CYRIBEXDriveInfo)
 			Cls_DriveInfo = value
 		End Set
 	End Property

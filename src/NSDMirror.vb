@@ -5,12 +5,12 @@
 '   フォルダあるいはファイルをまとめてコピーするクラス
 '
 
-Public Class NSDMirror
+Public Class CYRIBEXMirror
     Implements IDisposable
 
     '変数
-    Private Cls_NSDFile As NSDFile = Nothing
-    Private Cls_MirrorInfo As NSD_MIRROR_INFO = Nothing
+    Private Cls_NSDFile As CYRIBEXFile = Nothing
+    Private Cls_MirrorInfo As CYRIBEX_MIRROR_INFO = Nothing
     Private Cls_FolderList As ArrayList = Nothing   'フォルダリスト
     Private BlnCls_Stop As Boolean = False          '中止
     Private BlnCls_SubFolder As Boolean = True      'サブフォルダ設定
@@ -20,7 +20,7 @@ Public Class NSDMirror
     ''' <summary>
     ''' ノード種別
     ''' </summary>
-    Public Enum NSD_SOURCE_STYLE
+    Public Enum CYRIBEX_SOURCE_STYLE
         STYLE_UNKNOWN = -1          '不明
         STYLE_SOURCE = 0            'ソース
         STYLE_DESTINATION = 1       '宛先
@@ -28,7 +28,7 @@ Public Class NSDMirror
     ''' <summary>
     ''' ファイルかフォルダか
     ''' </summary>
-    Public Enum NSD_MIRROR_FILEFOLDER_STYLE
+    Public Enum CYRIBEX_MIRROR_FILEFOLDER_STYLE
         STYLE_FOLDER = 2
         STYLE_FILE = 1
     End Enum
@@ -39,24 +39,24 @@ Public Class NSDMirror
     ''' One file or folder in the tree. A folder item owns its child arrays, and Dispose walks them,
     ''' so disposing a folder item disposes its whole subtree.
     ''' </summary>
-    Public Class NSD_MIRROR_INFO_ITEM
+    Public Class CYRIBEX_MIRROR_INFO_ITEM
         Implements IDisposable
 
-        Public Int_FileOrFolder As NSD_MIRROR_FILEFOLDER_STYLE = NSD_MIRROR_FILEFOLDER_STYLE.STYLE_FILE            'ファイルかフォルダか
+        Public Int_FileOrFolder As CYRIBEX_MIRROR_FILEFOLDER_STYLE = CYRIBEX_MIRROR_FILEFOLDER_STYLE.STYLE_FILE            'ファイルかフォルダか
         Public Date_MirrorDay As DateTime                                                                        'ミラーした日
-        Public Cls_SourceDetails As NSD_MIRROR_DETAILS_INFO_ITEM                              'ソースの詳細
-        Public Cls_DestinationDetails As NSD_MIRROR_DETAILS_INFO_ITEM                         '宛先の詳細
+        Public Cls_SourceDetails As CYRIBEX_MIRROR_DETAILS_INFO_ITEM                              'ソースの詳細
+        Public Cls_DestinationDetails As CYRIBEX_MIRROR_DETAILS_INFO_ITEM                         '宛先の詳細
         Public Str_Name As String = Nothing                                                         '名称
         Public Str_FullPath As String = Nothing                                                     '元フルパス
         Public Str_DestinationPath As String = Nothing                                              'コピー後のフルパス
-        Public Int_SourceStyle As NSD_SOURCE_STYLE = NSD_SOURCE_STYLE.STYLE_UNKNOWN                '種別
+        Public Int_SourceStyle As CYRIBEX_SOURCE_STYLE = CYRIBEX_SOURCE_STYLE.STYLE_UNKNOWN                '種別
         Public Obj_Object As Object = Nothing
 
         'このフォルダ直下のサブフォルダ
-        Public Cls_UnderInfo() As NSD_MIRROR_INFO_ITEM = Nothing
+        Public Cls_UnderInfo() As CYRIBEX_MIRROR_INFO_ITEM = Nothing
 
         'このフォルダ直下のファイル
-        Public Cls_FileInfo() As NSD_MIRROR_INFO_ITEM = Nothing
+        Public Cls_FileInfo() As CYRIBEX_MIRROR_INFO_ITEM = Nothing
 
         'デストラクタ
         Public Sub Dispose() Implements IDisposable.Dispose
@@ -102,7 +102,7 @@ Public Class NSDMirror
     ''' Cls_SourceDetails and Cls_DestinationDetails stays Nothing. Bln_DataOk is set True whenever
     ''' a scan fills it, and Int64_Size is 0 for folders.
     ''' </summary>
-    Public Class NSD_MIRROR_DETAILS_INFO_ITEM
+    Public Class CYRIBEX_MIRROR_DETAILS_INFO_ITEM
         Implements IDisposable
 
         Public Bln_DataOk As Boolean = False            '使われているか
@@ -123,16 +123,16 @@ Public Class NSDMirror
         End Sub
 
     End Class
-    Public Class NSD_MIRROR_INFO
+    Public Class CYRIBEX_MIRROR_INFO
         Implements IDisposable
 
         Public Str_DriveName As String = Nothing        'ドライブ名
         Public Str_RootFolder As String = Nothing       '開始フォルダ
 
         'フォルダ
-        Public Cls_FolderInfo() As NSD_MIRROR_INFO_ITEM = Nothing
+        Public Cls_FolderInfo() As CYRIBEX_MIRROR_INFO_ITEM = Nothing
         'ファイル
-        Public Cls_FileInfo() As NSD_MIRROR_INFO_ITEM = Nothing
+        Public Cls_FileInfo() As CYRIBEX_MIRROR_INFO_ITEM = Nothing
 
         'デストラクタ
         Public Sub Dispose() Implements IDisposable.Dispose
@@ -167,7 +167,7 @@ Public Class NSDMirror
     ''' Entry in FolderList: the source and destination paths of one recorded folder, with
     ''' Obj_Object pointing at its tree item.
     ''' </summary>
-    Public Class NSD_MIRROR_FOLDER_INFO
+    Public Class CYRIBEX_MIRROR_FOLDER_INFO
         Public Str_SourcePath As String = Nothing
         Public Str_DestinationPath As String = Nothing
         Public Obj_Object As Object = Nothing
@@ -176,7 +176,7 @@ Public Class NSDMirror
     ''' <summary>
     ''' Set MirrorStop in a handler to end the scan.
     ''' </summary>
-    Public Class NSDMirrorEventArgs
+    Public Class CYRIBEXMirrorEventArgs
         Inherits EventArgs
         Private BlnCls_Stop As Boolean = False
         Public Property MirrorStop As Boolean
@@ -191,8 +191,8 @@ Public Class NSDMirror
 #End Region
 
 #Region "イベント"
-    Public Delegate Sub SetOneFolderFileInfoEventHandler(sender As Object, ByRef e As NSDMirror.NSDMirrorEventArgs)
-    Public Delegate Sub SetOneFolderInfoEventHandler(sender As Object, ByRef e As NSDMirror.NSDMirrorEventArgs)
+    Public Delegate Sub SetOneFolderFileInfoEventHandler(sender As Object, ByRef e As CYRIBEXMirror.CYRIBEXMirrorEventArgs)
+    Public Delegate Sub SetOneFolderInfoEventHandler(sender As Object, ByRef e As CYRIBEXMirror.CYRIBEXMirrorEventArgs)
 
     Public Event Event_SetOneFolderInfo As SetOneFolderInfoEventHandler
     Public Event Event_SetOneFolderFileInfo As SetOneFolderFileInfoEventHandler
@@ -205,7 +205,7 @@ Public Class NSDMirror
     Public Sub New()
         Try
             If Cls_NSDFile Is Nothing Then
-                Cls_NSDFile = New NSDFile
+                Cls_NSDFile = New CYRIBEXFile
             End If
         Catch ex As Exception
         End Try
@@ -226,11 +226,11 @@ Public Class NSDMirror
     End Sub
 
 #Region "プロパティ"
-    Public Property MirrorInfo As NSD_MIRROR_INFO
+    Public Property MirrorInfo As CYRIBEX_MIRROR_INFO
         Get
             Return Cls_MirrorInfo
         End Get
-        Set(ByVal value As NSD_MIRROR_INFO)
+        Set(ByVal value As CYRIBEX_MIRROR_INFO)
             Cls_MirrorInfo = value
         End Set
     End Property
@@ -275,7 +275,7 @@ Public Class NSDMirror
     ''' <param name="IntVal_SetSourceStyle">ソースの場合:True/宛先の場合:False</param>
     ''' <param name="StrVal_DestinationFolder">バックアップ先のフォルダ</param>
     ''' <returns></returns>
-    Public Function GetAllFolderFileInfo(ByVal StrVal_RootFolder As String, ByVal IntVal_SetSourceStyle As NSD_SOURCE_STYLE, ByVal StrVal_DestinationFolder As String, _
+    Public Function GetAllFolderFileInfo(ByVal StrVal_RootFolder As String, ByVal IntVal_SetSourceStyle As CYRIBEX_SOURCE_STYLE, ByVal StrVal_DestinationFolder As String, _
                                   ByVal EventVal_SetOneFolderInfo As SetOneFolderInfoEventHandler, _
                                   ByVal EventVal_SetOneFolderFileInfo As SetOneFolderFileInfoEventHandler, ByVal BlnVal_SetRootFolder As Boolean) As Boolean
         Dim BlnVal_Result As Boolean = False
@@ -285,14 +285,14 @@ Public Class NSDMirror
             ' second run adds new items beside the old ones rather than filling the other side's
             ' details of matching items. The folder list, by contrast, is cleared on every run.
             If Cls_MirrorInfo Is Nothing Then
-                Cls_MirrorInfo = New NSD_MIRROR_INFO
+                Cls_MirrorInfo = New CYRIBEX_MIRROR_INFO
             End If
             If Cls_FolderList Is Nothing Then
                 Cls_FolderList = New ArrayList
             End If
             Cls_FolderList.Clear()
             Dim StrLoc_DestinationFolder As String = StrVal_DestinationFolder
-            Dim ClsLoc_Root As NSDFile.NSDFileInfo = Cls_NSDFile.GetFileDataInfo(StrVal_RootFolder, True)
+            Dim ClsLoc_Root As CYRIBEXFile.CYRIBEXFileInfo = Cls_NSDFile.GetFileDataInfo(StrVal_RootFolder, True)
             Cls_MirrorInfo.Str_DriveName = Cls_NSDFile.GetDriveName(ClsLoc_Root.FullPath)
             Cls_MirrorInfo.Str_RootFolder = ClsLoc_Root.FullPath
 
@@ -308,7 +308,7 @@ Public Class NSDMirror
             SetOneFolderFileInfo(Cls_MirrorInfo.Cls_FileInfo, ClsLoc_Root.FullPath, IntVal_SetSourceStyle, StrLoc_DestinationFolder)
 
             If BlnVal_SetRootFolder Then
-                Dim ClsLoc_MirrorInfo As New NSD_MIRROR_INFO_ITEM
+                Dim ClsLoc_MirrorInfo As New CYRIBEX_MIRROR_INFO_ITEM
                 With ClsLoc_MirrorInfo
                     ' Obj_Object holds the depth: 0 for the root, 1 for its direct subfolders, 2
                     ' below those, and so on. File items leave it as Nothing.
@@ -317,16 +317,16 @@ Public Class NSDMirror
                     ' so both see the same item objects. The root is added only to the folder
                     ' list, not to Cls_FolderInfo.
                     .Cls_FileInfo = Cls_MirrorInfo.Cls_FileInfo
-                    Dim ClsLoc_Details As NSD_MIRROR_DETAILS_INFO_ITEM = Nothing
+                    Dim ClsLoc_Details As CYRIBEX_MIRROR_DETAILS_INFO_ITEM = Nothing
                     ' Only SOURCE and DESTINATION create a details object. With STYLE_UNKNOWN,
                     ' ClsLoc_Details stays Nothing, the With block below throws, and the Catch
                     ' ends the call with False.
                     Select Case IntVal_SetSourceStyle
-                        Case NSD_SOURCE_STYLE.STYLE_SOURCE
-                            .Cls_SourceDetails = New NSD_MIRROR_DETAILS_INFO_ITEM
+                        Case CYRIBEX_SOURCE_STYLE.STYLE_SOURCE
+                            .Cls_SourceDetails = New CYRIBEX_MIRROR_DETAILS_INFO_ITEM
                             ClsLoc_Details = .Cls_SourceDetails
-                        Case NSD_SOURCE_STYLE.STYLE_DESTINATION
-                            .Cls_DestinationDetails = New NSD_MIRROR_DETAILS_INFO_ITEM
+                        Case CYRIBEX_SOURCE_STYLE.STYLE_DESTINATION
+                            .Cls_DestinationDetails = New CYRIBEX_MIRROR_DETAILS_INFO_ITEM
                             ClsLoc_Details = .Cls_DestinationDetails
                     End Select
                     With ClsLoc_Details
@@ -341,15 +341,15 @@ Public Class NSDMirror
                     ' Bit 16 of the Win32 file attributes is FILE_ATTRIBUTE_DIRECTORY. When it is
                     ' set, the item is marked as a folder.
                     If (Cls_NSDFile.GetFileDataInfo(.Str_FullPath, True).Cls_FindData.fileAttributes And 16) <> 0 Then
-                        .Int_FileOrFolder = NSD_MIRROR_FILEFOLDER_STYLE.STYLE_FOLDER
+                        .Int_FileOrFolder = CYRIBEX_MIRROR_FILEFOLDER_STYLE.STYLE_FOLDER
                     Else
-                        .Int_FileOrFolder = NSD_MIRROR_FILEFOLDER_STYLE.STYLE_FILE
+                        .Int_FileOrFolder = CYRIBEX_MIRROR_FILEFOLDER_STYLE.STYLE_FILE
                     End If
                     ' No separator is added here, so the destination folder must already end with
                     ' one. D:\Backup with root Data would give D:\BackupData.
                     .Str_DestinationPath = StrLoc_DestinationFolder & ClsLoc_Root.Name
                     .Int_SourceStyle = IntVal_SetSourceStyle
-                    Dim ClsLoc_FolderInfo As New NSD_MIRROR_FOLDER_INFO
+                    Dim ClsLoc_FolderInfo As New CYRIBEX_MIRROR_FOLDER_INFO
                     ClsLoc_FolderInfo.Str_SourcePath = ClsLoc_MirrorInfo.Str_FullPath
                     ClsLoc_FolderInfo.Str_DestinationPath = ClsLoc_MirrorInfo.Str_DestinationPath
                     ' Obj_Object points at the item itself, so code walking the folder list
@@ -357,7 +357,7 @@ Public Class NSDMirror
                     ClsLoc_FolderInfo.Obj_Object = ClsLoc_MirrorInfo
                     ' The key is the full path in upper case, so paths that differ only in letter
                     ' case get the same key.
-                    Dim ClsLoc_Sort As New NSDSort.Item_StringSort(.Str_FullPath.ToUpper, ClsLoc_FolderInfo)
+                    Dim ClsLoc_Sort As New CYRIBEXSort.Item_StringSort(.Str_FullPath.ToUpper, ClsLoc_FolderInfo)
                     Cls_FolderList.Add(ClsLoc_Sort)
                 End With
             End If
@@ -389,7 +389,7 @@ Public Class NSDMirror
     ''' <param name="StrVal_DestinationFolder">バックアップ先のフォルダ</param>
     ''' <param name="IntVal_ClassNo">現在のクラス番号</param>
     ''' <returns></returns>
-    Private Function SetOneFolderInfo(ByRef ClsRef_Item() As NSD_MIRROR_INFO_ITEM, ByVal StrVal_Folder As String, ByVal IntVal_SetSourceStyle As NSD_SOURCE_STYLE, _
+    Private Function SetOneFolderInfo(ByRef ClsRef_Item() As CYRIBEX_MIRROR_INFO_ITEM, ByVal StrVal_Folder As String, ByVal IntVal_SetSourceStyle As CYRIBEX_SOURCE_STYLE, _
                                       ByVal StrVal_DestinationFolder As String, ByVal IntVal_ClassNo As Integer) As Boolean
         Dim BlnVal_Result As Boolean = False
         Try
@@ -403,16 +403,16 @@ Public Class NSDMirror
             ' A separate NSDFile is used per call because the recursive call inside the loop would
             ' otherwise refill the same folder list this loop is walking. The shared Cls_NSDFile
             ' is only used here for single-item lookups.
-            Using ClsLoc_NSDFile As New NSDFile()
+            Using ClsLoc_NSDFile As New CYRIBEXFile()
                 If ClsLoc_NSDFile.IsFolder(StrVal_Folder) Then
                     ClsLoc_NSDFile.SetSubFolderCheckCount = True
                     ClsLoc_NSDFile.SubFolderCheckCount = 0
                     If ClsLoc_NSDFile.GetFolderList(StrVal_Folder, False, 0, 0, True, Nothing, Nothing, Nothing, True, False, Nothing) Then
                         For I_Cnt = 0 To ClsLoc_NSDFile.Cls_FolderInfo.Count - 1
-                            Dim ClsLoc_FolderInfo As NSDFile.NSDFileInfo = ClsLoc_NSDFile.Cls_FolderInfo(I_Cnt)
+                            Dim ClsLoc_FolderInfo As CYRIBEXFile.CYRIBEXFileInfo = ClsLoc_NSDFile.Cls_FolderInfo(I_Cnt)
 
                             '中止？
-                            Dim ClsLoc_Args As New NSDMirrorEventArgs()
+                            Dim ClsLoc_Args As New CYRIBEXMirrorEventArgs()
                             ' The event fires before the folder is recorded, so a stop leaves this
                             ' folder and everything below it out of the tree.
                             RaiseEvent Event_SetOneFolderInfo(Me, ClsLoc_Args)
@@ -430,17 +430,17 @@ Public Class NSDMirror
                             ' array reaches the caller's field, for example the parent item's
                             ' Cls_UnderInfo.
                             ReDim Preserve ClsRef_Item(I_Sno)
-                            ClsRef_Item(I_Sno) = New NSD_MIRROR_INFO_ITEM
+                            ClsRef_Item(I_Sno) = New CYRIBEX_MIRROR_INFO_ITEM
 
                             With ClsRef_Item(I_Sno)
                                 .Obj_Object = IntVal_ClassNo
-                                Dim ClsLoc_Details As NSD_MIRROR_DETAILS_INFO_ITEM = Nothing
+                                Dim ClsLoc_Details As CYRIBEX_MIRROR_DETAILS_INFO_ITEM = Nothing
                                 Select Case IntVal_SetSourceStyle
-                                    Case NSD_SOURCE_STYLE.STYLE_SOURCE
-                                        .Cls_SourceDetails = New NSD_MIRROR_DETAILS_INFO_ITEM
+                                    Case CYRIBEX_SOURCE_STYLE.STYLE_SOURCE
+                                        .Cls_SourceDetails = New CYRIBEX_MIRROR_DETAILS_INFO_ITEM
                                         ClsLoc_Details = .Cls_SourceDetails
-                                    Case NSD_SOURCE_STYLE.STYLE_DESTINATION
-                                        .Cls_DestinationDetails = New NSD_MIRROR_DETAILS_INFO_ITEM
+                                    Case CYRIBEX_SOURCE_STYLE.STYLE_DESTINATION
+                                        .Cls_DestinationDetails = New CYRIBEX_MIRROR_DETAILS_INFO_ITEM
                                         ClsLoc_Details = .Cls_DestinationDetails
                                 End Select
                                 With ClsLoc_Details
@@ -453,18 +453,18 @@ Public Class NSDMirror
                                 .Str_Name = ClsLoc_FolderInfo.Name
                                 .Str_FullPath = ClsLoc_FolderInfo.FullPath
                                 If (Cls_NSDFile.GetFileDataInfo(.Str_FullPath, True).Cls_FindData.fileAttributes And 16) <> 0 Then
-                                    .Int_FileOrFolder = NSD_MIRROR_FILEFOLDER_STYLE.STYLE_FOLDER
+                                    .Int_FileOrFolder = CYRIBEX_MIRROR_FILEFOLDER_STYLE.STYLE_FOLDER
                                 Else
-                                    .Int_FileOrFolder = NSD_MIRROR_FILEFOLDER_STYLE.STYLE_FILE
+                                    .Int_FileOrFolder = CYRIBEX_MIRROR_FILEFOLDER_STYLE.STYLE_FILE
                                 End If
                                 .Str_DestinationPath = StrLoc_DestinationFolder & ClsLoc_FolderInfo.Name
                                 .Int_SourceStyle = IntVal_SetSourceStyle
 
-                                Dim ClsLoc_FolderInfoData As New NSD_MIRROR_FOLDER_INFO
+                                Dim ClsLoc_FolderInfoData As New CYRIBEX_MIRROR_FOLDER_INFO
                                 ClsLoc_FolderInfoData.Str_SourcePath = ClsRef_Item(I_Sno).Str_FullPath
                                 ClsLoc_FolderInfoData.Str_DestinationPath = ClsRef_Item(I_Sno).Str_DestinationPath
                                 ClsLoc_FolderInfoData.Obj_Object = ClsRef_Item(I_Sno)
-                                Dim ClsLoc_Sort As New NSDSort.Item_StringSort(.Str_FullPath.ToUpper, ClsLoc_FolderInfoData)
+                                Dim ClsLoc_Sort As New CYRIBEXSort.Item_StringSort(.Str_FullPath.ToUpper, ClsLoc_FolderInfoData)
                                 Cls_FolderList.Add(ClsLoc_Sort)
                             End With
 
@@ -498,7 +498,7 @@ Public Class NSDMirror
     ''' <param name="IntVal_SetSourceStyle">ソースの場合:True/宛先の場合:False</param>
     ''' <param name="StrVal_DestinationFolder">バックアップ先のフォルダ</param>
     ''' <returns></returns>
-    Private Function SetOneFolderFileInfo(ByRef ClsRef_Item() As NSD_MIRROR_INFO_ITEM, ByVal StrVal_Folder As String, ByVal IntVal_SetSourceStyle As NSD_SOURCE_STYLE, _
+    Private Function SetOneFolderFileInfo(ByRef ClsRef_Item() As CYRIBEX_MIRROR_INFO_ITEM, ByVal StrVal_Folder As String, ByVal IntVal_SetSourceStyle As CYRIBEX_SOURCE_STYLE, _
                                           ByVal StrVal_DestinationFolder As String) As Boolean
         Dim BlnVal_Result As Boolean = False
         Try
@@ -507,13 +507,13 @@ Public Class NSDMirror
                 Cls_NSDFile.GetFileDataInfo(StrVal_Folder, True)
                 Dim StrLoc_DestinationFolder As String = Cls_NSDFile.AddLastDirectorySeparatorChar(StrVal_DestinationFolder)
 
-                Using ClsLoc_NSDFile As New NSDFile()
+                Using ClsLoc_NSDFile As New CYRIBEXFile()
                     If ClsLoc_NSDFile.GetFileList(StrVal_Folder, Nothing, False, 0, 0, 0, Nothing, Nothing, Nothing, Nothing, True) Then
                         For I_Cnt = 0 To ClsLoc_NSDFile.Cls_FileInfo.Count - 1
-                            Dim ClsLoc_FileInfo As NSDFile.NSDFileInfo = ClsLoc_NSDFile.Cls_FileInfo(I_Cnt)
+                            Dim ClsLoc_FileInfo As CYRIBEXFile.CYRIBEXFileInfo = ClsLoc_NSDFile.Cls_FileInfo(I_Cnt)
 
                             '中止？
-                            Dim ClsLoc_Args As New NSDMirrorEventArgs()
+                            Dim ClsLoc_Args As New CYRIBEXMirrorEventArgs()
                             ' A new args object is made per file, so MirrorStop must be set in the
                             ' very handler call where the scan should end. The file current at
                             ' that moment is not recorded.
@@ -533,15 +533,15 @@ Public Class NSDMirror
                                     I_Sno = ClsRef_Item.Length
                                 End If
                                 ReDim Preserve ClsRef_Item(I_Sno)
-                                ClsRef_Item(I_Sno) = New NSD_MIRROR_INFO_ITEM
+                                ClsRef_Item(I_Sno) = New CYRIBEX_MIRROR_INFO_ITEM
                                 With ClsRef_Item(I_Sno)
-                                    Dim ClsLoc_Details As NSD_MIRROR_DETAILS_INFO_ITEM = Nothing
+                                    Dim ClsLoc_Details As CYRIBEX_MIRROR_DETAILS_INFO_ITEM = Nothing
                                     Select Case IntVal_SetSourceStyle
-                                        Case NSD_SOURCE_STYLE.STYLE_SOURCE
-                                            .Cls_SourceDetails = New NSD_MIRROR_DETAILS_INFO_ITEM
+                                        Case CYRIBEX_SOURCE_STYLE.STYLE_SOURCE
+                                            .Cls_SourceDetails = New CYRIBEX_MIRROR_DETAILS_INFO_ITEM
                                             ClsLoc_Details = .Cls_SourceDetails
-                                        Case NSD_SOURCE_STYLE.STYLE_DESTINATION
-                                            .Cls_DestinationDetails = New NSD_MIRROR_DETAILS_INFO_ITEM
+                                        Case CYRIBEX_SOURCE_STYLE.STYLE_DESTINATION
+                                            .Cls_DestinationDetails = New CYRIBEX_MIRROR_DETAILS_INFO_ITEM
                                             ClsLoc_Details = .Cls_DestinationDetails
                                     End Select
                                     With ClsLoc_Details
@@ -554,9 +554,9 @@ Public Class NSDMirror
                                     .Str_Name = ClsLoc_FileInfo.Name
                                     .Str_FullPath = ClsLoc_FileInfo.FullPath
                                     If (Cls_NSDFile.GetFileDataInfo(.Str_FullPath, True).Cls_FindData.fileAttributes And 16) <> 0 Then
-                                        .Int_FileOrFolder = NSD_MIRROR_FILEFOLDER_STYLE.STYLE_FOLDER
+                                        .Int_FileOrFolder = CYRIBEX_MIRROR_FILEFOLDER_STYLE.STYLE_FOLDER
                                     Else
-                                        .Int_FileOrFolder = NSD_MIRROR_FILEFOLDER_STYLE.STYLE_FILE
+                                        .Int_FileOrFolder = CYRIBEX_MIRROR_FILEFOLDER_STYLE.STYLE_FILE
                                     End If
                                     .Str_DestinationPath = StrLoc_DestinationFolder & ClsLoc_FileInfo.Name
                                     .Int_SourceStyle = IntVal_SetSourceStyle
@@ -579,7 +579,7 @@ Public Class NSDMirror
     ''' <param name="IntVal_SetSourceStyle">種別</param>
     ''' <param name="StrVal_DestinationFolder">バックアップ先フォルダ</param>
     ''' <returns></returns>
-    Public Function AddOneFolderInfo(ByRef ClsRef_Item As NSD_MIRROR_INFO_ITEM, ByVal StrVal_Folder As String, ByVal IntVal_SetSourceStyle As NSD_SOURCE_STYLE, _
+    Public Function AddOneFolderInfo(ByRef ClsRef_Item As CYRIBEX_MIRROR_INFO_ITEM, ByVal StrVal_Folder As String, ByVal IntVal_SetSourceStyle As CYRIBEX_SOURCE_STYLE, _
                                      ByVal StrVal_DestinationFolder As String) As Boolean
         ' Fills the item the caller passes but does not place it in any array; InsertInfoItem can
         ' do that. The item is added to FolderList, which must already exist, as it does after
@@ -591,16 +591,16 @@ Public Class NSDMirror
                 StrLoc_DestinationFolder &= IO.Path.DirectorySeparatorChar
             End If
 
-            Dim ClsLoc_FolderInfo As NSDFile.NSDFileInfo = Cls_NSDFile.GetFileDataInfo(StrVal_Folder, True)
+            Dim ClsLoc_FolderInfo As CYRIBEXFile.CYRIBEXFileInfo = Cls_NSDFile.GetFileDataInfo(StrVal_Folder, True)
 
             With ClsRef_Item
-                Dim ClsLoc_Details As NSD_MIRROR_DETAILS_INFO_ITEM = Nothing
+                Dim ClsLoc_Details As CYRIBEX_MIRROR_DETAILS_INFO_ITEM = Nothing
                 Select Case IntVal_SetSourceStyle
-                    Case NSD_SOURCE_STYLE.STYLE_SOURCE
-                        .Cls_SourceDetails = New NSD_MIRROR_DETAILS_INFO_ITEM
+                    Case CYRIBEX_SOURCE_STYLE.STYLE_SOURCE
+                        .Cls_SourceDetails = New CYRIBEX_MIRROR_DETAILS_INFO_ITEM
                         ClsLoc_Details = .Cls_SourceDetails
-                    Case NSD_SOURCE_STYLE.STYLE_DESTINATION
-                        .Cls_DestinationDetails = New NSD_MIRROR_DETAILS_INFO_ITEM
+                    Case CYRIBEX_SOURCE_STYLE.STYLE_DESTINATION
+                        .Cls_DestinationDetails = New CYRIBEX_MIRROR_DETAILS_INFO_ITEM
                         ClsLoc_Details = .Cls_DestinationDetails
                 End Select
                 With ClsLoc_Details
@@ -613,18 +613,18 @@ Public Class NSDMirror
                 .Str_Name = ClsLoc_FolderInfo.Name
                 .Str_FullPath = ClsLoc_FolderInfo.FullPath
                 If (Cls_NSDFile.GetFileDataInfo(.Str_FullPath, True).Cls_FindData.fileAttributes And 16) <> 0 Then
-                    .Int_FileOrFolder = NSD_MIRROR_FILEFOLDER_STYLE.STYLE_FOLDER
+                    .Int_FileOrFolder = CYRIBEX_MIRROR_FILEFOLDER_STYLE.STYLE_FOLDER
                 Else
-                    .Int_FileOrFolder = NSD_MIRROR_FILEFOLDER_STYLE.STYLE_FILE
+                    .Int_FileOrFolder = CYRIBEX_MIRROR_FILEFOLDER_STYLE.STYLE_FILE
                 End If
                 .Str_DestinationPath = StrLoc_DestinationFolder & ClsLoc_FolderInfo.Name
                 .Int_SourceStyle = IntVal_SetSourceStyle
 
-                Dim ClsLoc_FolderInfoData As New NSD_MIRROR_FOLDER_INFO
+                Dim ClsLoc_FolderInfoData As New CYRIBEX_MIRROR_FOLDER_INFO
                 ClsLoc_FolderInfoData.Str_SourcePath = ClsRef_Item.Str_FullPath
                 ClsLoc_FolderInfoData.Str_DestinationPath = ClsRef_Item.Str_DestinationPath
                 ClsLoc_FolderInfoData.Obj_Object = ClsRef_Item
-                Dim ClsLoc_Sort As New NSDSort.Item_StringSort(.Str_FullPath.ToUpper, ClsLoc_FolderInfoData)
+                Dim ClsLoc_Sort As New CYRIBEXSort.Item_StringSort(.Str_FullPath.ToUpper, ClsLoc_FolderInfoData)
                 Cls_FolderList.Add(ClsLoc_Sort)
             End With
 
@@ -641,7 +641,7 @@ Public Class NSDMirror
     ''' <param name="IntVal_InsertIndex">挿入する位置</param>
     ''' <param name="ClsVal_InsertItem">挿入するアイテム</param>
     ''' <returns></returns>
-    Public Function InsertInfoItem(ByRef ClsRef_Item() As NSD_MIRROR_INFO_ITEM, ByVal IntVal_InsertIndex As Integer, ByVal ClsVal_InsertItem As NSD_MIRROR_INFO_ITEM) As Boolean
+    Public Function InsertInfoItem(ByRef ClsRef_Item() As CYRIBEX_MIRROR_INFO_ITEM, ByVal IntVal_InsertIndex As Integer, ByVal ClsVal_InsertItem As CYRIBEX_MIRROR_INFO_ITEM) As Boolean
         Dim BlnLoc_Result As Boolean = False
         Try
             Dim I_Sno As Integer = 0
@@ -668,7 +668,7 @@ Public Class NSDMirror
     ''' <param name="ClsRef_Item">削除対象</param>
     ''' <param name="IntVal_DeleteIndex">削除対象のインデックス</param>
     ''' <returns></returns>
-    Public Function DeleteInfoItem(ByRef ClsRef_Item() As NSD_MIRROR_INFO_ITEM, ByVal IntVal_DeleteIndex As Integer) As Boolean
+    Public Function DeleteInfoItem(ByRef ClsRef_Item() As CYRIBEX_MIRROR_INFO_ITEM, ByVal IntVal_DeleteIndex As Integer) As Boolean
         Dim BlnLoc_Result As Boolean = False
         Try
             ' Removing the only entry disposes it and leaves the array Nothing rather than empty;

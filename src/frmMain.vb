@@ -1,6 +1,6 @@
 Imports System.Runtime.InteropServices
 
-Public Class NSDNetWork
+Public Class CYRIBEXNetWork
     Implements IDisposable
     '----------------------------------------------------------------------------------------------------------------------------------------
     '构造函数、析构函数
@@ -11,7 +11,7 @@ Public Class NSDNetWork
         Try
             ' Connections are closed only when the style is Dispose_Disconnect, which is the
             ' default.
-            If Me.IntCls_DisconnectStyle = NSD_NW_DISCONNECT_STYLE.Dispose_Disconnect Then
+            If Me.IntCls_DisconnectStyle = CYRIBEX_NW_DISCONNECT_STYLE.Dispose_Disconnect Then
                 If Me.StrCls_ConnectName IsNot Nothing Then
                     For I As Integer = 0 To Me.StrCls_ConnectName.Length - 1
                         Call NetDisConnect(Me.StrCls_ConnectName(I))
@@ -28,7 +28,7 @@ Public Class NSDNetWork
     ''' <summary>
     ''' These values are Win32 error codes returned by the WNet functions.
     ''' </summary>
-    Public Enum NSD_NW_ERROR As Integer
+    Public Enum CYRIBEX_NW_ERROR As Integer
         NO_ERROR = 0
         ERROR_ACCESS_DENIED = 5
         ERROR_ALREADY_ASSIGNED = 85
@@ -48,7 +48,7 @@ Public Class NSDNetWork
         ERROR_NO_NETWORK = 1222
         ERROR_ACCOUNT_DISABLED = 1331
     End Enum
-    Public Enum NSD_NW_DISCONNECT_STYLE As Integer
+    Public Enum CYRIBEX_NW_DISCONNECT_STYLE As Integer
         Dispose_Disconnect = 0
         Dispose_NotDisconnect = 1
     End Enum
@@ -56,7 +56,7 @@ Public Class NSDNetWork
     ''' Scope, type, usage and display-type constants share one enum, so values overlap
     ''' (RESOURCE_CONNECTED and RESOURCETYPE_DISK are both 1). Pick members by name only.
     ''' </summary>
-    Public Enum NSD_NW_RESOURCE As Integer
+    Public Enum CYRIBEX_NW_RESOURCE As Integer
         RESOURCE_CONNECTED = &H1
         RESOURCE_GLOBALNET = &H2
         RESOURCE_REMEMBERED = &H3
@@ -87,7 +87,7 @@ Public Class NSDNetWork
         RESOURCEDISPLAYTYPE_TREE = &HA
         RESOURCEDISPLAYTYPE_NDSCONTAINER = &HB
     End Enum
-    Public Enum NSD_NW_CONNECTIONS As Integer
+    Public Enum CYRIBEX_NW_CONNECTIONS As Integer
         CONNECT_UPDATE_PROFILE = &H1
         CONNECT_UPDATE_RECENT = &H2
         CONNECT_TEMPORARY = &H4
@@ -118,7 +118,7 @@ Public Structure NETRESOURCE
     <MarshalAs(UnmanagedType.LPWStr)> Public lpProvider As String
 End Structure
 
-Private IntCls_DisconnectStyle As NSD_NW_DISCONNECT_STYLE = NSD_NW_DISCONNECT_STYLE.Dispose_Disconnect
+Private IntCls_DisconnectStyle As CYRIBEX_NW_DISCONNECT_STYLE = CYRIBEX_NW_DISCONNECT_STYLE.Dispose_Disconnect
 Private StrCls_ConnectName() As String = Nothing
 <DllImport("mpr.dll", EntryPoint:="WNetAddConnection3W", ExactSpelling:=True, CharSet:=CharSet.Unicode, SetLastError:=True, _
     CallingConvention:=CallingConvention.StdCall)> _
@@ -173,14 +173,14 @@ End Function
                         Dim NRS As NETRESOURCE
                         ' Scope, display type and usage stay 0 because only the type, local name,
                         ' remote name and provider are read when connecting.
-                        NRS.dwType = NSD_NW_RESOURCE.RESOURCETYPE_ANY
+                        NRS.dwType = CYRIBEX_NW_RESOURCE.RESOURCETYPE_ANY
                         NRS.lpLocalName = StrVal_LocName
                         NRS.lpRemoteName = StrVal_RmtName
                         ' Nothing lets Windows pick the network provider.
                         NRS.lpProvider = Nothing
                         ' CONNECT_INTERACTIVE allows Windows to prompt for credentials, with
                         ' IntVal_Hanlde as the owner window.
-                        Dim IntVal_ReturnValue As Integer = WNetAddConnection3(IntVal_Hanlde, NRS, StrVal_Password1, StrVal_UserName1, NSD_NW_CONNECTIONS.CONNECT_INTERACTIVE)
+                        Dim IntVal_ReturnValue As Integer = WNetAddConnection3(IntVal_Hanlde, NRS, StrVal_Password1, StrVal_UserName1, CYRIBEX_NW_CONNECTIONS.CONNECT_INTERACTIVE)
 
                         ' Only successful connections are recorded. Failure codes, which match
                         ' NSD_NW_ERROR, are discarded and the caller only sees False.
