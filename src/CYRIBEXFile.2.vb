@@ -21,7 +21,7 @@ Partial Public Class CYRIBEXFile
     ''' <param name="hTemplateFile"></param>
     ''' <returns></returns>
     <Runtime.InteropServices.DllImport("kernel32.dll", EntryPoint:="CreateFileW", CharSet:=Runtime.InteropServices.CharSet.Auto, SetLastError:=True)>
-    Private Shared Function CreateFileW(<Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.VBByRefStr)> ByRef lpFileName As String, ByVal dwDesiredAccess As Integer, ByVal dwShareMode As Integer, ByRef lpSecurityAttributes As CYRIBEX_SECURITY_ATTRIBUTES, ByVal dwCreationDisposition As Integer, ByVal dwFlagsAndAttributes As Integer, ByVal hTemplateFile As IntPtr) As IntPtr
+    Private Shared Function CreateFileW(<Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPWStr)> ByVal lpFileName As String, ByVal dwDesiredAccess As Integer, ByVal dwShareMode As Integer, ByRef lpSecurityAttributes As CYRIBEX_SECURITY_ATTRIBUTES, ByVal dwCreationDisposition As Integer, ByVal dwFlagsAndAttributes As Integer, ByVal hTemplateFile As IntPtr) As IntPtr
     End Function
     ''' <summary>
     ''' Add kernel32.dll CreateFileW Method
@@ -37,7 +37,7 @@ Partial Public Class CYRIBEXFile
     ''' <param name="hTemplateFile"></param>
     ''' <returns></returns>
     <Runtime.InteropServices.DllImport("kernel32.dll", EntryPoint:="CreateFileW", CharSet:=Runtime.InteropServices.CharSet.Auto, SetLastError:=True)>
-    Private Shared Function CreateFileW(<Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.VBByRefStr)> ByRef lpFileName As String, ByVal dwDesiredAccess As Integer, ByVal dwShareMode As Integer, ByVal lpSecurityAttributes As IntPtr, ByVal dwCreationDisposition As Integer, ByVal dwFlagsAndAttributes As Integer, ByVal hTemplateFile As IntPtr) As IntPtr
+    Private Shared Function CreateFileW(<Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPWStr)> ByVal lpFileName As String, ByVal dwDesiredAccess As Integer, ByVal dwShareMode As Integer, ByVal lpSecurityAttributes As IntPtr, ByVal dwCreationDisposition As Integer, ByVal dwFlagsAndAttributes As Integer, ByVal hTemplateFile As IntPtr) As IntPtr
     End Function
     ''' <summary>
     ''' Add kernel32.dll SetFileTime Method

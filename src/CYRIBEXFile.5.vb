@@ -14,6 +14,46 @@ Partial Public Class CYRIBEXFile
         Dim Cls_API_FileCopyInfo As CYRIBEX_CopyFileInfo
 
         ''' <summary>
+        ''' 260文字以上のパスに対応する。Trueのとき長いパスは\\?\形式で開き、Falseのときはコピーしない
+        ''' </summary>
+        Public Property UseMAXPATH() As Boolean
+            Get
+                Return BlnCls_UseMAXPATH
+            End Get
+            Set(ByVal Value As Boolean)
+                BlnCls_UseMAXPATH = Value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' コピー時に書き込んだ内容をコピー先から読み直してコピー元と比較する（次のCopyFilesから有効）
+        ''' </summary>
+        Public Property CopyCompare() As Boolean
+            Get
+                Return BlnCls_CopyCompare
+            End Get
+            Set(ByVal Value As Boolean)
+                BlnCls_CopyCompare = Value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' 破棄。コピー中なら次の書き込みで中止させる（終了イベントはコピー側で通知される）
+        ''' </summary>
+        Public Overridable Sub Dispose() Implements IDisposable.Dispose
+            Try
+                BlnCls_StopCopyFile = True
+                RemoveHandler_Event_CopyFileDataWrite()
+                RemoveHandler_Event_CopyFileEnd()
+                If Cls_File IsNot Nothing Then
+                    Cls_File.Dispose()
+                    Cls_File = Nothing
+                End If
+            Catch ex As Exception
+            End Try
+        End Sub
+
+        ''' <summary>
         ''' Has the shape of the CopyFileEx progress routine. Returning PROGRESS_CANCEL asks the
         ''' copy to stop, and PROGRESS_CONTINUE lets it go on. It runs on the thread doing the copy,
         ''' so display updates go through Invoke.
@@ -524,7 +564,10 @@ Partial Public Class CYRIBEXFile
                                                     Exit Sub
                                                 End If
                                             Else
-                                                '中止
+                                                '読み直しが足りない時は比較失敗として終了する
+                                                .CopyErrorStyle(Count) = CYRIBEX_FILECOPY_ERROR_STYLE.STYLE_NOTCOPY
+                                                BlnVal_CallEndOfRead = True
+                                                ErrStyle = CYRIBEXFileCopy_EndStyle.ErrStop
                                                 Exit Sub
                                             End If
                                         End If
@@ -545,7 +588,8 @@ Partial Public Class CYRIBEXFile
 
 
                             Try
-                                .FS_Destinations(0).BeginWrite(.DataBuff, 0, ReadSize, AddressOf EndWritesCallback, Cls_CopyFileInfo)
+                                ' After an error above the chain ends here, so no write is left pending.
+                                If BlnVal_CallEndOfRead = False Then .FS_Destinations(0).BeginWrite(.DataBuff, 0, ReadSize, AddressOf EndWritesCallback, Cls_CopyFileInfo)
                             Catch ex As Exception
                                 .CopyErrorStyle(0) = CYRIBEX_FILECOPY_ERROR_STYLE.STYLE_NOTCOPY
                                 BlnVal_CallEndOfRead = True

@@ -32,6 +32,199 @@ Partial Public Class CYRIBEXFile
         Private IntCls_CopyFileRun As Integer
 #End Region
 
+#Region "ファイルコピー開始【Streamを用いたファイル操作】"
+
+        ''' <summary>
+        ''' 読み書きの1回分のサイズ（表示コントロールの更新とイベントもこの単位）
+        ''' </summary>
+        Private Const IntCls_CopyBuffSize As Integer = 1048576
+
+        Private Delegate Sub CopyFilesStartHandler(ByVal Cls_CopyFileInfo As CYRIBEX_CopyFileInfo, ByVal BlnVal_OverWrite As Boolean, ByVal BlnVal_OverWriteReadOnly As Boolean)
+
+        ''' <summary>
+        ''' 1つのコピー元ファイルを全てのコピー先へコピーする。別スレッドで開始してすぐに戻る。
+        ''' 終了イベントはどの終わり方でも1回だけ通知される(CallbackObjにVal_Object、CopyInfoにCYRIBEX_CopyFileInfo)。
+        ''' </summary>
+        ''' <param name="StrVal_SourceFile">コピー元ファイル</param>
+        ''' <param name="StrVal_DestinationFiles">コピー先ファイル</param>
+        ''' <param name="BlnVal_OverWrite">既にあるコピー先を上書きする</param>
+        ''' <param name="BlnVal_OverWriteReadOnly">読み取り専用のコピー先も上書きする</param>
+        ''' <param name="EventVal_CopyFileDataWrite">データを書き込むごとに呼ばれるメソッド（SearchStop=Trueで中止）</param>
+        ''' <param name="EventVal_CopyFileEnd">コピー終了時に呼ばれるメソッド</param>
+        ''' <param name="Val_Control">表示コントロール</param>
+        ''' <param name="Val_Object">終了時に返すオブジェクト</param>
+        ''' <returns>True：コピー開始 False：開始できなかった（終了イベントは通知済み）</returns>
+        Public Function CopyFiles(ByVal StrVal_SourceFile As String, ByVal StrVal_DestinationFiles() As String,
+                                  ByVal BlnVal_OverWrite As Boolean, ByVal BlnVal_OverWriteReadOnly As Boolean,
+                                  ByVal EventVal_CopyFileDataWrite As FileCopyEventHandler, ByVal EventVal_CopyFileEnd As FileCopyEventHandler,
+                                  ByVal Val_Control As CYRIBEX_Asynchronization_DispControl, ByVal Val_Object As Object) As Boolean
+            Dim BlnRet As Boolean = False
+            IntCls_CopyFileRun = 1
+            BlnCls_StopCopyFile = False
+            Dim ClsVal_CopyFileInfo As New CYRIBEX_CopyFileInfo
+            Try
+                'イベント登録（コピー先が複数なのでコピー先名はNothingで探される）
+                ' The lists are replaced, not cleared, so the end step of the previous copy on this
+                ' instance never touches the list this copy uses.
+                Dim ArrList_Event As New ArrayList
+                ArrList_Event.Add(New CYRIBEXCopyFileEvents_Private With {.IntCls_Instance_Event_Handler = EventVal_CopyFileEnd, .Str_SourceName = StrVal_SourceFile, .Str_Destinaton = Nothing})
+                Instance_Event_CopyFileEnd = ArrList_Event
+                ArrList_Event = New ArrayList
+                ArrList_Event.Add(New CYRIBEXCopyFileEvents_Private With {.IntCls_Instance_Event_Handler = EventVal_CopyFileDataWrite, .Str_SourceName = StrVal_SourceFile, .Str_Destinaton = Nothing})
+                Instance_Event_CopyFileDataWrite = ArrList_Event
+
+                With ClsVal_CopyFileInfo
+                    .SourceFile = StrVal_SourceFile
+                    .Obj_Source = Val_Object
+                    .Control = Val_Control
+                    .CopyCompare = BlnCls_CopyCompare
+                    .MaxReadSize = IntCls_CopyBuffSize
+                    ReDim .DataBuff(.MaxReadSize - 1)
+                    .DestinationFiles = StrVal_DestinationFiles
+                    ' Every entry starts as STYLE_COPYSTART and becomes STYLE_NOERROR only after a
+                    ' NoErr end.
+                    ReDim .CopyErrorStyle(.DestinationFiles.Length - 1)
+                End With
+
+                '別スレッドでコピー開始
+                Dim ClsVal_Start As New CopyFilesStartHandler(AddressOf CopyFiles_Start)
+                ClsVal_Start.BeginInvoke(ClsVal_CopyFileInfo, BlnVal_OverWrite, BlnVal_OverWriteReadOnly, AddressOf CopyFiles_StartCallBack, ClsVal_Start)
+                BlnRet = True
+            Catch ex As Exception
+            Finally
+                If BlnRet = False Then
+                    Call EndReadWriteCallback(ClsVal_CopyFileInfo, CYRIBEXFileCopy_EndStyle.ErrStop)
+                End If
+            End Try
+            Return BlnRet
+        End Function
+
+        Private Sub CopyFiles_StartCallBack(ByVal Ar As IAsyncResult)
+            Try
+                CType(Ar.AsyncState, CopyFilesStartHandler).EndInvoke(Ar)
+            Catch ex As Exception
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' CopyFilesの別スレッド側。全ストリームを開いて最初の読み込みを始める。
+        ''' 1つでも開けないときはコピー先の中身を消さずに終了イベントを通知する。
+        ''' </summary>
+        Private Sub CopyFiles_Start(ByVal ClsVal_CopyFileInfo As CYRIBEX_CopyFileInfo, ByVal BlnVal_OverWrite As Boolean, ByVal BlnVal_OverWriteReadOnly As Boolean)
+            Dim BlnVal_Start As Boolean = False
+            Dim EndStyle_Val As CYRIBEXFileCopy_EndStyle = CYRIBEXFileCopy_EndStyle.ErrStop
+            Try
+                With ClsVal_CopyFileInfo
+                    If .DestinationFiles.Length = 0 Then Exit Try
+
+                    'コピー元を開く
+                    Dim StrVal_Path As String = GetCopyFilePath(.SourceFile)
+                    If StrVal_Path Is Nothing Then
+                        EndStyle_Val = CYRIBEXFileCopy_EndStyle.NotReadSourceFile
+                        Exit Try
+                    End If
+                    If File.Exists(StrVal_Path) = False Then
+                        EndStyle_Val = CYRIBEXFileCopy_EndStyle.NotSourceFile
+                        Exit Try
+                    End If
+                    Try
+                        .FS_Source = New FileStream(StrVal_Path, FileMode.Open, FileAccess.Read, FileShare.Read, .MaxReadSize, True)
+                    Catch ex As Exception
+                        EndStyle_Val = CYRIBEXFileCopy_EndStyle.NotReadSourceFile
+                        Exit Try
+                    End Try
+                    .SourceFileSize = .FS_Source.Length
+
+                    'コピー先を開く（まだ中身は消さない）
+                    ReDim .FS_Destinations(.DestinationFiles.Length - 1)
+                    If .CopyCompare = True Then ReDim .FS_DestinationReads(.DestinationFiles.Length - 1)
+                    Dim BlnVal_AllOpen As Boolean = True
+                    For IntVal_Cnt As Integer = 0 To .DestinationFiles.Length - 1
+                        Dim BlnVal_Open As Boolean = False
+                        Try
+                            StrVal_Path = GetCopyFilePath(.DestinationFiles(IntVal_Cnt))
+                            If StrVal_Path Is Nothing Then
+                                EndStyle_Val = CYRIBEXFileCopy_EndStyle.DestinationOverMaxPath
+                            ElseIf File.Exists(StrVal_Path) = True AndAlso (BlnVal_OverWrite = False OrElse
+                                   ((File.GetAttributes(StrVal_Path) And FileAttributes.ReadOnly) <> 0 AndAlso BlnVal_OverWriteReadOnly = False)) Then
+                                '上書きしない
+                            Else
+                                If File.Exists(StrVal_Path) = True Then
+                                    '読み取り専用を外す（終了時にコピー元の属性が設定される）
+                                    File.SetAttributes(StrVal_Path, File.GetAttributes(StrVal_Path) And Not FileAttributes.ReadOnly)
+                                End If
+                                ' OpenOrCreate keeps the old contents until every stream is open. The
+                                ' writer shares Read so the compare stream can read back what was written.
+                                .FS_Destinations(IntVal_Cnt) = New FileStream(StrVal_Path, FileMode.OpenOrCreate, FileAccess.Write, FileShare.Read, .MaxReadSize, True)
+                                If .CopyCompare = True Then
+                                    .FS_DestinationReads(IntVal_Cnt) = New FileStream(StrVal_Path, FileMode.Open, FileAccess.Read, FileShare.ReadWrite, .MaxReadSize, False)
+                                End If
+                                BlnVal_Open = True
+                            End If
+                        Catch ex As Exception
+                        End Try
+                        If BlnVal_Open = False Then
+                            .CopyErrorStyle(IntVal_Cnt) = CYRIBEX_FILECOPY_ERROR_STYLE.STYLE_NOTCOPY
+                            BlnVal_AllOpen = False
+                        End If
+                    Next
+                    If BlnVal_AllOpen = False Then Exit Try
+
+                    For IntVal_Cnt As Integer = 0 To .FS_Destinations.Length - 1
+                        .FS_Destinations(IntVal_Cnt).SetLength(0)
+                    Next
+
+                    '表示コントロールの初期化
+                    Try
+                        If .Control IsNot Nothing AndAlso .Control.Control IsNot Nothing Then
+                            For Each Item As CYRIBEX_DispControl In .Control.Control
+                                Select Case Item.Int_ControlKind
+                                    Case CYRIBEX_DispControl_ControlKind.Kind_CYRIBEX, CYRIBEX_DispControl_ControlKind.Kind_Standard
+                                        If Item.Obj_Control IsNot Nothing Then
+                                            CType(Item.Obj_Control, Control).Parent.FindForm.Invoke(
+                                                New SetControlCopyFileHandler(AddressOf SetControlInit_CopyFile), ClsVal_CopyFileInfo)
+                                            Exit For
+                                        End If
+                                End Select
+                            Next
+                        End If
+                    Catch ex As Exception
+                    End Try
+
+                    '読み込み開始（以降はEndReadsCallback/EndWritesCallbackが続ける）
+                    .Offset = 0
+                    .FS_Source.BeginRead(.DataBuff, 0, .MaxReadSize, AddressOf EndReadsCallback, ClsVal_CopyFileInfo)
+                    BlnVal_Start = True
+                End With
+            Catch ex As Exception
+            Finally
+                If BlnVal_Start = False Then
+                    Call EndReadWriteCallback(ClsVal_CopyFileInfo, EndStyle_Val)
+                End If
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' Streamで開くパスを返す。260文字以上はUseMAXPATHのときだけ\\?\形式にし、それ以外はNothing
+        ''' </summary>
+        Private Function GetCopyFilePath(ByVal StrVal_FilePath As String) As String
+            Dim StrRet As String = Nothing
+            Try
+                If String.IsNullOrEmpty(StrVal_FilePath) = False Then
+                    If StrVal_FilePath.Length < 260 Then
+                        StrRet = StrVal_FilePath
+                    ElseIf BlnCls_UseMAXPATH = True Then
+                        If Cls_File Is Nothing Then Cls_File = New CYRIBEXFile
+                        StrRet = Cls_File.GetAPIFilePath(StrVal_FilePath, False)
+                    End If
+                End If
+            Catch ex As Exception
+            End Try
+            Return StrRet
+        End Function
+
+#End Region
+
 #Region "クラス起動非同期書き込み終了ルーチン【Streamを用いたファイル操作】"
 
         ''' <summary>
@@ -236,9 +429,11 @@ Partial Public Class CYRIBEXFile
                         Try
                             If .FS_Destinations IsNot Nothing Then
                                 For ForVar_Cnt As Integer = 0 To .FS_Destinations.Length - 1
-                                    .FS_Destinations(ForVar_Cnt).Flush()
-                                    .FS_Destinations(ForVar_Cnt).Close()
-                                    .FS_Destinations(ForVar_Cnt).Dispose()
+                                    If .FS_Destinations(ForVar_Cnt) IsNot Nothing Then
+                                        .FS_Destinations(ForVar_Cnt).Flush()
+                                        .FS_Destinations(ForVar_Cnt).Close()
+                                        .FS_Destinations(ForVar_Cnt).Dispose()
+                                    End If
                                     .FS_Destinations(ForVar_Cnt) = Nothing
                                 Next
                                 .FS_Destinations = Nothing
@@ -378,7 +573,10 @@ Partial Public Class CYRIBEXFile
                                         If String.IsNullOrEmpty(ClsRef_FileCopyInfo.DestinationFiles(ForVar_Cnt)) = False Then
                                             If ClsRef_FileCopyInfo.DestinationFiles(ForVar_Cnt).Length < 260 Then
                                                 Dim OldFileInfo As New FileInfo(ClsRef_FileCopyInfo.DestinationFiles(ForVar_Cnt))
-                                                If NewFileInfo.Length = OldFileInfo.Length Then
+                                                ' Only a copy that ended with NoErr gets the source's metadata, so a
+                                                ' stopped, failed or never started copy keeps its own times even at
+                                                ' equal length.
+                                                If NewFileInfo.Length = OldFileInfo.Length AndAlso IntVal_EndStyle = CYRIBEXFileCopy_EndStyle.NoErr Then
                                                     If (OldFileInfo.Attributes And FileAttributes.ReadOnly) <> 0 Then
                                                         OldFileInfo.Attributes = OldFileInfo.Attributes Xor FileAttributes.ReadOnly
                                                     End If
@@ -449,11 +647,12 @@ Partial Public Class CYRIBEXFile
                                         ' STYLE_NOTCOPY, and the loop goes on with the next one.
                                         ClsRef_FileCopyInfo.CopyErrorStyle(ForVar_Cnt) = CYRIBEX_FILECOPY_ERROR_STYLE.STYLE_NOTCOPY
                                     Finally
-                                        ' Every entry not marked STYLE_NOTCOPY becomes
-                                        ' STYLE_NOERROR, including one skipped for a long path or
-                                        ' a length mismatch. A STYLE_NOTCOPY set before this point
-                                        ' is kept.
-                                        If ClsRef_FileCopyInfo.CopyErrorStyle(ForVar_Cnt) <> CYRIBEX_FILECOPY_ERROR_STYLE.STYLE_NOTCOPY Then
+                                        ' After a NoErr end every entry not marked STYLE_NOTCOPY
+                                        ' becomes STYLE_NOERROR, including one skipped for a long
+                                        ' path or a length mismatch. After any other end the entries
+                                        ' keep their value and so count as not copied. A
+                                        ' STYLE_NOTCOPY set before this point is kept.
+                                        If ClsRef_FileCopyInfo.CopyErrorStyle(ForVar_Cnt) <> CYRIBEX_FILECOPY_ERROR_STYLE.STYLE_NOTCOPY AndAlso IntVal_EndStyle = CYRIBEXFileCopy_EndStyle.NoErr Then
                                             ClsRef_FileCopyInfo.CopyErrorStyle(ForVar_Cnt) = CYRIBEX_FILECOPY_ERROR_STYLE.STYLE_NOERROR
                                         End If
                                     End Try

@@ -288,6 +288,11 @@ Partial Public Class CYRIBEXFile
             NotSourceFolder = 6  'ディレクトリがありません
             DestinationOverMaxPath = 7  'コピー先のパスがMAXパス長を超えています。
             NotReadSourceFile = 8 'コピー元ファイルが読み込めません。
+
+            '呼び出し側で使う別名
+            STYLE_NORMAL_END = NoErr            '正常終了
+            STYLE_EndPattern_Succeed = NoErr    'コピー成功（この値のときだけ成功）
+            STYLE_COPY_STOP = UserStop          '中止
         End Enum
 
         '*************************************************************************************************
@@ -546,12 +551,15 @@ Partial Public Class CYRIBEXFile
         Public Event Event_CopyFolder_FileDataWrite As CYRIBEXCopyFile.FileCopyEventHandler
         Private IntCls_Instance_Event_CopyFolder_FileDataWrite As CYRIBEXCopyFile.FileCopyEventHandler = Nothing
 
+        Public Event Event_CopyFolder_FileCopyEnd As CYRIBEXCopyFile.FileCopyEventHandler
         Private IntCls_Instance_Event_CopyFolder_FileCopyEnd As CYRIBEXCopyFile.FileCopyEventHandler = Nothing
 
         'End CopyFolder
+        Public Event Event_CopyFolderOneFolderEnd As CopyFolderEventHandler
         Private IntCls_Instance_Event_CopyFolderOneFolderEnd As CopyFolderEventHandler = Nothing
 
         'End CopyFolder
+        Public Event Event_CopyFolderEnd As CopyFolderEventHandler
         Private IntCls_Instance_Event_CopyFolderEnd As CopyFolderEventHandler = Nothing
 
 #End Region
@@ -581,6 +589,342 @@ Partial Public Class CYRIBEXFile
                 If Cls_File IsNot Nothing Then
                     Cls_File.Dispose()
                     Cls_File = Nothing
+                End If
+            Catch ex As Exception
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' イベントハンドラの登録。前に登録したハンドラは外してから登録するので、同じハンドラが二重に呼ばれない
+        ''' </summary>
+        Private Sub AddHandler_Event_CopyFolderOneAdd(ByVal Ev As CopyFolderEventHandler)
+            Try
+                If Ev IsNot Nothing Then
+                    RemoveHandler_Event_CopyFolderOneAdd()
+                    IntCls_Instance_Event_CopyFolderOneAdd = Ev
+                    AddHandler Event_CopyFolderOneAdd, IntCls_Instance_Event_CopyFolderOneAdd
+                End If
+            Catch ex As Exception
+            End Try
+        End Sub
+        Private Sub AddHandler_Event_CopyFolder_FileDataWrite(ByVal Ev As CYRIBEXCopyFile.FileCopyEventHandler)
+            Try
+                If Ev IsNot Nothing Then
+                    RemoveHandler_Event_CopyFolder_FileDataWrite()
+                    IntCls_Instance_Event_CopyFolder_FileDataWrite = Ev
+                    AddHandler Event_CopyFolder_FileDataWrite, IntCls_Instance_Event_CopyFolder_FileDataWrite
+                End If
+            Catch ex As Exception
+            End Try
+        End Sub
+        Private Sub AddHandler_Event_CopyFolder_FileCopyEnd(ByVal Ev As CYRIBEXCopyFile.FileCopyEventHandler)
+            Try
+                If Ev IsNot Nothing Then
+                    RemoveHandler_Event_CopyFolder_FileCopyEnd()
+                    IntCls_Instance_Event_CopyFolder_FileCopyEnd = Ev
+                    AddHandler Event_CopyFolder_FileCopyEnd, IntCls_Instance_Event_CopyFolder_FileCopyEnd
+                End If
+            Catch ex As Exception
+            End Try
+        End Sub
+        Private Sub AddHandler_Event_CopyFolderOneFolderEnd(ByVal Ev As CopyFolderEventHandler)
+            Try
+                If Ev IsNot Nothing Then
+                    RemoveHandler_Event_CopyFolderOneFolderEnd()
+                    IntCls_Instance_Event_CopyFolderOneFolderEnd = Ev
+                    AddHandler Event_CopyFolderOneFolderEnd, IntCls_Instance_Event_CopyFolderOneFolderEnd
+                End If
+            Catch ex As Exception
+            End Try
+        End Sub
+        Private Sub AddHandler_Event_CopyFolderEnd(ByVal Ev As CopyFolderEventHandler)
+            Try
+                If Ev IsNot Nothing Then
+                    RemoveHandler_Event_CopyFolderEnd()
+                    IntCls_Instance_Event_CopyFolderEnd = Ev
+                    AddHandler Event_CopyFolderEnd, IntCls_Instance_Event_CopyFolderEnd
+                End If
+            Catch ex As Exception
+            End Try
+        End Sub
+        ''' <summary>
+        ''' 登録したハンドラを外す。登録がなければ何もしない
+        ''' </summary>
+        Private Sub RemoveHandler_Event_CopyFolderOneAdd()
+            Try
+                If IntCls_Instance_Event_CopyFolderOneAdd IsNot Nothing Then
+                    RemoveHandler Event_CopyFolderOneAdd, IntCls_Instance_Event_CopyFolderOneAdd
+                    IntCls_Instance_Event_CopyFolderOneAdd = Nothing
+                End If
+            Catch ex As Exception
+            End Try
+        End Sub
+        Private Sub RemoveHandler_Event_CopyFolder_FileDataWrite()
+            Try
+                If IntCls_Instance_Event_CopyFolder_FileDataWrite IsNot Nothing Then
+                    RemoveHandler Event_CopyFolder_FileDataWrite, IntCls_Instance_Event_CopyFolder_FileDataWrite
+                    IntCls_Instance_Event_CopyFolder_FileDataWrite = Nothing
+                End If
+            Catch ex As Exception
+            End Try
+        End Sub
+        Private Sub RemoveHandler_Event_CopyFolder_FileCopyEnd()
+            Try
+                If IntCls_Instance_Event_CopyFolder_FileCopyEnd IsNot Nothing Then
+                    RemoveHandler Event_CopyFolder_FileCopyEnd, IntCls_Instance_Event_CopyFolder_FileCopyEnd
+                    IntCls_Instance_Event_CopyFolder_FileCopyEnd = Nothing
+                End If
+            Catch ex As Exception
+            End Try
+        End Sub
+        Private Sub RemoveHandler_Event_CopyFolderOneFolderEnd()
+            Try
+                If IntCls_Instance_Event_CopyFolderOneFolderEnd IsNot Nothing Then
+                    RemoveHandler Event_CopyFolderOneFolderEnd, IntCls_Instance_Event_CopyFolderOneFolderEnd
+                    IntCls_Instance_Event_CopyFolderOneFolderEnd = Nothing
+                End If
+            Catch ex As Exception
+            End Try
+        End Sub
+        Private Sub RemoveHandler_Event_CopyFolderEnd()
+            Try
+                If IntCls_Instance_Event_CopyFolderEnd IsNot Nothing Then
+                    RemoveHandler Event_CopyFolderEnd, IntCls_Instance_Event_CopyFolderEnd
+                    IntCls_Instance_Event_CopyFolderEnd = Nothing
+                End If
+            Catch ex As Exception
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' ファイル数・フォルダー数の集計中（表示用の総数を更新する）
+        ''' </summary>
+        Private Sub CopyFolder_FileFolderCountOneFileCallBack(ByVal sender As Object, ByVal e As CYRIBEXFileFolderCountEventArgs)
+            Try
+                If BlnCls_StopCopyFolder Then
+                    e.SearchStop = True
+                    Exit Sub
+                End If
+                IntCls_AllFileCount = e.FileCount
+                IntCls_AllFodlerCount = e.FolderCount
+                SetControl_CopyFolder(0)
+            Catch ex As Exception
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' ファイル数・フォルダー数の集計終了（総数が確定したのでプログレスバーの最大値に使う）
+        ''' </summary>
+        Private Sub CopyFolder_FileFolderCountEndCallBack(ByVal sender As Object, ByVal e As CYRIBEXFileFolderCountEventArgs)
+            Try
+                IntCls_AllFileCount = e.FileCount
+                IntCls_AllFodlerCount = e.FolderCount
+                SetControl_CopyFolder(1)
+            Catch ex As Exception
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' 1ファイル見つかった時（一覧取得のスレッド）。通知して、スキップでなければ同時コピー数の空きを待ってコピーを開始する
+        ''' </summary>
+        Private Sub CopyFolder_OneFileCallBack(ByVal sender As Object, ByVal e As CYRIBEXFileFolderListEventArgs)
+            Try
+                If BlnCls_StopCopyFolder Then
+                    e.SearchStop = True
+                    Exit Sub
+                End If
+                Dim StrVal_Source As String = e.AddPath
+                Dim StrVal_Destination As String = StrCls_CopyFolder_Destination_RootFolder & StrVal_Source.Substring(IntCls_CopyFolder_Source_RootFolderLength)
+
+                'コピー前の通知（SearchStop=Trueで中止、SkipFile=Trueでこのファイルを飛ばす）
+                Dim Cls_EventArgs As New CYRIBEXCopyFolderEventArgs(StrVal_Source, StrVal_Destination, CYRIBEXCopyFile.CYRIBEXFileCopy_EndStyle.Running)
+                RaiseEvent Event_CopyFolderOneAdd(Me, Cls_EventArgs)
+                If Cls_EventArgs.SearchStop Then
+                    BlnCls_StopCopyFolder = True
+                    e.SearchStop = True
+                    Exit Sub
+                End If
+
+                '上書きしない設定で既にあるファイルはスキップ
+                Dim BlnVal_Exists As Boolean = File.Exists(StrVal_Destination)
+                If Cls_EventArgs.SkipFile OrElse (BlnVal_Exists AndAlso (BlnCls_OverWrite = False OrElse
+                   ((File.GetAttributes(StrVal_Destination) And FileAttributes.ReadOnly) <> 0 AndAlso BlnCls_OverWriteReadOnly = False))) Then
+                    System.Threading.Interlocked.Increment(IntCls_SkipFileCount)
+                    SetControl_CopyFolder(0)
+                    Exit Sub
+                End If
+
+                Cls_File.CreateFolderToFilePath(StrVal_Destination)
+
+                '同時コピー数を超えないように待つ
+                Do While IntCls_CopyFolder_CopyFileCounter >= IntCls_CopyFolder_Copy_SimultaneouslyCounter AndAlso BlnCls_StopCopyFolder = False
+                    BlnCls_CopyFolder_WaiteCopyFile = True
+                    System.Threading.Thread.Sleep(IntCls_CopyFolder_CheckWaiteTime)
+                Loop
+                BlnCls_CopyFolder_WaiteCopyFile = False
+                If BlnCls_StopCopyFolder Then
+                    e.SearchStop = True
+                    Exit Sub
+                End If
+
+                ' The counter goes down in CopyFolder_FileCopyEndCallBack, which CopyFiles always
+                ' calls once, also when the copy cannot start.
+                System.Threading.Interlocked.Increment(IntCls_CopyFolder_CopyFileCounter)
+                Dim Cls_CopyFile As New CYRIBEXCopyFile
+                Cls_CopyFile.CopyCompare = BlnCls_CopyCompare
+                Cls_CopyFile.CopyFiles(StrVal_Source, New String() {StrVal_Destination}, BlnCls_OverWrite, BlnCls_OverWriteReadOnly,
+                                       AddressOf CopyFolder_FileDataWriteCallBack, AddressOf CopyFolder_FileCopyEndCallBack,
+                                       Cls_DispControl, New Object() {Cls_CopyFile, BlnVal_Exists})
+            Catch ex As Exception
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' 1ファイルのデータ書き込みごと（利用者へ転送し、中止の指示を伝える）
+        ''' </summary>
+        Private Sub CopyFolder_FileDataWriteCallBack(ByVal sender As Object, ByVal e As CYRIBEXCopyFile.CYRIBEXFileCopyEventArgs)
+            Try
+                ' CallbackObj holds this class's own bookkeeping, so it is not handed on.
+                e.CallbackObj = Nothing
+                RaiseEvent Event_CopyFolder_FileDataWrite(Me, e)
+                If e.SearchStop Then
+                    BlnCls_StopCopyFolder = True
+                End If
+                If BlnCls_StopCopyFolder Then
+                    e.SearchStop = True
+                End If
+            Catch ex As Exception
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' 1ファイルのコピー終了（件数を数え、利用者へ転送して、コピー用クラスを破棄する）
+        ''' </summary>
+        Private Sub CopyFolder_FileCopyEndCallBack(ByVal sender As Object, ByVal e As CYRIBEXCopyFile.CYRIBEXFileCopyEventArgs)
+            Try
+                Dim ObjVal_Info() As Object = CType(e.CallbackObj, Object())
+                e.CallbackObj = Nothing
+                Select Case e.EndStyle
+                    Case CYRIBEXCopyFile.CYRIBEXFileCopy_EndStyle.NoErr
+                        System.Threading.Interlocked.Increment(IntCls_CopyFileCount)
+                    Case CYRIBEXCopyFile.CYRIBEXFileCopy_EndStyle.UserStop
+                        System.Threading.Interlocked.Increment(IntCls_CopyErrFileCount)
+                        BlnCls_StopCopyFolder = True
+                    Case Else
+                        If BlnCls_OverWriteFileErrSkip AndAlso CBool(ObjVal_Info(1)) Then
+                            '既にあるファイルを上書きできなかった時はスキップ扱い
+                            System.Threading.Interlocked.Increment(IntCls_SkipFileCount)
+                        Else
+                            System.Threading.Interlocked.Increment(IntCls_CopyErrFileCount)
+                            If BlnCls_CopyErrorSkipNoStop = False Then
+                                'エラーで中止
+                                If IntCls_CopyFolder_EndStyle = CYRIBEXCopyFile.CYRIBEXFileCopy_EndStyle.NoErr Then
+                                    IntCls_CopyFolder_EndStyle = CYRIBEXCopyFile.CYRIBEXFileCopy_EndStyle.ErrStop
+                                End If
+                                BlnCls_StopCopyFolder = True
+                            End If
+                        End If
+                End Select
+                RaiseEvent Event_CopyFolder_FileCopyEnd(Me, e)
+                SetControl_CopyFolder(0)
+                CType(ObjVal_Info(0), CYRIBEXCopyFile).Dispose()
+            Catch ex As Exception
+            Finally
+                System.Threading.Interlocked.Decrement(IntCls_CopyFolder_CopyFileCounter)
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' 1フォルダー（サブフォルダーを含む）の一覧取得が終わった時
+        ''' </summary>
+        Private Sub CopyFolder_OneAllFolderCallBack(ByVal sender As Object, ByVal e As CYRIBEXFileFolderListEventArgs)
+            Try
+                If BlnCls_StopCopyFolder Then
+                    e.SearchStop = True
+                    Exit Sub
+                End If
+                ' The root arrives without its last separator, so it maps to the destination root.
+                Dim StrVal_Source As String = e.AddPath
+                Dim StrVal_Destination As String = StrCls_CopyFolder_Destination_RootFolder
+                If StrVal_Source.Length > IntCls_CopyFolder_Source_RootFolderLength Then
+                    StrVal_Destination &= StrVal_Source.Substring(IntCls_CopyFolder_Source_RootFolderLength)
+                End If
+                'CreateAllのときはファイルのないフォルダーも作る
+                If IntCls_CreateFolderStyle = CYRIBEX_CREATE_FOLDER_STYLE.CreateAll Then
+                    Cls_File.CreateFolder(StrVal_Destination)
+                End If
+                System.Threading.Interlocked.Increment(IntCls_CopyFolderCount)
+                SetControl_CopyFolder(0)
+                Dim Cls_EventArgs As New CYRIBEXCopyFolderEventArgs(StrVal_Source, StrVal_Destination, CYRIBEXCopyFile.CYRIBEXFileCopy_EndStyle.Running)
+                RaiseEvent Event_CopyFolderOneFolderEnd(Me, Cls_EventArgs)
+                If Cls_EventArgs.SearchStop Then
+                    BlnCls_StopCopyFolder = True
+                    e.SearchStop = True
+                End If
+            Catch ex As Exception
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' 一覧取得の終了。実行中のファイルコピーが全て終わるのを待ってから終了イベントを通知する
+        ''' </summary>
+        Private Sub CopyFolder_EndCallBack(ByVal sender As Object, ByVal e As CYRIBEXFileFolderListEventArgs)
+            Try
+                Do While IntCls_CopyFolder_CopyFileCounter > 0
+                    BlnCls_CopyFolder_WaiteCopyFile = True
+                    System.Threading.Thread.Sleep(IntCls_CopyFolder_CheckWaiteTime)
+                Loop
+                BlnCls_CopyFolder_WaiteCopyFile = False
+                If BlnCls_StopCopyFolder Then
+                    If IntCls_CopyFolder_EndStyle = CYRIBEXCopyFile.CYRIBEXFileCopy_EndStyle.NoErr Then
+                        IntCls_CopyFolder_EndStyle = CYRIBEXCopyFile.CYRIBEXFileCopy_EndStyle.UserStop
+                    End If
+                    If Cls_FileAndFolder_GetListFolderCount IsNot Nothing Then
+                        Cls_FileAndFolder_GetListFolderCount.StopGetFileFolderCount = True
+                    End If
+                End If
+                SetControl_CopyFolder(0)
+                Dim Cls_EventArgs As New CYRIBEXCopyFolderEventArgs(StrCls_CopyFolder_Source_RootFolder, StrCls_CopyFolder_Destination_RootFolder, IntCls_CopyFolder_EndStyle)
+                RaiseEvent Event_CopyFolderEnd(Me, Cls_EventArgs)
+                Cls_EventArgs = Nothing
+            Catch ex As Exception
+            Finally
+                RemoveHandler_Event_CopyFolderOneAdd()
+                RemoveHandler_Event_CopyFolder_FileDataWrite()
+                RemoveHandler_Event_CopyFolder_FileCopyEnd()
+                RemoveHandler_Event_CopyFolderOneFolderEnd()
+                RemoveHandler_Event_CopyFolderEnd()
+                If Cls_FileAndFolder_GetList IsNot Nothing Then
+                    Cls_FileAndFolder_GetList.Dispose_GetFileList_Collections()
+                End If
+                IntCls_CopyFolderRun = CYRIBEX_File_Run_Style.NotRunning
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' フォルダーコピーの表示コントロールを件数で更新する（フォームのスレッドで実行）
+        ''' </summary>
+        ''' <param name="IntVal_SetNo">1：総数が確定している</param>
+        Private Sub SetControl_CopyFolder(ByVal IntVal_SetNo As Integer)
+            Try
+                If Cls_DispControl IsNot Nothing AndAlso Cls_DispControl.Control IsNot Nothing Then
+                    Dim Cls_CopyFolderInfo As New CYRIBEX_CopyFolderInfo
+                    With Cls_CopyFolderInfo
+                        .Int_SetNo = IntVal_SetNo
+                        .Int_FileCount = IntCls_CopyFileCount
+                        .Int_SkipFileCount = IntCls_SkipFileCount
+                        .Int_CopyErrFileCount = IntCls_CopyErrFileCount
+                        .Int_AllFileCount = IntCls_AllFileCount
+                        .Int_FolderCount = IntCls_CopyFolderCount
+                        .Int_AllFolderCount = IntCls_AllFodlerCount
+                    End With
+                    For Each Cls_DispControlItem As CYRIBEX_DispControl In Cls_DispControl.Control
+                        If (Cls_DispControlItem.Int_ControlKind = CYRIBEX_DispControl_ControlKind.All OrElse Cls_DispControlItem.Int_ControlKind = CYRIBEX_DispControl_ControlKind.SelectCopyFolder) AndAlso
+                           Cls_DispControlItem.Obj_Control IsNot Nothing Then
+                            CType(Cls_DispControlItem.Obj_Control, System.Windows.Forms.Control).Parent.FindForm().Invoke(New SetControlCopyFolderHandler(AddressOf SetControl_CopyFolder_Sub), New Object() {Cls_CopyFolderInfo})
+                            Exit For
+                        End If
+                    Next
                 End If
             Catch ex As Exception
             End Try

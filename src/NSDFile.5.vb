@@ -292,7 +292,7 @@ Partial Public Class CYRIBEXFile
         ''' <returns></returns>
         ''' <remarks></remarks>
         <DllImport("Kernel32.dll", EntryPoint:="FindFirstFileW", CharSet:=CharSet.Unicode, SetLastError:=True, ExactSpelling:=True)>
-        Public Shared Function FindFirstFileW(<MarshalAs(UnmanagedType.VBByRefStr)> ByRef fileName As String, <Out()> <[In]()> ByVal findFileData As FindDataW) As IntPtr
+        Public Shared Function FindFirstFileW(<MarshalAs(UnmanagedType.LPWStr)> ByVal fileName As String, <Out()> <[In]()> ByVal findFileData As FindDataW) As IntPtr
         End Function
 
         ''' <summary>

@@ -65,6 +65,18 @@ Partial Public Class CYRIBEXFile
         SelectCopyFile = 1
         SelectCopyFolder = 2
 
+        ''' <summary>
+        ''' ライブラリ内部で使う別名（値は上の3つと同じ）。NotSelect(種別指定なし)は全処理で更新される。
+        ''' フォルダーコピーは All/NoSet と SelectCopyFolder を、ファイルコピーは
+        ''' Kind_Standard/TypeLabel と Kind_CYRIBEX/TypeProgress (=SelectCopyFile) を更新する。
+        ''' </summary>
+        All = NotSelect
+        NoSet = NotSelect
+        Kind_Standard = NotSelect
+        Kind_CYRIBEX = SelectCopyFile
+        TypeLabel = NotSelect
+        TypeProgress = SelectCopyFile
+
     End Enum
 
     Public Enum CYRIBEX_DispControl_Style As Integer

@@ -86,22 +86,22 @@ Partial Public Class CYRIBEXFile
 		ByRef lpFileSizeHigh As Integer) As Integer
 
 	Private Declare Unicode Function DeleteFileW Lib "kernel32.dll" ( _
-		ByVal lpFileName As String) As Integer
+		<MarshalAs(UnmanagedType.LPWStr)> ByVal lpFileName As String) As Integer
 
 	Private Declare Unicode Function RemoveDirectoryW Lib "kernel32.dll" ( _
-		ByVal lpFileName As String) As Integer
+		<MarshalAs(UnmanagedType.LPWStr)> ByVal lpFileName As String) As Integer
 
 
 
 	Private Declare Unicode Function GetFileAttributesW Lib "kernel32.dll" ( _
-		ByVal fileName As String) As Integer
+		<MarshalAs(UnmanagedType.LPWStr)> ByVal fileName As String) As Integer
 
 	Private Declare Unicode Function SetFileAttributesW Lib "kernel32.dll" ( _
-		ByVal fileName As String, _
+		<MarshalAs(UnmanagedType.LPWStr)> ByVal fileName As String, _
 		ByVal dwFileAttributes As Integer) As Boolean
 
 	Private Declare Unicode Function CreateDirectoryW Lib "kernel32.dll" ( _
-		ByVal lpPathName As String, _
+		<MarshalAs(UnmanagedType.LPWStr)> ByVal lpPathName As String, _
 		ByRef lpSecurityAttributes As CYRIBEX_SECURITY_ATTRIBUTES) As Integer
 
 
