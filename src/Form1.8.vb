@@ -257,10 +257,9 @@ Partial Public Class Form1
                                 If String.IsNullOrEmpty(ExName) = False Then
                                     ExName = ExName.ToUpper
                                     ' The allowed-extension list is wrapped in commas and searched
-                                    ' for ExName anywhere inside it. With Str_Get_ExName
-                                    ' "txt,doc", the search runs on ",TXT,DOC," and "DOC" is found
-                                    ' at index 5.
-                                    If ("," & ClsInfo.Str_Get_ExName.ToUpper() & ",").IndexOf(ExName) <> -1 Then
+                                    ' for ",ExName,". With Str_Get_ExName "txt,doc", the search
+                                    ' runs on ",TXT,DOC," and ",DOC," is found at index 4.
+                                    If ("," & ClsInfo.Str_Get_ExName.ToUpper() & ",").IndexOf("," & ExName & ",") <> -1 Then
                                         ' STYLE_SELECT keeps only files whose extension is listed.
                                         ' Any other style except STYLE_UNSELECT drops the listed
                                         ' ones instead.
