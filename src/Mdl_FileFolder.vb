@@ -98,13 +98,13 @@ Module Mdl_FileFolder
     End Function
 
     ''' <summary>
-    ''' ファイル名に使用できる文字だけか（Path.GetInvalidFileNameChars を含まない）
+    ''' ファイル名に使用できる文字だけか（Windows のファイル名に使えない \ / : * ? " < > | を含まない）
     ''' </summary>
     Public Function IsOkFileNameString(ByVal StrVal_Value As String) As Boolean
         Dim BlnRtn As Boolean = False
         Try
             If (StrVal_Value IsNot Nothing) Then
-                BlnRtn = (StrVal_Value.IndexOfAny(Path.GetInvalidFileNameChars()) = -1)
+                BlnRtn = (StrVal_Value.IndexOfAny("\/:*?""<>|".ToCharArray()) = -1)
             End If
         Catch ex As Exception
         End Try
