@@ -331,10 +331,9 @@ Partial Public Class CYRIBEXFile
                     Dim StrLc_UserPath As String = Cls_File.CutLastPath(StrVal_FileName)
                     If Cls_File.IsFolder(StrLc_UserPath) = False Then Cls_File.CreateFolder(StrLc_UserPath)
                 End If
-                ' OpenOrCreate does not truncate. Writing starts at the beginning and overwrites
-                ' existing bytes, and older content past the last byte written stays in the file.
+                ' Create truncates an existing file, so a reopened log holds only the new run.
                 ' FileShare.ReadWrite lets others read and write at the same time.
-                Cls_WFs = New IO.FileStream(StrVal_FileName, IO.FileMode.OpenOrCreate, System.IO.FileAccess.ReadWrite, System.IO.FileShare.ReadWrite)
+                Cls_WFs = New IO.FileStream(StrVal_FileName, IO.FileMode.Create, System.IO.FileAccess.ReadWrite, System.IO.FileShare.ReadWrite)
                 Cls_Sw = New IO.StreamWriter(Cls_WFs, ClsVal_Encoding)
                 Cls_Sw.NewLine = StrVal_NewLineCode
                 StrCls_FileName = StrVal_FileName
