@@ -318,11 +318,12 @@ Public Class Dialog_Bat_Wizard
                             With CtrlPanel_Panel(i)
                                 .BackColor = System.Drawing.Color.Transparent
                                 ' All pages share the same origin and size, so only the visible
-                                ' one shows.
+                                ' one shows. The size is Panel1's (designer 420 x 264, as scaled
+                                ' with the form's font), so a scaled page is not cut off.
                                 .Top = Me.Int_Panel_TOP
                                 .Left = Me.Int_Panel_LEFT
-                                .Width = 420
-                                .Height = 264
+                                .Width = Panel1.Width
+                                .Height = Panel1.Height
                                 If i <> 0 Then
                                     .Enabled = False
                                     .Visible = False

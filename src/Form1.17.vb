@@ -1068,6 +1068,8 @@ Partial Public Class Form1
 
                     If .ShowDialog = Windows.Forms.DialogResult.OK Then
 
+                        ' 読めないファイルでは設定が変わらないため、画面の内容を先に設定へ入れておく
+                        SetControl(False)
                         ReadProgramIni(.FileName, Mdl_Main.ClsPub_PgInfo)
                         ' Refreshes the controls from the settings just loaded.
                         SetControl(True)
@@ -1102,6 +1104,8 @@ Partial Public Class Form1
 
                     If .ShowDialog = Windows.Forms.DialogResult.OK Then
 
+                        ' 画面の内容を保存する設定に入れる
+                        SetControl(False)
                         ' The selected tab index is saved as the copy mode, so the tab order must
                         ' match the enum values.
                         Mdl_Main.ClsPub_PgInfo.Int_CopyMode = CType(Me.TabControl1.SelectedIndex, CYRIBEX_DIFFERENCE_COPY_MODE)

@@ -920,6 +920,8 @@ Partial Public Class Form1
 #Region "[バッチ作成ウィザード]"
     Private Sub BAT_File_TSMI_Click(sender As Object, e As EventArgs) Handles BAT_File_TSMI.Click
         Try
+            ' 「現在の設定内容で変換」で保存する設定に画面の内容を入れる
+            SetControl(False)
             ' The selected tab index is cast straight to the copy mode, so the tab order must
             ' match the enum values of CYRIBEX_DIFFERENCE_COPY_MODE. The mode is stored before
             ' the wizard is shown.

@@ -46,8 +46,7 @@ Partial Public Class Form1
                             .Cls_PluralityFolder_RadioButton = RB_Mode01_01_02
                             .Cls_FolderPanel = P_Mode01_01
                             .Str_Name = "比較元"
-                            ' Cls_SourceFolders is read once, at startup. Assigning a new object
-                            ' to that member later is not reflected in this field.
+                            ' SetControl_Mode01(True) points this at the list again after a load.
                             .Cls_FolderList = ClsPub_PgInfo.Cls_DIFF.Cls_SourceFolders
                         End With
                     Case Form1.CYRIBEX_PG_CTRL_NO.MODE01_02                     '比較先
@@ -74,8 +73,7 @@ Partial Public Class Form1
                             .Cls_PluralityFolder_RadioButton = RB_Mode01_02_01_02
                             .Cls_FolderPanel = P_Mode01_02_01_01
                             .Str_Name = "コピー先"
-                            ' Cls_CopySourceFolders is read once, here. A later replacement of
-                            ' that member does not reach this field.
+                            ' SetControl_Mode01(True) points this at the list again after a load.
                             .Cls_FolderList = ClsPub_PgInfo.Cls_DIFF.Cls_CopySourceFolders
                         End With
                     Case Form1.CYRIBEX_PG_CTRL_NO.MODE01_04_1                   '比較元のコピー先用のコピー先
@@ -522,6 +520,10 @@ Partial Public Class Form1
                             Txt_Mode01_03.Text = .Str_LogFile
                             Chk_Mode01_03_01.Checked = .Bln_AutoCreateLogFileName
                             Chk_Mode01_03_02.Checked = .Bln_CreateLogFileOnly
+
+                            ' 読込(ReadProgramIni)で差し替わった一覧を複数フォルダーの編集に使う
+                            Cls_CtrlInfo(CYRIBEX_PG_CTRL_NO.MODE01_01).Cls_FolderList = .Cls_SourceFolders
+                            Cls_CtrlInfo(CYRIBEX_PG_CTRL_NO.MODE01_03).Cls_FolderList = .Cls_CopySourceFolders
 
                         End With
                     End If
