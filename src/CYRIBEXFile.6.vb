@@ -149,6 +149,11 @@ Partial Public Class CYRIBEXFile
                                    ((File.GetAttributes(StrVal_Path) And FileAttributes.ReadOnly) <> 0 AndAlso BlnVal_OverWriteReadOnly = False)) Then
                                 '上書きしない
                             Else
+                                'コピー先のフォルダーがなければ作る（呼び出し側はフォルダーの作成をファイルのコピーの後に行う）
+                                If File.Exists(StrVal_Path) = False Then
+                                    If Cls_File Is Nothing Then Cls_File = New CYRIBEXFile
+                                    Cls_File.CreateFolderToFilePath(.DestinationFiles(IntVal_Cnt))
+                                End If
                                 If File.Exists(StrVal_Path) = True Then
                                     '読み取り専用を外す（終了時にコピー元の属性が設定される）
                                     File.SetAttributes(StrVal_Path, File.GetAttributes(StrVal_Path) And Not FileAttributes.ReadOnly)

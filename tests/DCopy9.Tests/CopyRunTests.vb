@@ -1,0 +1,105 @@
+Imports System.Windows.Forms
+Imports DCopy9
+
+Public Class CopyRunTests
+
+    Private Shared ReadOnly DateSrc As New Date(2020, 5, 6, 7, 8, 10)
+
+    ' コピーモードの設定を PgInfo.xml に書き、Form1 を起動してコピー開始を押す(確認は全て「はい」)。
+    Private Shared Function Run(ByVal ClsInfo As Cls_Main.CYRIBEXPgInfo) As MsgBoxAnswerer
+        UseTempDataFolder()
+        ClsInfo.Int_CopyMode = Cls_Main.CYRIBEX_DIFFERENCE_COPY_MODE.MODE_COPY
+        WriteProgramIni(ClsInfo, Path.Combine(GetPgCommonDataFolder(True, Nothing, Nothing, False, Nothing), "PgInfo.xml"))
+        Mdl_Main.ClsPub_PgInfo = New Cls_Main.CYRIBEXPgInfo
+        BlnPub_CopyStopFlag = False
+        Dim ClsAnswer As New MsgBoxAnswerer
+        Using ClsForm As New Form1
+            ClsForm.Show()
+            Application.DoEvents()
+            Assert.Equal(1, ClsForm.TabControl1.SelectedIndex)
+            ClsForm.Btn_Copy.PerformClick()
+        End Using
+        ClsAnswer.Dispose()
+        Return ClsAnswer
+    End Function
+
+    Private Shared Function FolderInfo(ByVal StrFolders() As String, ByVal BlnChecked() As Boolean) As Cls_Main.CYRIBEXPgInfo_FolderInfo
+        Return New Cls_Main.CYRIBEXPgInfo_FolderInfo With {.Str_Folders = StrFolders, .Bln_Folders = BlnChecked, .Str_Account_Folders = New String(StrFolders.Length - 1) {}}
+    End Function
+
+    ' 1 つのコピー元からチェックした 2 つのコピー先へ(チェックなしの 3 つ目には何も入らない)。
+    ' 上書き規則「最終更新日が新しいファイルを残す」: 新しいコピー先は残り、古いコピー先は上書き。
+    ' コピー先にないフォルダーもでき、ファイルの日時はコピー元と同じ。
+    <Fact>
+    Public Sub CopyMode_CopiesOneSourceToTheCheckedDestinations()
+        Dim StrRoot As String = NewTempDir()
+        Dim StrSrc As String = Path.Combine(StrRoot, "src")
+        Dim StrDst() As String = {Path.Combine(StrRoot, "d1"), Path.Combine(StrRoot, "d2"), Path.Combine(StrRoot, "d3")}
+        WriteFile(Path.Combine(StrSrc, "a.txt"), "source a")
+        WriteFile(Path.Combine(StrSrc, "sub", "b.txt"), "source b")
+        File.SetLastWriteTime(Path.Combine(StrSrc, "a.txt"), DateSrc)
+        File.SetLastWriteTime(Path.Combine(StrSrc, "sub", "b.txt"), DateSrc)
+        WriteFile(Path.Combine(StrDst(0), "a.txt"), "newer dest")
+        File.SetLastWriteTime(Path.Combine(StrDst(0), "a.txt"), DateSrc.AddDays(1))
+        WriteFile(Path.Combine(StrDst(0), "sub", "b.txt"), "older dest")
+        File.SetLastWriteTime(Path.Combine(StrDst(0), "sub", "b.txt"), DateSrc.AddDays(-1))
+        Directory.CreateDirectory(StrDst(1))
+        Directory.CreateDirectory(StrDst(2))
+
+        Dim ClsInfo As New Cls_Main.CYRIBEXPgInfo
+        With ClsInfo.Cls_Copy
+            .Int_CopySourceStyle = Cls_Main.CYRIBEX_DIFFERENCE_FOLDER_STYLE.STYLE_ONE_FOLDER
+            .Str_CopySourceFolder1 = StrSrc
+            .Bln_CopySourceSubFolder1 = True
+            .Int_CopySourceOverWriteStyle = Cls_Main.CYRIBEX_COPY_OVERWRITE_STYLE.STYLE_NEWTIMESTAMP
+            .Cls_CopySourceOne_DestinationFolders = FolderInfo(StrDst, {True, True, False})
+        End With
+        Dim ClsAnswer As MsgBoxAnswerer = Run(ClsInfo)
+
+        Assert.True(ClsAnswer.Saw("コピーが終わりました。"), String.Join(" / ", ClsAnswer.Texts))
+        Assert.Equal("newer dest", File.ReadAllText(Path.Combine(StrDst(0), "a.txt")))
+        Assert.Equal("source b", File.ReadAllText(Path.Combine(StrDst(0), "sub", "b.txt")))
+        Assert.Equal("source a", File.ReadAllText(Path.Combine(StrDst(1), "a.txt")))
+        Assert.Equal("source b", File.ReadAllText(Path.Combine(StrDst(1), "sub", "b.txt")))
+        Assert.Equal(DateSrc, File.GetLastWriteTime(Path.Combine(StrDst(1), "sub", "b.txt")))
+        Assert.Empty(Directory.GetFileSystemEntries(StrDst(2)))
+    End Sub
+
+    ' チェックした複数のコピー元から 1 つのコピー先へ、コピー元の最下層フォルダー名を作り、
+    ' コピーリスト(Shift_JIS、引用符付きの行あり)に書かれたファイルだけをコピーする。
+    <Fact>
+    Public Sub CopyMode_CopiesTheListedFilesOfTheCheckedSourcesIntoOneFolder()
+        Dim StrRoot As String = NewTempDir()
+        Dim StrSrc() As String = {Path.Combine(StrRoot, "s1"), Path.Combine(StrRoot, "s2"), Path.Combine(StrRoot, "s3")}
+        For Each StrOne As String In StrSrc
+            WriteFile(Path.Combine(StrOne, "日本語.txt"), Path.GetFileName(StrOne) & " jp")
+            WriteFile(Path.Combine(StrOne, "sub", "b.log"), Path.GetFileName(StrOne) & " b")
+            WriteFile(Path.Combine(StrOne, "other.txt"), "not listed")
+        Next
+        Dim StrDst As String = Path.Combine(StrRoot, "dst")
+        Directory.CreateDirectory(StrDst)
+        Dim StrList As String = Path.Combine(StrRoot, "list.txt")
+        File.WriteAllText(StrList, "日本語.txt" & vbCrLf & """b.log""" & vbCrLf, Text.Encoding.GetEncoding(932))
+
+        Dim ClsInfo As New Cls_Main.CYRIBEXPgInfo
+        With ClsInfo.Cls_Copy
+            .Int_CopySourceStyle = Cls_Main.CYRIBEX_DIFFERENCE_FOLDER_STYLE.STYLE_ANY_FOLDER
+            .Cls_CopySourceFolders = FolderInfo(StrSrc, {True, True, False})
+            .Bln_CopySourceFoldersSub = True
+            .Str_CopySourceAny_DestinationFolder = StrDst
+            .Int_CopySourceAnyOverWriteStyle = Cls_Main.CYRIBEX_COPY_OVERWRITE_STYLE.STYLE_OVERWRITE
+            .Bln_CopySourceAny_CreateLastFolder = True
+            .Int_CopySourceAny_CopyObject = Cls_Main.CYRIBEX_COPY_OBJECT_STYLE.STYLE_LIST
+            .Int_CopySourceAny_TargetStyle = Cls_Main.CYRIBEX_COPY_TARGET_STYLE.STYLE_LIST_COPY
+            .Str_CopySourceAny_CopyList = StrList
+            .Enc_ListEncodeing = Text.Encoding.GetEncoding(932)
+        End With
+        Dim ClsAnswer As MsgBoxAnswerer = Run(ClsInfo)
+
+        Assert.True(ClsAnswer.Saw("コピーが終わりました。"), String.Join(" / ", ClsAnswer.Texts))
+        Dim StrLanded() As String = Directory.GetFiles(StrDst, "*", SearchOption.AllDirectories).Select(Function(s) s.Substring(StrDst.Length + 1)).OrderBy(Function(s) s, StringComparer.Ordinal).ToArray()
+        Assert.Equal({Path.Combine("s1", "sub", "b.log"), Path.Combine("s1", "日本語.txt"), Path.Combine("s2", "sub", "b.log"), Path.Combine("s2", "日本語.txt")}, StrLanded)
+        Assert.Equal("s2 jp", File.ReadAllText(Path.Combine(StrDst, "s2", "日本語.txt")))
+    End Sub
+
+End Class
