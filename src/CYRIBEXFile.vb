@@ -622,7 +622,7 @@ Exit_Try:
             ' If the last dot lies before a separator, it belongs to a folder, so the extension is
             ' appended: C:\a.d\b with log gives C:\a.d\b.log. Otherwise the extension is replaced:
             ' C:\a\b.txt gives C:\a\b.log, or C:\a\b when StrVal_ExName is empty. With no dot
-            ' anywhere, the input is returned as passed.
+            ' anywhere, the extension is appended: C:\a\b with log gives C:\a\b.log.
             Dim intLocal_IdxN As Integer = StrLocal_Path.LastIndexOf("."c)
             If intLocal_IdxN <> -1 Then
                 If StrLocal_Path.IndexOf(Path.DirectorySeparatorChar, intLocal_IdxN) <> -1 Then
@@ -633,6 +633,8 @@ Exit_Try:
                         ChangeExName = ChangeExName & "." & StrVal_ExName
                     End If
                 End If
+            Else
+                ChangeExName = StrLocal_Path & "." & StrVal_ExName
             End If
 Exit_Try:
         Catch ex As Exception

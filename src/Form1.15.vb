@@ -368,7 +368,7 @@ Partial Public Class Form1
                     StrAncestorName As String = Nothing,
                     StrMirrorRootFolder As String = ClsPub_PgInfo.Cls_Mirror.Str_DestinationFolder,
                     StrCmpWkDst As String = Me.Cls_CYRIBEXFile.AddLastDirectorySeparatorChar(
-                        ClsPub_PgInfo.Cls_Mirror.Str_DestinationFolder),
+                        ClsPub_PgInfo.Cls_Mirror.Str_DestinationFolder).ToUpper,
                     StrMirrorDestinationCurrentFolder As String = Nothing, StrDestinationAncestorName As String = Nothing,
                     ClsStatusTmp() As CYRIBEXMirror.CYRIBEX_MIRROR_INFO_ITEM = Nothing, IntStatusIndex As Integer = 0,
                     IntECIWKL As Integer = 0, ArryListTmp As New ArrayList
@@ -409,7 +409,7 @@ Partial Public Class Form1
                                     Me.IntCls_Mirror_TotalFileCount += 1
                                     Me.SetFormMsg(IntFileCountWk.ToString(), CYRIBEX_PG_FromMsg_Style.FileCount)
 
-                                    ' フォルダー名はルートフォルダーで始まるかチェック
+                                    ' フォルダー名はルートフォルダーで始まるかチェック（両方とも大文字で比較）
                                     If ClsInfoListWk.Str_Name.ToUpper.StartsWith(StrCmpWkDst) Then
                                         ' 先頭から一致する場合はシステム用情報を除去しない
                                         ' オブジェクトのフルパスを設定
