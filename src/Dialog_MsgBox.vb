@@ -75,10 +75,11 @@ Public Class Dialog_MsgBox
         End Set
     End Property
 
-    Private Sub Dialog_MsgBox_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+    Private Sub Dialog_MsgBox_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated, MyBase.Shown
         Try
             ' Activated fires each time the dialog regains focus, so this flag keeps the countdown
-            ' from restarting.
+            ' from restarting. Shown also starts it, for desktops that never activate a modeless
+            ' window shown by Show().
             If BlnCls_Start = False Then
                 Tm_Count.Enabled = True         'タイマスタート
                 Set_Me_Text(GetMyAppTitle)

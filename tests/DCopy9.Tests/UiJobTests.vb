@@ -1,0 +1,89 @@
+Imports System.Windows.Forms
+Imports DCopy9
+
+Public Class UiJobTests
+
+    ''' <summary>Form1 started as the program starts it, on a PgInfo.xml written with the given settings.</summary>
+    Private Function StartForm(ByVal ClsInfo As Cls_Main.CYRIBEXPgInfo) As Form1
+        UseTempDataFolder()
+        WriteProgramIni(ClsInfo, Path.Combine(GetPgCommonDataFolder(True, Nothing, Nothing, False, Nothing), "PgInfo.xml"))
+        Mdl_Main.ClsPub_PgInfo = New Cls_Main.CYRIBEXPgInfo
+        BlnPub_CopyStart = False
+        BlnPub_CopyStopFlag = False
+        Dim ClsForm As New Form1
+        ClsForm.Show()
+        Application.DoEvents()
+        Return ClsForm
+    End Function
+
+    ' J17: 中止 on the progress form, confirmed in Dialog_MsgBox, ends a copy-mode run early.
+    <Fact>
+    Public Sub Stop_EndsTheRunEarly()
+        Dim StrSrc As String = NewTempDir(), StrDst As String = NewTempDir()
+        For i As Integer = 1 To 400
+            File.WriteAllBytes(Path.Combine(StrSrc, "f" & i & ".bin"), New Byte(256 * 1024 - 1) {})
+        Next
+        Dim ClsInfo As New Cls_Main.CYRIBEXPgInfo
+        ClsInfo.Int_CopyMode = Cls_Main.CYRIBEX_DIFFERENCE_COPY_MODE.MODE_COPY
+        ClsInfo.Cls_Copy.Str_CopySourceFolder1 = StrSrc
+        With ClsInfo.Cls_Copy.Cls_CopySourceOne_DestinationFolders
+            .Str_Folders = {StrDst}
+            .Bln_Folders = {True}
+            .Str_Account_Folders = {Nothing}
+        End With
+        Using ClsForm As Form1 = StartForm(ClsInfo), ClsAnswer As New MsgBoxAnswerer, ClsStopper As New Timer With {.Interval = 200}
+            ' Once the progress form is up: 中止, then OK in the confirmation.
+            AddHandler ClsStopper.Tick,
+                Sub()
+                    Dim ClsMsg As Frm_CopyMsg = ClsForm.Controls.OfType(Of Frm_CopyMsg)().FirstOrDefault()
+                    Dim ClsAsk As Dialog_MsgBox = Application.OpenForms.OfType(Of Dialog_MsgBox)().FirstOrDefault()
+                    If ClsAsk IsNot Nothing Then
+                        ClsStopper.Stop()
+                        ClsAsk.OK_Button.PerformClick()
+                    ElseIf ClsMsg IsNot Nothing AndAlso Directory.GetFiles(StrDst).Length > 5 Then
+                        ClsMsg.Btn_Stop_01.PerformClick()
+                    End If
+                End Sub
+            ClsStopper.Start()
+            ClsForm.Btn_Copy.PerformClick()
+            Assert.True(ClsAnswer.Saw("コピーを中止しました。"), String.Join(" / ", ClsAnswer.Texts))
+            Assert.InRange(Directory.GetFiles(StrDst).Length, 1, 399)
+        End Using
+    End Sub
+
+    ' J17: left unanswered, the stop question closes itself when its count runs out, without stopping.
+    <Fact>
+    Public Sub StopQuestion_TimesOutWithoutStopping()
+        BlnPub_CopyStopFlag = False
+        Using ClsAsk As New Dialog_MsgBox With {.MsgText = "コピーを中止します。", .TimeCount = 1}
+            ClsAsk.Show()
+            Dim ClsWatch As Stopwatch = Stopwatch.StartNew()
+            Do While ClsAsk.Visible AndAlso ClsWatch.ElapsedMilliseconds < 5000
+                Application.DoEvents()
+                Threading.Thread.Sleep(20)
+            Loop
+            Assert.False(ClsAsk.Visible)
+            Assert.Equal(DialogResult.Cancel, ClsAsk.DialogResult)
+            Assert.False(BlnPub_CopyStopFlag)
+        End Using
+    End Sub
+
+    ' J19: closing asks first; No keeps the window open, Yes closes it and saves PgInfo.xml.
+    <Fact>
+    Public Sub Exit_AsksAndSavesTheSettings()
+        Using ClsForm As Form1 = StartForm(New Cls_Main.CYRIBEXPgInfo), ClsAnswer As New MsgBoxAnswerer
+            ClsForm.Txt_Mode03_02.Text = "/tmp/終了時の保存"
+            ClsAnswer.Answer = DialogResult.No
+            ClsForm.Close()
+            Assert.True(ClsAnswer.Saw("プログラムを終了します。"))
+            Assert.True(ClsForm.Visible)
+            ClsAnswer.Answer = DialogResult.Yes
+            ClsForm.Close()
+            Assert.False(ClsForm.Visible)
+        End Using
+        Dim ClsSaved As New Cls_Main.CYRIBEXPgInfo
+        ReadProgramIni(StrPub_PgInfoFileName, ClsSaved)
+        Assert.Equal("/tmp/終了時の保存", ClsSaved.Cls_Mirror.Str_DestinationFolder)
+    End Sub
+
+End Class
