@@ -24,11 +24,6 @@ Partial Public Class Form1
 
                 Cls_OneLogInfo = CType(e.CallbackObj, CYRIBEX_COPY_FILE_LOG_INFO)
 
-                ' Clears this copy number's flag in the shared array. Int_CopyNo must be inside
-                ' the array bounds, or the outer Catch swallows the error and nothing else in this
-                ' handler runs, including the end-style update.
-                BlnCls_CopyFiles_CopyFileEnd_Callback(Cls_OneLogInfo.Int_CopyNo) = False
-
                 Dim ClsLocal_FileInfoPara As CYRIBEXFile.CYRIBEXCopyFile.CYRIBEX_CopyFileInfo
                 Dim BlnLocal_ErrorInfoEnd As Boolean
 
@@ -156,6 +151,9 @@ Partial Public Class Form1
 
                 End With
 
+                ' Cleared only after the log lines and times are written: this runs on the copy
+                ' thread, and the main thread reuses the slot and writes the log once it is False.
+                BlnCls_CopyFiles_CopyFileEnd_Callback(Cls_OneLogInfo.Int_CopyNo) = False
 
             ElseIf TypeOf e.CallbackObj Is CYRIBEX_COPY_FILE_COPY_INFO Then
                 '通常コピー

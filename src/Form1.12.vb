@@ -98,7 +98,7 @@ Partial Public Class Form1
                                 End Select
                             Next Int_RefIndex
                         End If
-                        Str_LogValue = Str_LogValue & (Space(2)) & ("[比較元フォルダー]")
+                        Str_LogValue = Str_LogValue & (Space(2)) & ("[比較先フォルダー]")
                         If Cls_Diff.Bln_DestinationSubFolder = False Then
                             Str_LogValue = Str_LogValue & ("[サブフォルダーは含みません]") & vbNewLine
                         ElseIf Cls_Diff.Bln_DestinationSubFolder = True Then
@@ -445,8 +445,11 @@ Partial Public Class Form1
                     Case CYRIBEX_PG_LOG_WRITE_STYLE.STYLE_DATA
                         ' ObjVal_Data is written as given, so the column layout under the legend
                         ' header is set by the caller. Passing Nothing throws, and the method
-                        ' returns False with nothing written.
-                        Cls_LogFile.AppendSW_Line(ObjVal_Data.ToString, False)
+                        ' returns False with nothing written. Copy threads write here at the same
+                        ' time when several files are copied at once, so one writer at a time.
+                        SyncLock Cls_LogFile
+                            Cls_LogFile.AppendSW_Line(ObjVal_Data.ToString, False)
+                        End SyncLock
 
                     Case CYRIBEX_PG_LOG_WRITE_STYLE.STYLE_RESULT_COUNT
                         '// ログファイルカウント結果

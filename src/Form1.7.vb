@@ -78,6 +78,12 @@ Partial Public Class Form1
                                     ArrList_ConnectNetDrive.Add(.Cls_SourceFolders)
                                 End If
                         End Select
+                        '比較先フォルダー
+                        If String.IsNullOrEmpty(.Str_Account_DestinationFolder) = False Then
+                            Dim ClsL_Folder As Cls_Main.CYRIBEXPgInfo_FolderInfo = Nothing
+                            GetPgInfo_FolderInfo(.Str_DestinationFolder, .Str_Account_DestinationFolder, ClsL_Folder)
+                            ArrList_ConnectNetDrive.Add(ClsL_Folder)
+                        End If
                         '------------------------------------------------------比較元先クラスの作成-------------------------------------------------------------
                         Select Case .Int_CopyFolderAnyStyle
                             Case CYRIBEX_DIFFERENCE_COPY_FOLDER_STYLE.STYLE_ONE_FOLDER '比較元、比較先にコピー 1フォルダー

@@ -70,9 +70,11 @@ Partial Public Class Form1
                 ' Source folders are sorted by their SortName key before the file pass. The Int_No
                 ' given to each file below is therefore its folder's position in this sorted
                 ' order.
-                If Cls_SourceFileList.Count > 0 Then
-                    Dim SortClass As New CYRIBEXSort.Item_StringSort
-                    Cls_SourceFileList.Sort(SortClass)
+                If Cls_SourceFolderList.Count > 0 Then
+                    Using CYRIBEXDataSort As New CYRIBEXSort.CYRIBEXArrayListDataSort
+                        CYRIBEXDataSort.List = Cls_SourceFolderList
+                        CYRIBEXDataSort.ShellSort_ItemStringSort()
+                    End Using
                 End If
 
                 Me.IntCls_ProgressMsgCount = 0
