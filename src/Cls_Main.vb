@@ -200,9 +200,10 @@ Public Class Cls_Main
         Public Int_CompareStyle As CYRIBEX_DIFFERENCE_COMPARE_STYLE = CYRIBEX_DIFFERENCE_COMPARE_STYLE.STYLE_DIFFER
         Public Int_CompareStyle2 As CYRIBEX_DIFFERENCE_COMPARE_STYLE2 = CYRIBEX_DIFFERENCE_COMPARE_STYLE2.STYLE_DIFFER_AL_LFILE
         Public Int_CompareWay As CYRIBEX_DIFFERENCE_COMPARE_WAY = CYRIBEX_DIFFERENCE_COMPARE_WAY.COMP_QUICK
-        Public Bln_CW_TimeStamp As Boolean = False
+        'クイック比較は比較内容が 1 つ以上必要(Dialog_DIFF_Option の OK)なため、日付とサイズで比較する
+        Public Bln_CW_TimeStamp As Boolean = True
         Public Bln_CW_TimeStamp_Not2Second As Boolean = False
-        Public Bln_CW_FileSize As Boolean = False
+        Public Bln_CW_FileSize As Boolean = True
         Public Bln_CW_FileAttributes As Boolean = False
         Public Bln_CW_BINARY As Boolean = False
         Public Int_CW_FA_CheckStyle As CYRIBEX_DIFFERENCE_FILE_ATTRIBUTES_CHECK_STYLE = CYRIBEX_DIFFERENCE_FILE_ATTRIBUTES_CHECK_STYLE.CHECK_ALL

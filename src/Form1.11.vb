@@ -225,8 +225,6 @@ Partial Public Class Form1
                 Dim Cls_OneLogInfo As CYRIBEX_MIRROR_FILE_COPY_INFO
                 Cls_OneLogInfo = CType(e.CallbackObj, CYRIBEX_MIRROR_FILE_COPY_INFO)
 
-                BlnCls_CopyFiles_CopyFileEnd_Callback(Cls_OneLogInfo.Int_CopyNo) = False
-
                 Select Case e.EndStyle
                     Case CYRIBEXFile.CYRIBEXCopyFile.CYRIBEXFileCopy_EndStyle.STYLE_EndPattern_Succeed
                         ' A failure while reading back or retiming the copied file is swallowed
@@ -236,9 +234,12 @@ Partial Public Class Form1
 
                             Dim Cls_DestinationFileDataInfo As CYRIBEXFile.CYRIBEXFileInfo
 
-                            ' Stores the copied file's size and write time in the mirror details,
-                            ' creating the details object when absent, then copies the source
-                            ' timestamps onto the file.
+                            ' Copies the source timestamps onto the file, then stores the copied
+                            ' file's size and write time in the mirror details, creating the
+                            ' details object when absent.
+                            If Not Cls_OneLogInfo.Cls_ItemInfo.Str_DestinationPath Is Nothing Then
+                                Cls_CYRIBEXFile.CopyFileTime(Cls_OneLogInfo.Cls_ItemInfo.Str_FullPath, Cls_OneLogInfo.Cls_ItemInfo.Str_DestinationPath)
+                            End If
                             Cls_DestinationFileDataInfo = Cls_CYRIBEXFile.GetFileDataInfo(Cls_OneLogInfo.Cls_ItemInfo.Str_DestinationPath, True)
                             If Cls_OneLogInfo.Cls_ItemInfo.Cls_DestinationDetails Is Nothing Then Cls_OneLogInfo.Cls_ItemInfo.Cls_DestinationDetails = New CYRIBEXMirror.CYRIBEX_MIRROR_DETAILS_INFO_ITEM
                             With Cls_OneLogInfo.Cls_ItemInfo.Cls_DestinationDetails
@@ -246,9 +247,6 @@ Partial Public Class Form1
                                 .Date_LastDateTime = Cls_DestinationFileDataInfo.LastWriteTime
                                 .Int64_Size = Cls_DestinationFileDataInfo.Length
                             End With
-                            If Not Cls_OneLogInfo.Cls_ItemInfo.Str_DestinationPath Is Nothing Then
-                                Cls_CYRIBEXFile.CopyFileTime(Cls_OneLogInfo.Cls_ItemInfo.Str_FullPath, Cls_OneLogInfo.Cls_ItemInfo.Str_DestinationPath)
-                            End If
 
                         Catch ex As Exception
 
@@ -261,6 +259,7 @@ Partial Public Class Form1
                         SetErrMsg(StrLocal_ErrorMsg, True)
 
                 End Select
+                BlnCls_CopyFiles_CopyFileEnd_Callback(Cls_OneLogInfo.Int_CopyNo) = False
             End If
 
             ' Holds the end style of the last callback that got this far. It is skipped if
@@ -787,13 +786,13 @@ Partial Public Class Form1
 
                     End Select
 
-                    ' The target keeps the value read from the file, while both bounds go through
-                    ' GetDateOnly. The file is rejected when it is before the lower bound or after
-                    ' the upper one.
+                    ' Both bounds go through GetDateOnly, and so does the target for the upper one,
+                    ' so a file of the end day itself is kept. The file is rejected when it is
+                    ' before the lower bound or after the upper one.
                     If BlnLocal_Past AndAlso Cls_TargetDate.CompareTo(Cls_NowDateDifference) < 0 Then
                         Exit Function
 
-                    ElseIf BlnLocal_Difference AndAlso Cls_TargetDate.CompareTo(Cls_NowData) > 0 Then
+                    ElseIf BlnLocal_Difference AndAlso Cls_CyribexDate.GetDateOnly(Cls_TargetDate).CompareTo(Cls_NowData) > 0 Then
                         Exit Function
 
                     End If
