@@ -10,7 +10,7 @@ Public Class AccountTests
         Dim StrShare As String = NewTempDir()
         Dim StrMark As String = Nothing
         Using ClsForm As Form1 = OptionDialogTests.OpenForm1(), ClsAnswer As New MsgBoxAnswerer,
-              DrvSet As New OptionDialogTests.ModalDialogDriver(Of Dialog_SetAccount)(Sub(s)
+              DrvSet As New ModalDialogDriver(Of Dialog_SetAccount)(Sub(s)
                                                                                           s.Txt_UserName.Text = "user1"
                                                                                           s.Txt_PW.Text = "pw1"
                                                                                           s.Txt_CheckPW.Text = "pw2"
@@ -18,7 +18,7 @@ Public Class AccountTests
                                                                                           s.Txt_CheckPW.Text = "pw1"
                                                                                           s.OK_Button.PerformClick()
                                                                                       End Sub),
-              DrvAcc As New OptionDialogTests.ModalDialogDriver(Of Dialog_Account)(Sub(d)
+              DrvAcc As New ModalDialogDriver(Of Dialog_Account)(Sub(d)
                                                                                        d.LV_Mirror_01.Items(0).Selected = True
                                                                                        d.Btn_Mirror_01.PerformClick()
                                                                                        StrMark = d.LV_Mirror_01.Items(0).Text

@@ -5,46 +5,6 @@ Imports DCopy9
 ' コントロールを変えて OK を押し、選んだ値が ClsPub_PgInfo に入ったことを確かめる。
 Public Class OptionDialogTests
 
-    ''' <summary>
-    ''' 生きている間、最初に表示された T 型のフォーム(テスト対象のコードが ShowDialog したもの)に
-    ''' Act を 1 回だけ行う。Act の後も開いたままなら閉じる(テストが止まらないように)。
-    ''' Dispose は、Act が行われなかったか例外を出した場合に例外を投げる。
-    ''' </summary>
-    Public Class ModalDialogDriver(Of T As Form)
-        Implements IDisposable
-
-        Private ReadOnly ActCls As Action(Of T)
-        Private ReadOnly ClsTimer As New Timer With {.Interval = 100}
-        Private BlnCls_Done As Boolean = False
-        Private ClsCls_Error As Exception = Nothing
-
-        Public Sub New(ByVal ActVal As Action(Of T))
-            ActCls = ActVal
-            AddHandler ClsTimer.Tick, AddressOf Tick
-            ClsTimer.Start()
-        End Sub
-
-        Private Sub Tick(sender As Object, e As EventArgs)
-            If BlnCls_Done Then Exit Sub
-            Dim ClsForm As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
-            If ClsForm Is Nothing Then Exit Sub
-            BlnCls_Done = True
-            Try
-                ActCls(ClsForm)
-            Catch ex As Exception
-                ClsCls_Error = ex
-            End Try
-            If ClsForm.DialogResult = DialogResult.None Then ClsForm.DialogResult = DialogResult.Cancel
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            ClsTimer.Stop()
-            ClsTimer.Dispose()
-            If ClsCls_Error IsNot Nothing Then Throw New Exception(GetType(T).Name & ": " & ClsCls_Error.Message, ClsCls_Error)
-            If Not BlnCls_Done Then Throw New Exception(GetType(T).Name & " was not shown")
-        End Sub
-    End Class
-
     ''' <summary>プログラムと同じように Form1 を作って表示する(データフォルダーは一時フォルダー)。</summary>
     Public Shared Function OpenForm1() As Form1
         UseTempDataFolder()

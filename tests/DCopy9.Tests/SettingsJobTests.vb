@@ -7,52 +7,6 @@ Imports DCopy9
 
 Public Class SettingsJobTests
 
-    ''' <summary>
-    ''' While alive, runs an action once on the first visible form of the given type name (a modal
-    ''' dialog that a menu handler opens), from the dialog's own message loop.
-    ''' </summary>
-    Private Class DialogDriver
-        Implements IDisposable
-
-        Private ReadOnly StrCls_TypeName As String
-        Private ReadOnly ActCls As Action(Of Form)
-        Private ReadOnly ClsTimer As New Timer With {.Interval = 100}
-
-        Public Sub New(ByVal StrTypeName As String, ByVal ActVal As Action(Of Form))
-            StrCls_TypeName = StrTypeName
-            ActCls = ActVal
-            AddHandler ClsTimer.Tick, AddressOf Tick
-            ClsTimer.Start()
-        End Sub
-
-        Private Sub Tick(sender As Object, e As EventArgs)
-            For Each ClsForm As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                If ClsForm.GetType().Name = StrCls_TypeName AndAlso ClsForm.Visible Then
-                    ClsTimer.Stop()
-                    ActCls(ClsForm)
-                    Exit For
-                End If
-            Next
-        End Sub
-
-        ''' <summary>Answers the open or save file dialog (Mono's dialog form) with a file name.</summary>
-        Public Shared Function FileDialog(ByVal StrFileName As String) As DialogDriver
-            Return New DialogDriver("DialogForm",
-                Sub(ClsForm)
-                    Dim ClsDlg As Object = ClsForm.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(ClsForm)
-                    Dim ClsFlags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-                    DirectCast(GetType(FileDialog).GetField("fileNameComboBox", ClsFlags).GetValue(ClsDlg), ComboBox).Text = StrFileName
-                    DirectCast(GetType(FileDialog).GetField("openSaveButton", ClsFlags).GetValue(ClsDlg), Button).PerformClick()
-                End Sub)
-        End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            ClsTimer.Stop()
-            ClsTimer.Dispose()
-        End Sub
-
-    End Class
-
     Private Shared Function CopyModeSettings(ByVal StrSrc As String, ByVal StrDst As String) As Cls_Main.CYRIBEXPgInfo
         Dim ClsInfo As New Cls_Main.CYRIBEXPgInfo
         ClsInfo.Int_CopyMode = Cls_Main.CYRIBEX_DIFFERENCE_COPY_MODE.MODE_COPY

@@ -67,3 +67,67 @@ Public Class MsgBoxAnswerer
     End Sub
 
 End Class
+
+''' <summary>
+''' While alive, runs an action once on the first visible form of the given type name (a modal
+''' dialog that the code under test opens), from that dialog's own message loop, and closes it if
+''' the action left it open. Dispose throws when the dialog never showed or the action threw.
+''' </summary>
+Public Class DialogDriver
+    Implements IDisposable
+
+    Private ReadOnly StrCls_TypeName As String
+    Private ReadOnly ActCls As Action(Of Form)
+    Private ReadOnly ClsTimer As New Timer With {.Interval = 100}
+    Private BlnCls_Done As Boolean = False
+    Private ClsCls_Error As Exception = Nothing
+
+    Public Sub New(ByVal StrTypeName As String, ByVal ActVal As Action(Of Form))
+        StrCls_TypeName = StrTypeName
+        ActCls = ActVal
+        AddHandler ClsTimer.Tick, AddressOf Tick
+        ClsTimer.Start()
+    End Sub
+
+    Private Sub Tick(sender As Object, e As EventArgs)
+        If BlnCls_Done Then Exit Sub
+        Dim ClsForm As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name = StrCls_TypeName)
+        If ClsForm Is Nothing Then Exit Sub
+        BlnCls_Done = True
+        Try
+            ActCls(ClsForm)
+        Catch ex As Exception
+            ClsCls_Error = ex
+        End Try
+        If ClsForm.Visible AndAlso ClsForm.DialogResult = DialogResult.None Then ClsForm.DialogResult = DialogResult.Cancel
+    End Sub
+
+    ''' <summary>Answers the open or save file dialog (Mono's dialog form) with a file name.</summary>
+    Public Shared Function FileDialog(ByVal StrFileName As String) As DialogDriver
+        Return New DialogDriver("DialogForm",
+            Sub(ClsForm)
+                Dim ClsFlags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+                Dim ClsDlg As Object = ClsForm.GetType().GetField("owner", ClsFlags).GetValue(ClsForm)
+                DirectCast(GetType(FileDialog).GetField("fileNameComboBox", ClsFlags).GetValue(ClsDlg), ComboBox).Text = StrFileName
+                DirectCast(GetType(FileDialog).GetField("openSaveButton", ClsFlags).GetValue(ClsDlg), Button).PerformClick()
+            End Sub)
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        ClsTimer.Stop()
+        ClsTimer.Dispose()
+        If ClsCls_Error IsNot Nothing Then Throw New Exception(StrCls_TypeName & ": " & ClsCls_Error.Message, ClsCls_Error)
+        If Not BlnCls_Done Then Throw New Exception(StrCls_TypeName & " was not shown")
+    End Sub
+
+End Class
+
+''' <summary>DialogDriver for the program's own dialog class T.</summary>
+Public Class ModalDialogDriver(Of T As Form)
+    Inherits DialogDriver
+
+    Public Sub New(ByVal ActVal As Action(Of T))
+        MyBase.New(GetType(T).Name, Sub(f) ActVal(DirectCast(f, T)))
+    End Sub
+
+End Class
