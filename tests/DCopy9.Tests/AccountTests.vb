@@ -9,7 +9,7 @@ Public Class AccountTests
     Public Sub AccountDialog_StoresAnEncodedAccountThatComesBackAfterSaveAndLoad()
         Dim StrShare As String = NewTempDir()
         Dim StrMark As String = Nothing
-        Using ClsForm As Form1 = OptionDialogTests.OpenForm1(), ClsAnswer As New MsgBoxAnswerer,
+        Using ClsForm As Form1 = StartForm1(), ClsAnswer As New MsgBoxAnswerer,
               DrvSet As New ModalDialogDriver(Of Dialog_SetAccount)(Sub(s)
                                                                                           s.Txt_UserName.Text = "user1"
                                                                                           s.Txt_PW.Text = "pw1"

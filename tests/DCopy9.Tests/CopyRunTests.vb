@@ -7,15 +7,9 @@ Public Class CopyRunTests
 
     ' コピーモードの設定を PgInfo.xml に書き、Form1 を起動してコピー開始を押す(確認は全て「はい」)。
     Private Shared Function Run(ByVal ClsInfo As Cls_Main.CYRIBEXPgInfo) As MsgBoxAnswerer
-        UseTempDataFolder()
         ClsInfo.Int_CopyMode = Cls_Main.CYRIBEX_DIFFERENCE_COPY_MODE.MODE_COPY
-        WriteProgramIni(ClsInfo, Path.Combine(GetPgCommonDataFolder(True, Nothing, Nothing, False, Nothing), "PgInfo.xml"))
-        Mdl_Main.ClsPub_PgInfo = New Cls_Main.CYRIBEXPgInfo
-        BlnPub_CopyStopFlag = False
         Dim ClsAnswer As New MsgBoxAnswerer
-        Using ClsForm As New Form1
-            ClsForm.Show()
-            Application.DoEvents()
+        Using ClsForm As Form1 = StartForm1(ClsInfo)
             Assert.Equal(1, ClsForm.TabControl1.SelectedIndex)
             ClsForm.Btn_Copy.PerformClick()
         End Using

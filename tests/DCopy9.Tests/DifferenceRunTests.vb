@@ -31,13 +31,8 @@ Public Class DifferenceRunTests
     ' 差分モードの画面に入力し、オプション(タイムスタンプとサイズを比較、フォルダー差分をログに書く)を
     ' 選んでコピー開始を押す。
     Private Shared Function Run(ByVal StrSrc As String, ByVal StrCmp As String, ByVal StrCopy As String, ByVal StrLog As String, ByVal BlnLogOnly As Boolean) As MsgBoxAnswerer
-        UseTempDataFolder()
-        Mdl_Main.ClsPub_PgInfo = New Cls_Main.CYRIBEXPgInfo
-        BlnPub_CopyStopFlag = False
         Dim ClsAnswer As New MsgBoxAnswerer
-        Using ClsForm As New Form1
-            ClsForm.Show()
-            Application.DoEvents()
+        Using ClsForm As Form1 = StartForm1()
             ClsForm.TabControl1.SelectedIndex = 0
             ClsForm.RB_Mode01_01_01.Checked = True
             ClsForm.Txt_Mode01_01_01.Text = StrSrc

@@ -11,10 +11,7 @@ Public Class MirrorRunTests
 
     ''' <summary>Form1 on the mirror tab with the folders filled and 前回コピーした時の情報を参照する on.</summary>
     Private Shared Function NewMirrorForm(ByVal StrSrc As String, ByVal StrDst As String) As Form1
-        UseTempDataFolder()
-        Mdl_Main.ClsPub_PgInfo = New Cls_Main.CYRIBEXPgInfo
-        Dim ClsForm As New Form1
-        ClsForm.Show()
+        Dim ClsForm As Form1 = StartForm1()
         ClsForm.TabControl1.SelectedIndex = 2
         ClsForm.Txt_Mode03_01.Text = StrSrc
         ClsForm.Chk_Mode03_01.Checked = True

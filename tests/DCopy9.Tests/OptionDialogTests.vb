@@ -5,16 +5,6 @@ Imports DCopy9
 ' コントロールを変えて OK を押し、選んだ値が ClsPub_PgInfo に入ったことを確かめる。
 Public Class OptionDialogTests
 
-    ''' <summary>プログラムと同じように Form1 を作って表示する(データフォルダーは一時フォルダー)。</summary>
-    Public Shared Function OpenForm1() As Form1
-        UseTempDataFolder()
-        Mdl_Main.ClsPub_PgInfo = New Cls_Main.CYRIBEXPgInfo
-        Dim ClsForm As New Form1
-        ClsForm.Show()
-        Application.DoEvents()
-        Return ClsForm
-    End Function
-
     ''' <summary>コンボの項目のうち、コードページが IntCodePage のもの。</summary>
     Private Shared Function EncodeItem(ByVal ClsCmb As ComboBox, ByVal IntCodePage As Integer) As Object
         Return ClsCmb.Items.Cast(Of CYRIBEXPG_Main.CYRIBEX_EncodeInfo)().First(Function(i) i.Encode.CodePage = IntCodePage)
@@ -25,7 +15,7 @@ Public Class OptionDialogTests
     Public Sub Option_OkStoresTheErrorLogSettings_CancelLeavesThem()
         Dim StrLog As String = Path.Combine(NewTempDir(), "err.log")
         Dim StrShown As String = Nothing
-        Using ClsForm As Form1 = OpenForm1()
+        Using ClsForm As Form1 = StartForm1()
             ClsPub_PgInfo.Cls_Option.Str_ErrorMsgFileName = "/tmp/before.log"
             Using New ModalDialogDriver(Of Dialog_Option)(Sub(d)
                                                               StrShown = d.Txt_LogPath.Text
@@ -63,7 +53,7 @@ Public Class OptionDialogTests
     <Fact>
     Public Sub DiffOption_OkStoresCompareRuleAttributesGetRuleAndExtensions()
         Dim BlnStayedOpen As Boolean = False
-        Using ClsForm As Form1 = OpenForm1(), ClsAnswer As New MsgBoxAnswerer,
+        Using ClsForm As Form1 = StartForm1(), ClsAnswer As New MsgBoxAnswerer,
               DrvAttr As New ModalDialogDriver(Of Dialog_Attributes)(Sub(a)
                                                                          a.RB_Select.Checked = True
                                                                          a.OK_Button.PerformClick()
@@ -120,7 +110,7 @@ Public Class OptionDialogTests
     <Fact>
     Public Sub CopyOption_OkStoresDateConditionExtensionsAndListEncoding()
         Dim BlnStayedOpen As Boolean = False
-        Using ClsForm As Form1 = OpenForm1(), ClsAnswer As New MsgBoxAnswerer,
+        Using ClsForm As Form1 = StartForm1(), ClsAnswer As New MsgBoxAnswerer,
               DrvEx As New ModalDialogDriver(Of Dialog_AddExName)(Sub(x)
                                                                       x.Txt_ExName.Text = "tmp"
                                                                       x.OK_Button.PerformClick()
@@ -162,7 +152,7 @@ Public Class OptionDialogTests
     <Fact>
     Public Sub MirrorOption_OkStoresInfoFileFolderAndSimultaneousCopies()
         Dim StrInfoDir As String = NewTempDir()
-        Using ClsForm As Form1 = OpenForm1(),
+        Using ClsForm As Form1 = StartForm1(),
               DrvMirror As New ModalDialogDriver(Of Dialog_MIRROR_Option)(Sub(d)
                                                                               d.RB_01_02.Checked = True
                                                                               d.Txt_01_02_01.Text = StrInfoDir

@@ -22,6 +22,20 @@ Public Module TestSupport
         Return StrDir
     End Function
 
+    ''' <summary>Form1 created and shown as the program does (Form1_Load runs), its data folder a new
+    ''' temporary folder holding a PgInfo.xml of the given settings, if any, and the run flags reset.</summary>
+    Public Function StartForm1(Optional ByVal ClsInfo As Cls_Main.CYRIBEXPgInfo = Nothing) As Form1
+        UseTempDataFolder()
+        If ClsInfo IsNot Nothing Then WriteProgramIni(ClsInfo, Path.Combine(GetPgCommonDataFolder(True, Nothing, Nothing, False, Nothing), "PgInfo.xml"))
+        Mdl_Main.ClsPub_PgInfo = New Cls_Main.CYRIBEXPgInfo
+        BlnPub_CopyStart = False
+        BlnPub_CopyStopFlag = False
+        Dim ClsForm As New Form1
+        ClsForm.Show()
+        Application.DoEvents()
+        Return ClsForm
+    End Function
+
     Public Sub WriteFile(ByVal StrPath As String, ByVal StrText As String)
         Directory.CreateDirectory(Path.GetDirectoryName(StrPath))
         File.WriteAllText(StrPath, StrText)

@@ -3,19 +3,6 @@ Imports DCopy9
 
 Public Class UiJobTests
 
-    ''' <summary>Form1 started as the program starts it, on a PgInfo.xml written with the given settings.</summary>
-    Private Function StartForm(ByVal ClsInfo As Cls_Main.CYRIBEXPgInfo) As Form1
-        UseTempDataFolder()
-        WriteProgramIni(ClsInfo, Path.Combine(GetPgCommonDataFolder(True, Nothing, Nothing, False, Nothing), "PgInfo.xml"))
-        Mdl_Main.ClsPub_PgInfo = New Cls_Main.CYRIBEXPgInfo
-        BlnPub_CopyStart = False
-        BlnPub_CopyStopFlag = False
-        Dim ClsForm As New Form1
-        ClsForm.Show()
-        Application.DoEvents()
-        Return ClsForm
-    End Function
-
     ' J17: 中止 on the progress form, confirmed in Dialog_MsgBox, ends a copy-mode run early.
     <Fact>
     Public Sub Stop_EndsTheRunEarly()
@@ -31,7 +18,7 @@ Public Class UiJobTests
             .Bln_Folders = {True}
             .Str_Account_Folders = {Nothing}
         End With
-        Using ClsForm As Form1 = StartForm(ClsInfo), ClsAnswer As New MsgBoxAnswerer, ClsStopper As New Timer With {.Interval = 200}
+        Using ClsForm As Form1 = StartForm1(ClsInfo), ClsAnswer As New MsgBoxAnswerer, ClsStopper As New Timer With {.Interval = 200}
             ' Once the progress form is up: 中止, then OK in the confirmation.
             AddHandler ClsStopper.Tick,
                 Sub()
@@ -71,7 +58,7 @@ Public Class UiJobTests
     ' J19: closing asks first; No keeps the window open, Yes closes it and saves PgInfo.xml.
     <Fact>
     Public Sub Exit_AsksAndSavesTheSettings()
-        Using ClsForm As Form1 = StartForm(New Cls_Main.CYRIBEXPgInfo), ClsAnswer As New MsgBoxAnswerer
+        Using ClsForm As Form1 = StartForm1(New Cls_Main.CYRIBEXPgInfo), ClsAnswer As New MsgBoxAnswerer
             ClsForm.Txt_Mode03_02.Text = "/tmp/終了時の保存"
             ClsAnswer.Answer = DialogResult.No
             ClsForm.Close()
