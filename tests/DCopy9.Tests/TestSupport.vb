@@ -7,9 +7,21 @@ Imports System.Windows.Forms
 
 Public Module TestSupport
 
-    ''' <summary>A new empty folder under the system temp folder.</summary>
+    Private StrCls_Root As String = Nothing
+
+    ''' <summary>A new empty folder under one temp folder of this test run; the folders of earlier
+    ''' runs are removed first.</summary>
     Public Function NewTempDir() As String
-        Dim StrDir As String = Path.Combine(Path.GetTempPath(), "dcopy9test_" & Guid.NewGuid().ToString("N"))
+        If StrCls_Root Is Nothing Then
+            For Each StrOld As String In Directory.GetDirectories(Path.GetTempPath(), "dcopy9test_*")
+                Try
+                    Directory.Delete(StrOld, True)
+                Catch ex As Exception
+                End Try
+            Next
+            StrCls_Root = Path.Combine(Path.GetTempPath(), "dcopy9test_" & Guid.NewGuid().ToString("N"))
+        End If
+        Dim StrDir As String = Path.Combine(StrCls_Root, Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(StrDir)
         Return StrDir
     End Function
