@@ -489,7 +489,7 @@ Public Class CYRIBEXTextBox
             If e.Data.GetDataPresent(DataFormats.FileDrop) Then
                 '複数の場合、var[1]～
 
-                Dim var As Object = e.Data.GetData("FileNameW")
+                Dim var As Object = e.Data.GetData(DataFormats.FileDrop, True)
                 StrRef_ReadData = CType(var(0), String)
                 RtnBln = True
             End If

@@ -407,6 +407,8 @@ Partial Public Class Form1
         Dim DateClsTmp_CopyDate As CYRIBEXDate = Nothing
         Try
             StrCls_ErrMsg = Nothing
+            ' An early exit to AllCopy_End writes this time in the error log; a run resets it below.
+            DateCls_StartDateTime = Now()
 
             '忘れてください。
             If BlnPub_SampleProgram = False Or DatePub_RegkeyDate <> DatePub_OkProgramDate Then

@@ -254,8 +254,7 @@ Partial Public Class Form1
                             If String.IsNullOrEmpty(ClsInfo.Str_Get_ExName) = False Then
                                 Dim ExName As String = Mdl_FileFolder.GetExtension(e.AddPath)
 
-                                ' A file with no extension skips the extension filter and stays in
-                                ' the list.
+                                ' A file with no extension is not one of the listed extensions.
                                 If String.IsNullOrEmpty(ExName) = False Then
                                     ExName = ExName.ToUpper
                                     ' The allowed-extension list is wrapped in commas and searched
@@ -274,6 +273,8 @@ Partial Public Class Form1
                                         End If
 
                                     End If
+                                ElseIf ClsInfo.Int_Get_ExName_Style = Cls_Main.CYRIBEX_DIFFERENCE_GET_EXNAME_STYLE.STYLE_SELECT Then
+                                    BlnListAdd = False
                                 End If
                             End If
                     End Select
@@ -290,10 +291,12 @@ Partial Public Class Form1
                         Dim StrFN As String = e.AddPath.ToUpper
 
                         For ff As Integer = 0 To CYRIBEXInfo.Cls_GetFileList.Count - 1
-                            ' The path is upper-cased but the list entries are not, so entries
-                            ' only match if they are already upper case. The test is a suffix
-                            ' match, so "A.TXT" also matches "\DIR\XA.TXT".
-                            If StrFN.EndsWith(CYRIBEXInfo.Cls_GetFileList(ff).ToString) Then
+                            ' The path is upper-cased like the list entries (CopyStart_GetCopyList)
+                            ' and compared ordinally. An entry matches the whole name or a tail of
+                            ' the path that starts after a folder separator, so "A.TXT" matches
+                            ' "\DIR\A.TXT" but not "\DIR\XA.TXT".
+                            Dim StrEntry As String = CYRIBEXInfo.Cls_GetFileList(ff).ToString
+                            If StrFN.EndsWith(StrEntry, StringComparison.Ordinal) AndAlso (StrFN.Length = StrEntry.Length OrElse "\/".IndexOf(StrFN(StrFN.Length - StrEntry.Length - 1)) <> -1) Then
                                 Bln_CheckOK = True
                                 Exit For
                             End If

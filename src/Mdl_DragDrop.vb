@@ -166,7 +166,7 @@ Module Mdl_DragDrop
         Try
             If True = e.Data.GetDataPresent(DataFormats.FileDrop) Then
                 ' Only the first dropped name is returned.
-                Dim ObjLoc_DropData As Object = e.Data.GetData("FileNameW")
+                Dim ObjLoc_DropData As Object = e.Data.GetData(DataFormats.FileDrop, True)
 
                 StrRef_ReadData = ObjLoc_DropData(0)
 

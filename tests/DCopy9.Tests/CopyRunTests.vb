@@ -96,4 +96,55 @@ Public Class CopyRunTests
         Assert.Equal("s2 jp", File.ReadAllText(Path.Combine(StrDst, "s2", "日本語.txt")))
     End Sub
 
+    ' 1 つのコピー元(x.txt, y.txt, ay.txt, 日.txt, sub/y.txt)から 1 つのコピー先へ、オプションを決めて
+    ' コピーし、コピー先にできたファイル(相対パス、順序比較で並べて | でつないだもの)を返す。
+    Private Shared Function CopyOneFolder(ByVal ActOption As Action(Of Cls_Main.CYRIBEXPgInfo_Copy), ParamArray StrNames() As String) As String
+        Dim StrRoot As String = NewTempDir()
+        Dim StrSrc As String = Path.Combine(StrRoot, "src"), StrDst As String = Path.Combine(StrRoot, "dst")
+        For Each StrName As String In StrNames
+            WriteFile(Path.Combine(StrSrc, StrName), StrName)
+        Next
+        Directory.CreateDirectory(StrDst)
+        Dim ClsInfo As New Cls_Main.CYRIBEXPgInfo
+        With ClsInfo.Cls_Copy
+            .Str_CopySourceFolder1 = StrSrc
+            .Bln_CopySourceSubFolder1 = True
+            .Int_CopySourceOverWriteStyle = Cls_Main.CYRIBEX_COPY_OVERWRITE_STYLE.STYLE_OVERWRITE
+            .Cls_CopySourceOne_DestinationFolders = FolderInfo({StrDst}, {True})
+        End With
+        ActOption(ClsInfo.Cls_Copy)
+        Dim ClsAnswer As MsgBoxAnswerer = Run(ClsInfo)
+        Assert.True(ClsAnswer.Saw("コピーが終わりました。"), String.Join(" / ", ClsAnswer.Texts))
+        Return String.Join("|", Directory.GetFiles(StrDst, "*", SearchOption.AllDirectories).Select(Function(f) f.Substring(StrDst.Length + 1)).OrderBy(Function(f) f, StringComparer.Ordinal))
+    End Function
+
+    ' コピーリスト(Shift_JIS)の項目は名前全体か、フォルダー区切りの後から始まるパスの末尾にだけ一致する
+    ' (y.txt は ay.txt に一致しない)。UTF-8 と読み違えた 日.txt は置換文字の行になり、どの .txt にも一致しない。
+    <Theory>
+    <InlineData(932, "sub/y.txt|y.txt|日.txt")>
+    <InlineData(65001, "sub/y.txt|y.txt")>
+    Public Sub CopyList_AnEntryMatchesAWholeNameOrPathTail(ByVal IntReadCodePage As Integer, ByVal StrExpected As String)
+        Dim StrList As String = Path.Combine(NewTempDir(), "list.txt")
+        File.WriteAllText(StrList, "y.txt" & vbCrLf & "日.txt" & vbCrLf, Text.Encoding.GetEncoding(932))
+        Assert.Equal(StrExpected, CopyOneFolder(
+            Sub(c)
+                c.Int_CopySourceOne_CopyObject = Cls_Main.CYRIBEX_COPY_OBJECT_STYLE.STYLE_LIST
+                c.Int_CopySourceOne_TargetStyle = Cls_Main.CYRIBEX_COPY_TARGET_STYLE.STYLE_LIST_COPY
+                c.Str_CopySourceOne_CopyList = StrList
+                c.Enc_ListEncodeing = Text.Encoding.GetEncoding(IntReadCodePage)
+            End Sub, "x.txt", "y.txt", "ay.txt", "日.txt", Path.Combine("sub", "y.txt")))
+    End Sub
+
+    ' 拡張子設定 txt,LOG: 「指定のみ」は拡張子のないファイルを外し、「指定以外」はそれを残す。
+    <Theory>
+    <InlineData(Cls_Main.CYRIBEX_DIFFERENCE_GET_EXNAME_STYLE.STYLE_SELECT, "a.txt|b.log")>
+    <InlineData(Cls_Main.CYRIBEX_DIFFERENCE_GET_EXNAME_STYLE.STYLE_NOT_SELECT, "c.dat|noext")>
+    Public Sub ExtensionFilter_AFileWithoutExtensionIsNoneOfTheChosen(ByVal IntStyle As Cls_Main.CYRIBEX_DIFFERENCE_GET_EXNAME_STYLE, ByVal StrExpected As String)
+        Assert.Equal(StrExpected, CopyOneFolder(
+            Sub(c)
+                c.Cls_ExName.Str_Get_ExName = "txt,LOG"
+                c.Cls_ExName.Int_Get_ExName_Style = IntStyle
+            End Sub, "a.txt", "b.log", "c.dat", "noext"))
+    End Sub
+
 End Class

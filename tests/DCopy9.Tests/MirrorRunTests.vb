@@ -91,4 +91,21 @@ Public Class MirrorRunTests
         Assert.Single(Directory.GetFiles(StrInfo, "NSD*.FMIF"))
     End Sub
 
+    ' 前回コピーした時の情報を参照する がオフなら、ミラー元にないファイルは残る。ヘルプもそう書く。
+    <Fact>
+    Public Sub WithoutTheInfoOption_NothingIsDeletedAsTheHelpSays()
+        Dim StrSrc As String = NewTempDir(), StrDst As String = NewTempDir()
+        WriteSource(Path.Combine(StrSrc, "a.txt"), "a1")
+        WriteFile(Path.Combine(StrDst, "old.txt"), "not in the source")
+        Using ClsForm As Form1 = NewMirrorForm(StrSrc, StrDst), ClsAns As New MsgBoxAnswerer
+            ClsForm.Chk_Mode03_03.Checked = False
+            ClsForm.Btn_Copy.PerformClick()
+            Assert.True(ClsAns.Saw("コピーが終わりました。"))
+        End Using
+        Assert.Equal("a1", File.ReadAllText(Path.Combine(StrDst, "a.txt")))
+        Assert.True(File.Exists(Path.Combine(StrDst, "old.txt")))
+        Assert.Contains("ミラー元にないファイル・フォルダーは、「前回コピーした時の情報を参照する」を選んだときだけミラーフォルダーから削除されます。",
+                        File.ReadAllText(Path.Combine(Mdl_FileFolder.GetAppPath(), "HELP", "HELP.HTM")))
+    End Sub
+
 End Class

@@ -48,6 +48,28 @@ Public Class OptionDialogTests
         End With
     End Sub
 
+    ' エラーログ(表示しない): 開始の確認で止まった実行(ミラー先が空)も、その実行の時刻をモード名の後に書く。
+    <Fact>
+    Public Sub ErrorLog_ARunStoppedByItsStartCheckCarriesItsTime()
+        Dim StrLog As String = Path.Combine(NewTempDir(), "err.log")
+        Dim ClsInfo As New Cls_Main.CYRIBEXPgInfo
+        ClsInfo.Int_CopyMode = Cls_Main.CYRIBEX_DIFFERENCE_COPY_MODE.MODE_MIRROR
+        ClsInfo.Cls_Mirror.Str_SourceFolder = NewTempDir()
+        With ClsInfo.Cls_Option
+            .Bln_ErrorMsgCreateLog = True
+            .Str_ErrorMsgFileName = StrLog
+            .Bln_NotDispErrorMsg = True
+        End With
+        Dim DateBefore As Date = Now.AddSeconds(-1)
+        Using ClsForm As Form1 = StartForm1(ClsInfo), ClsAnswer As New MsgBoxAnswerer
+            ClsForm.Btn_Copy.PerformClick()
+        End Using
+        Dim StrLines() As String = File.ReadAllLines(StrLog)
+        Assert.Contains("ミラー先フォルダーが見つかりません。", StrLines.Last())
+        Dim StrTime As String = StrLines.Single(Function(s) s.StartsWith("ミラーモード：")).Substring("ミラーモード：".Length)
+        Assert.InRange(Date.ParseExact(StrTime, "yyyy/MM/dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture), DateBefore, Now)
+    End Sub
+
     ' 差分モード オプション: 比較方法(クイック比較の内容が空ならメッセージ)、属性の詳細(属性なしならメッセージ)、
     ' 取得方法、拡張子の追加(空ならメッセージ)を選んで OK。
     <Fact>

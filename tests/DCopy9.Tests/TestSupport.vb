@@ -10,7 +10,7 @@ Public Module TestSupport
     Private StrCls_Root As String = Nothing
 
     ''' <summary>A new empty folder under one temp folder of this test run; the folders of earlier
-    ''' runs are removed first.</summary>
+    ''' runs are removed first, and the file dialogs' state is kept there.</summary>
     Public Function NewTempDir() As String
         If StrCls_Root Is Nothing Then
             For Each StrOld As String In Directory.GetDirectories(Path.GetTempPath(), "dcopy9test_*")
@@ -20,6 +20,11 @@ Public Module TestSupport
                 End Try
             Next
             StrCls_Root = Path.Combine(Path.GetTempPath(), "dcopy9test_" & Guid.NewGuid().ToString("N"))
+            ' Mono's file dialogs keep their state (the last folder) in ~/.mono/mwf_config; this
+            ' run's dialogs keep theirs in its own temp folder, so earlier runs leave them nothing.
+            Dim ClsConfig As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.MWFConfig")
+            ClsConfig.GetField("Instance", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing,
+                Activator.CreateInstance(ClsConfig.GetNestedType("MWFConfigInstance", BindingFlags.NonPublic), Path.Combine(StrCls_Root, "mwf_config")))
         End If
         Dim StrDir As String = Path.Combine(StrCls_Root, Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(StrDir)

@@ -3,6 +3,21 @@ Imports DCopy9
 
 Public Class UiJobTests
 
+    ' A folder dropped on a path box (比較元), with the data Mono's drop gives (FileDrop, FileName,
+    ' FileNameW), puts the folder's path in the box.
+    <Fact>
+    Public Sub PathBox_TakesTheDroppedFolder()
+        Dim StrDir As String = NewTempDir()
+        Dim ClsData As New DataObject(DataFormats.FileDrop, New String() {StrDir})
+        ClsData.SetData("FileName", StrDir)
+        ClsData.SetData("FileNameW", StrDir)
+        Using ClsForm As Form1 = StartForm1()
+            Dim ClsArgs As New DragEventArgs(ClsData, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)
+            GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ClsForm.Txt_Mode01_01_01, {ClsArgs})
+            Assert.Equal(StrDir, ClsForm.Txt_Mode01_01_01.Text)
+        End Using
+    End Sub
+
     ' J17: 中止 on the progress form, confirmed in Dialog_MsgBox, ends a copy-mode run early.
     <Fact>
     Public Sub Stop_EndsTheRunEarly()
