@@ -293,10 +293,11 @@ Partial Public Class Form1
                         For ff As Integer = 0 To CYRIBEXInfo.Cls_GetFileList.Count - 1
                             ' The path is upper-cased like the list entries (CopyStart_GetCopyList)
                             ' and compared ordinally. An entry matches the whole name or a tail of
-                            ' the path that starts after a folder separator, so "A.TXT" matches
+                            ' the path that starts after a folder separator, or any tail when it
+                            ' begins with a separator itself, so "A.TXT" and "\A.TXT" match
                             ' "\DIR\A.TXT" but not "\DIR\XA.TXT".
                             Dim StrEntry As String = CYRIBEXInfo.Cls_GetFileList(ff).ToString
-                            If StrFN.EndsWith(StrEntry, StringComparison.Ordinal) AndAlso (StrFN.Length = StrEntry.Length OrElse "\/".IndexOf(StrFN(StrFN.Length - StrEntry.Length - 1)) <> -1) Then
+                            If StrFN.EndsWith(StrEntry, StringComparison.Ordinal) AndAlso (StrFN.Length = StrEntry.Length OrElse "\/".IndexOf(StrEntry(0)) <> -1 OrElse "\/".IndexOf(StrFN(StrFN.Length - StrEntry.Length - 1)) <> -1) Then
                                 Bln_CheckOK = True
                                 Exit For
                             End If

@@ -119,20 +119,21 @@ Public Class CopyRunTests
     End Function
 
     ' コピーリスト(Shift_JIS)の項目は名前全体か、フォルダー区切りの後から始まるパスの末尾にだけ一致する
-    ' (y.txt は ay.txt に一致しない)。UTF-8 と読み違えた 日.txt は置換文字の行になり、どの .txt にも一致しない。
+    ' (y.txt は ay.txt に一致しない)。区切りで始まる項目 /a.txt は a.txt に一致し、ba.txt には一致しない。
+    ' UTF-8 と読み違えた 日.txt は置換文字の行になり、どの .txt にも一致しない。
     <Theory>
-    <InlineData(932, "sub/y.txt|y.txt|日.txt")>
-    <InlineData(65001, "sub/y.txt|y.txt")>
+    <InlineData(932, "a.txt|sub/y.txt|y.txt|日.txt")>
+    <InlineData(65001, "a.txt|sub/y.txt|y.txt")>
     Public Sub CopyList_AnEntryMatchesAWholeNameOrPathTail(ByVal IntReadCodePage As Integer, ByVal StrExpected As String)
         Dim StrList As String = Path.Combine(NewTempDir(), "list.txt")
-        File.WriteAllText(StrList, "y.txt" & vbCrLf & "日.txt" & vbCrLf, Text.Encoding.GetEncoding(932))
+        File.WriteAllText(StrList, "y.txt" & vbCrLf & "日.txt" & vbCrLf & Path.DirectorySeparatorChar & "a.txt" & vbCrLf, Text.Encoding.GetEncoding(932))
         Assert.Equal(StrExpected, CopyOneFolder(
             Sub(c)
                 c.Int_CopySourceOne_CopyObject = Cls_Main.CYRIBEX_COPY_OBJECT_STYLE.STYLE_LIST
                 c.Int_CopySourceOne_TargetStyle = Cls_Main.CYRIBEX_COPY_TARGET_STYLE.STYLE_LIST_COPY
                 c.Str_CopySourceOne_CopyList = StrList
                 c.Enc_ListEncodeing = Text.Encoding.GetEncoding(IntReadCodePage)
-            End Sub, "x.txt", "y.txt", "ay.txt", "日.txt", Path.Combine("sub", "y.txt")))
+            End Sub, "x.txt", "y.txt", "ay.txt", "日.txt", Path.Combine("sub", "y.txt"), "a.txt", "ba.txt"))
     End Sub
 
     ' 拡張子設定 txt,LOG: 「指定のみ」は拡張子のないファイルを外し、「指定以外」はそれを残す。
