@@ -108,11 +108,11 @@ Partial Public Class CYRIBEXFile
             sa.nLength = Marshal.SizeOf(sa)
             sa.lpSecurityDescriptor = IntPtr.Zero
             sa.bInheritHandle = True
-            ' &H40000000 is GENERIC_WRITE, 2 is FILE_SHARE_WRITE, 3 is OPEN_EXISTING and &H2000000
+            ' &H40000000 is GENERIC_WRITE, 3 is FILE_SHARE_READ Or FILE_SHARE_WRITE, 3 is OPEN_EXISTING and &H2000000
             ' is FILE_FLAG_BACKUP_SEMANTICS. Windows only hands out a directory handle when that
             ' last flag is set, so without it this call fails for every folder. OPEN_EXISTING
             ' means a missing folder is not created; the call fails and the method returns False.
-            hDir = CreateFileW(motoDirPath, &H40000000, 2, IntPtr.Zero, 3, &H2000000, IntPtr.Zero)
+            hDir = CreateFileW(motoDirPath, &H40000000, 3, IntPtr.Zero, 3, &H2000000, IntPtr.Zero)
 
             If hDir <> New IntPtr(-1) Then
                 ' 8 bytes holds one FILETIME, which is a low and a high 32-bit half.
@@ -616,6 +616,7 @@ Partial Public Class CYRIBEXFile
             ' The API returns the low dword and writes the high dword through the ByRef argument.
             ' Unlike GetFileSize, the path is not passed through GetAPIFilePath here.
             IntVal_Low = GetCompressedFileSizeW(StrVal_MotoName, IntVal_High)
+            If IntVal_Low = -1 AndAlso Marshal.GetLastWin32Error() <> 0 Then Return LongVal_Return
             Try
                 Dim ByteArray_Data(0 To 7) As Byte
                 ' Same layout as GetFileSize(low, hi): low half at offset 0, high half at offset
