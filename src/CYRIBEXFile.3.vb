@@ -52,8 +52,11 @@ Partial Public Class CYRIBEXFile
         ' Stays False on every exit except full success, so the Finally block can tell a finished
         ' start from any early leave or exception.
         Dim BlnLoc_RunReturn As Boolean = False
+        If IntCls_GetFileListRun = CYRIBEX_File_Run_Style.Running Then
+            Return BlnLoc_RunReturn
+        End If
         ' Marked Running before validation; the Finally block puts it back to NotRunning on
-        ' failure, but on success it stays Running here.
+        ' failure, a synchronous scan when it returns, and a background scan's callback when it ends.
         IntCls_GetFileListRun = CYRIBEX_File_Run_Style.Running
         ' Cleared so a stop request from an earlier run does not cancel this one.
         BlnCls_StopGetFileList = False
@@ -223,6 +226,7 @@ Partial Public Class CYRIBEXFile
                     RemoveHandler_Event_GetFileListOneFolderEnd()
                     RemoveHandler_Event_GetFileListOneAllFolderEnd()
                     RemoveHandler_Event_GetFileListEnd()
+                    IntCls_GetFileListRun = CYRIBEX_File_Run_Style.NotRunning
                     ' A False result from the scan falls through to Exit Try, so the Finally block
                     ' runs the -1 cleanup.
                     If BlnLoc_RunReturn Then
