@@ -501,6 +501,7 @@ Partial Public Class CYRIBEXFile
                     Me.ObjCls_Control = New System.Collections.ArrayList
                 End If
                 Me.ObjCls_Control.Add(IntVal_CYRIBEX_DispControl)
+                AddControl = True
             Catch ex As Exception
             End Try
         End Function
