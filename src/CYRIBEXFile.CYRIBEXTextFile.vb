@@ -858,8 +858,8 @@ Partial Public Class CYRIBEXFile
                             ClsValStreamWriter_File.Flush()
 
                             lngReadBufferSize = IntVal_OneReadBufferSize
-                            If lngReadBufferSize > lngTotalFileSize - intBomTotalLength Then
-                                lngReadBufferSize = lngTotalFileSize - intBomTotalLength
+                            If lngReadBufferSize > lngTotalFileSize - If(blnIsBom, intBomTotalLength, 0) Then
+                                lngReadBufferSize = lngTotalFileSize - If(blnIsBom, intBomTotalLength, 0)
                             End If
                             lngReadPosition = lngTotalFileSize - lngReadBufferSize
                             lngWritePosition = lngNotBomFileSize - lngReadBufferSize
@@ -897,10 +897,10 @@ Partial Public Class CYRIBEXFile
                                 If lngReadPosition = 0 OrElse
                                   (blnIsBom AndAlso lngReadPosition = intBomTotalLength) Then
                                     Exit Do
-                                ElseIf lngReadPosition - lngReadBufferSize < 0 Then
-                                    lngReadBufferSize = lngReadPosition
-                                    lngReadPosition = intBomTotalLength
-                                    lngWritePosition -= (lngReadBufferSize - intBomTotalLength)
+                                ElseIf lngReadPosition - lngReadBufferSize < If(blnIsBom, intBomTotalLength, 0) Then
+                                    lngReadBufferSize = lngReadPosition - If(blnIsBom, intBomTotalLength, 0)
+                                    lngReadPosition = If(blnIsBom, intBomTotalLength, 0)
+                                    lngWritePosition -= lngReadBufferSize
                                 Else
                                     lngReadPosition -= lngReadBufferSize
                                     lngWritePosition -= lngReadBufferSize
