@@ -108,7 +108,11 @@ Exit_Try:
         GetFileDataInfo = New CYRIBEXFileInfo
         Try
             With GetFileDataInfo
-                .Cls_FindData = GetFindDataInfo(StrVal_Path)
+                .Cls_FindData = GetFindDataInfo(StrVal_Path, BlnVal_RetNotNothing)
+                If .Cls_FindData Is Nothing Then
+                    GetFileDataInfo = Nothing
+                    Exit Try
+                End If
                 .Str_FullPath = StrVal_Path
                 .Str_Name = .Cls_FindData.fileName
                 .Length = GetFileSize(.Cls_FindData.nFileSizeLow,
@@ -142,7 +146,8 @@ Exit_Try:
         GetFileFullPath = Nothing
         Try
             ' Reads a field named FullPath by reflection. Any exception leaves Nothing.
-            GetFileFullPath = CType(ClsVal_FI.GetType().GetField("FullPath").GetValue(ClsVal_FI), String)
+            GetFileFullPath = CType(ClsVal_FI.GetType().GetField("FullPath",
+                                        System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance).GetValue(ClsVal_FI), String)
         Catch ex As Exception
         End Try
     End Function
@@ -163,7 +168,9 @@ Exit_Try:
                     ' An image from Image.FromStream needs its stream kept open for its lifetime.
                     ' The clone is the copy kept after the Using block closes the file. ClsRef_Img
                     ' is assigned only when the file exists and loads.
-                    ClsRef_Img = CType(System.Drawing.Image.FromStream(FS).Clone, System.Drawing.Image)
+                    Using ClsLocal_Src As System.Drawing.Image = System.Drawing.Image.FromStream(FS)
+                        ClsRef_Img = CType(ClsLocal_Src.Clone, System.Drawing.Image)
+                    End Using
                     FS.Close()
                 End Using
                 ReadImageFile = True
@@ -259,6 +266,8 @@ Exit_Try:
                             If Not strLocal_FilePathName.EndsWith(Path.DirectorySeparatorChar) Then _
                                         strLocal_FilePathName = strLocal_FilePathName & Path.DirectorySeparatorChar
                             strLocal_FilePathName = strLocal_FilePathName & clsLocal_FDW.fileName
+                        Else
+                            strLocal_FilePathName = strLocal_FindPath
                         End If
 
                     Catch ex As Exception
@@ -742,7 +751,8 @@ Exit_Try:
         Try
             Dim StrLocal_Path As String = StrVal_FullPathName
             Dim intLocal_EndN As Integer = StrLocal_Path.LastIndexOf("."c)
-            If intLocal_EndN <> -1 Then
+            If intLocal_EndN <> -1 _
+                    AndAlso StrLocal_Path.IndexOf(Path.DirectorySeparatorChar, intLocal_EndN) = -1 Then
                 CutExName = StrLocal_Path.Substring(0, intLocal_EndN)
             Else
                 CutExName = StrLocal_Path
