@@ -237,7 +237,7 @@ Public Class CYRIBEXSort
                 End If
 
             Catch ex As Exception
-                ' NOP
+                Throw
             End Try
 
         End Sub
@@ -453,7 +453,7 @@ Public Class CYRIBEXSort
                 End If
 
             Catch ex As Exception
-                ' NOP
+                Throw
             End Try
 
         End Sub
