@@ -13,6 +13,7 @@ Public Class CYRIBEXTabcontrol
             ' Preserve keeps bounds already recorded when the page count grows.
             ReDim Preserve CYRIBEX_TagItemSize.Bounds(CtrlRef_Tab.TabPages.Count - 1)
             ReDim Preserve CYRIBEX_TagItemSize.SetBound(CtrlRef_Tab.TabPages.Count - 1)
+            CYRIBEX_TagItemSize.Bln_SetOk = False
 
         Catch ex As Exception
 
@@ -72,9 +73,9 @@ Public Class CYRIBEXTabcontrol
                         ' ItemSize.Height. Example: ItemSize.Height 20 and a shortest tab 18 high
                         ' give 2.
                         CYRIBEX_TagItemSize.Int_TabWakuWidth = objcls_senderTabControl.ItemSize.Height - Int_MinHeight
-                        ' This uses Int_WakuWidth as read before the line above, not the width
-                        ' just computed. Example: last tab X 150, Width 60 and width 2 give 212.
-                        CYRIBEX_TagItemSize.Int_AfterSpaceX = CYRIBEX_TagItemSize.Bounds(Int_LastIndex).X + CYRIBEX_TagItemSize.Bounds(Int_LastIndex).Width + Int_WakuWidth
+                        ' This uses the width just computed on the line above.
+                        ' Example: last tab X 150, Width 60 and width 2 give 212.
+                        CYRIBEX_TagItemSize.Int_AfterSpaceX = CYRIBEX_TagItemSize.Bounds(Int_LastIndex).X + CYRIBEX_TagItemSize.Bounds(Int_LastIndex).Width + CYRIBEX_TagItemSize.Int_TabWakuWidth
                         ' Control width 300 minus 212 leaves a strip 88 pixels wide to the right
                         ' of the tabs.
                         CYRIBEX_TagItemSize.Int_AfterSpaceWidth = objcls_senderTabControl.Width - CYRIBEX_TagItemSize.Int_AfterSpaceX
