@@ -42,7 +42,7 @@ Public Class CYRIBEXProcess
     Private Declare Auto Function EnumProcesses Lib "psapi.dll" (<[In](), Out(), MarshalAs(UnmanagedType.LPArray, ArraySubType:=UnmanagedType.U4)> ByVal processIds() As Integer, ByVal size As Integer, <Out()> ByRef needed As Integer) As Boolean
     <DllImport("kernel32.dll")> Private Shared Function OpenProcess(ByVal dwDesiredAccess As Integer, <MarshalAs(UnmanagedType.Bool)> ByVal bInheritHandle As Boolean, ByVal dwProcessId As Integer) As IntPtr
     End Function
-    Declare Auto Function GetModuleFileNameExW Lib "psapi.dll" (ByVal hProcess As Integer, ByVal hModule As Integer, ByVal ModuleName As String, ByVal nSize As Integer) As Integer
+    Declare Auto Function GetModuleFileNameExW Lib "psapi.dll" (ByVal hProcess As IntPtr, ByVal hModule As IntPtr, ByVal ModuleName As String, ByVal nSize As Integer) As Integer
     Declare Auto Function EnumProcessModules Lib "psapi.dll" (ByVal hProcess As IntPtr, ByRef lphModule As IntPtr, ByVal cb As Integer, ByRef cbNeeded As Integer) As Integer
     Private Declare Function GetCurrentProcess Lib "kernel32.dll" () As IntPtr
     Private Declare Function OpenProcessToken Lib "advapi32.dll" (ByVal ProcessHandle As IntPtr, ByVal DesiredAccess As Integer, ByRef TokenHandle As IntPtr) As Boolean
@@ -270,7 +270,7 @@ Public Class CYRIBEXProcess
         Try
             ' Opening can fail for processes of other users or protected processes. The handle
             ' then stays zero and the function returns Nothing.
-            HProc = OpenProcess(CYRIBEX_PROCESS.PROCESS_ALL_ACCESS, False, IntVal_ProcessID)
+            HProc = OpenProcess(CYRIBEX_PROCESS.PROCESS_QUERY_INFORMATION Or CYRIBEX_PROCESS.PROCESS_VM_READ, False, IntVal_ProcessID)
             If Not HProc = IntPtr.Zero Then
                 ' ModuleArray(0) is passed ByRef so the native call fills the whole array from its
                 ' first element. cb is 1024 slots times the pointer size, e.g. 8192 bytes in a
@@ -428,9 +428,9 @@ Public Class CYRIBEXProcess
                     ' fail now rather than at the first query.
                     GetManagementScope.Connect()
                 Catch ex As Exception
-                    ' The scope is dropped and the error flag set only when Connect left it
-                    ' unconnected.
-                    If GetManagementScope.IsConnected = False Then
+                    ' The scope is dropped and the error flag set when it could not be built or
+                    ' Connect left it unconnected.
+                    If GetManagementScope Is Nothing OrElse GetManagementScope.IsConnected = False Then
                         GetManagementScope = Nothing
                         BlnRef_ConnectErr = True
                     End If
