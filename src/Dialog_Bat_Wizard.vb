@@ -163,8 +163,10 @@ Public Class Dialog_Bat_Wizard
 
 
         Catch ex As Exception
-            ' Any failure ends here without a message and leaves the dialog open on its current
+            ' Any failure ends here with a message and leaves the dialog open on its current
             ' page.
+            Mdl_Msg.CYRIBEXMsgBox("ファイルを作成できませんでした。" & vbCrLf & vbCrLf & ex.Message, _
+                                  MessageBoxButtons.OK, Nothing, MessageBoxIcon.Hand, MessageBoxDefaultButton.Button1, Nothing)
             Return
 
         End Try
