@@ -98,7 +98,9 @@ Public Class Dialog_COPY_Option
             '-----------------------------------------------------------------------------------------------
             '           バッファから表示
             '-----------------------------------------------------------------------------------------------
-            Call SetControl(True)
+            If Not SetControl(True) Then
+                Me.OK_Button.Enabled = False
+            End If
 
         Catch ex As System.Exception
 
@@ -401,6 +403,7 @@ Public Class Dialog_COPY_Option
 
 
             End Select
+            BlnRtn_Value = True
         Catch ex As System.Exception
 
         End Try
@@ -734,13 +737,14 @@ Public Class Dialog_COPY_Option
             End If
 
             '文字位置用構造体
-            Dim StrFormat As New StringFormat
-            StrFormat.Alignment = StringAlignment.Center
-            StrFormat.LineAlignment = StringAlignment.Center
+            Using StrFormat As New StringFormat
+                StrFormat.Alignment = StringAlignment.Center
+                StrFormat.LineAlignment = StringAlignment.Center
 
-            e.Graphics.FillRectangle(Cls_TabBackBrush, OrgBaseRect)
-            'テキスト描画
-            e.Graphics.DrawString(Str_TabName, e.Font, FontBrush, e.Bounds, StrFormat)
+                e.Graphics.FillRectangle(Cls_TabBackBrush, OrgBaseRect)
+                'テキスト描画
+                e.Graphics.DrawString(Str_TabName, e.Font, FontBrush, e.Bounds, StrFormat)
+            End Using
 
         Catch ex As System.Exception
 
