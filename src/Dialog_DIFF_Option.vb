@@ -148,7 +148,9 @@ Public Class Dialog_DIFF_Option
             '-----------------------------------------------------------------------
             'コントロール初期セット
             '-----------------------------------------------------------------------
-            Call Me.SetControl(True)
+            If Not Me.SetControl(True) Then
+                Me.OK_Button.Enabled = False
+            End If
         Catch ex As Exception
             Exit Sub
         End Try
@@ -634,6 +636,7 @@ Public Class Dialog_DIFF_Option
             End Select
 
         Catch ex As Exception
+            SetControl = False
             Exit Function
         Finally
             '-----------------------------------------------------------------------
@@ -1194,7 +1197,7 @@ Public Class Dialog_DIFF_Option
             End If
 
             'StringFormatオブジェクトを作成
-            Dim TabSF As New StringFormat()
+            Using TabSF As New StringFormat()
 
             'タブを中央ぞろえにする
             TabSF.Alignment = StringAlignment.Center
@@ -1204,6 +1207,7 @@ Public Class Dialog_DIFF_Option
             'タブに文字描画
             e.Graphics.DrawString(TabText, e.Font, TabFBrush, _
                                   e.Bounds, TabSF)
+            End Using
 
         Catch ex As Exception
             Exit Sub

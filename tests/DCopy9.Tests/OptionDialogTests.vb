@@ -127,6 +127,22 @@ Public Class OptionDialogTests
         End With
     End Sub
 
+    ' 差分モード オプション: 保存された値が範囲外(過去 0 か月)なら画面への読み込みが途中で止まるので、
+    ' OK は押せず、読めなかった設定を画面の既定値で上書きしない。
+    <Fact>
+    Public Sub DiffOption_AStoredValueOutOfRangeLeavesOkOff()
+        Dim BlnOkEnabled As Boolean = True
+        Using ClsForm As Form1 = StartForm1(),
+              DrvDiff As New ModalDialogDriver(Of Dialog_DIFF_Option)(Sub(d)
+                                                                          BlnOkEnabled = d.OK_Button.Enabled
+                                                                          d.Cancel_Button.PerformClick()
+                                                                      End Sub)
+            ClsPub_PgInfo.Cls_DIFF.Cls_Condition.Int_FileTimeStamp_Past_Month = 0
+            ClsForm.Option_D_ToolStripMenuItem.PerformClick()
+        End Using
+        Assert.False(BlnOkEnabled)
+    End Sub
+
     ' コピーモード オプション: 日付指定で開始日・終了日のどちらもなければメッセージ。開始日、除く拡張子、
     ' コピーリストのエンコードを選んで OK。
     <Fact>
