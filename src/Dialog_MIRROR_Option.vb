@@ -70,7 +70,9 @@ Public Class Dialog_MIRROR_Option
             Call SetInitControl()
 
             '   コントロールのセット
-            Call SetControl(True)
+            If (SetControl(True) = True) Then
+                OK_Button.Enabled = False
+            End If
 
         Catch ex As Exception
         End Try
@@ -226,6 +228,7 @@ Public Class Dialog_MIRROR_Option
             End Select
 
         Catch ex As Exception
+            Bln_ErrHandle = True
         End Try
 
         Return Bln_ErrHandle
