@@ -15,6 +15,7 @@ Public Class Dialog_MsgBox
 
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
+        Tm_Count.Enabled = False
         Me.DialogResult = System.Windows.Forms.DialogResult.Yes
         BlnPub_CopyStopFlag = True  'コピー中止ON
         MeClose()                   'ダイアログ終了
@@ -149,6 +150,7 @@ Public Class Dialog_MsgBox
 
             IntCls_TimeCount -= 1       'カウントダウン
             Set_LblCount_Text(IntCls_TimeCount.ToString)
+            If Me.DialogResult <> System.Windows.Forms.DialogResult.None Then Exit Sub
 
             ' Using <= also handles a start value of 0, which drops to -1 here and closes after
             ' one second. A start value of 10 shows 10, then 9 down to 0, and closes about 10
