@@ -14,6 +14,12 @@ Partial Public Class Form1
     ''' </summary>
     ''' <remarks></remarks>
 #Region "CopyStart_各種Delegate,など定義"
+    Private BlnCls_CopyStartGetSourceFileResult As Boolean = False
+
+    Private Function CopyStart_GetSourceFile_Run(ByVal StrVal_FolderList() As String) As Boolean
+        BlnCls_CopyStartGetSourceFileResult = CopyStart_GetSourceFile(StrVal_FolderList)
+        Return BlnCls_CopyStartGetSourceFileResult
+    End Function
 #End Region
 
 #Region "コピー処理"
@@ -220,13 +226,15 @@ Partial Public Class Form1
                             Exit Try
                         End If
                     Case 1
-                        Cls_CopyStartGetSourceFile_Delegate = New CopyStart_GetSourceFile_Delegate(AddressOf CopyStart_GetSourceFile)
+                        BlnCls_CopyStartGetSourceFileResult = False
+                        Cls_CopyStartGetSourceFile_Delegate = New CopyStart_GetSourceFile_Delegate(AddressOf CopyStart_GetSourceFile_Run)
                         ' The file scan runs on a delegate worker thread. DoEvents keeps the form
                         ' responsive while the loop polls IsInvokeEnd for completion.
                         Cls_CopyStartGetSourceFile_IAsyncResult = Cls_CopyStartGetSourceFile_Delegate.BeginInvoke(StrList, Nothing, Nothing)
                         Do
                             Application.DoEvents()
                         Loop Until IsInvokeEnd(Cls_CopyStartGetSourceFile_IAsyncResult, Cls_CopyStartGetSourceFile_Delegate, Nothing)
+                        If Not BlnCls_CopyStartGetSourceFileResult Then Exit Try
                     Case 2
                         If Not CopyStart_FileCopy() Then Exit Try
                     Case 3
