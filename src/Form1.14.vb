@@ -530,6 +530,9 @@ Partial Public Class Form1
                     Case 2
                         ' The file count is saved before the destination scan, because the same
                         ' event handlers keep adding to IntCls_Mirror_FileCount.
+                        Do
+                            Application.DoEvents()
+                        Loop Until Bln_MirrorIAsyncResultEnd = True
                         IntCls_Mirror_FileCountBk = IntCls_Mirror_FileCount
                         If Mirror_GetDestinationAndSocureInfo() = False Then Exit Do
                     Case 3
