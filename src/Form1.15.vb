@@ -285,7 +285,7 @@ Partial Public Class Form1
 
             ' FileShare.ReadWrite lets other handles keep the file open for reading or writing
             ' while it is loaded.
-            Using ClsRead As New FileStream(StrVal_FileName, FileMode.Open, FileAccess.ReadWrite, FileShare.ReadWrite)
+            Using ClsRead As New FileStream(StrVal_FileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
                 Dim LngBlockSizeTmpLoopTmp As Int64 = 65536, Bytewk() As Byte, LngReadCountTmp As Int32
                 Dim LngLenTmp As Int64 = ClsRead.Length
 
@@ -410,7 +410,7 @@ Partial Public Class Form1
                                     Me.SetFormMsg(IntFileCountWk.ToString(), CYRIBEX_PG_FromMsg_Style.FileCount)
 
                                     ' フォルダー名はルートフォルダーで始まるかチェック（両方とも大文字で比較）
-                                    If ClsInfoListWk.Str_Name.ToUpper.StartsWith(StrCmpWkDst) Then
+                                    If ClsInfoListWk.Str_Name.ToUpper.StartsWith(StrCmpWkDst.ToUpper) Then
                                         ' 先頭から一致する場合はシステム用情報を除去しない
                                         ' オブジェクトのフルパスを設定
                                         ClsInfoListWk.Str_FullPath = ClsInfoListWk.Str_Name
