@@ -319,7 +319,7 @@ Partial Public Class Form1
                                     ' deletes it. With Bln_DeleteLeaveFolderFile True and
                                     ' Int_LeaveTermStyle 0 the file is never deleted here; with
                                     ' Bln_DeleteLeaveFolderFile False it is deleted at once.
-                                    If LngLeaveData > ClsPub_PgInfo.Cls_Mirror.Int_LeaveTermNo Then BlnLeaveFolderFileOk = True
+                                    If Cls_CYRIBEXDate.IsNothingDate(ClsNowItem.Date_MirrorDay) = False AndAlso LngLeaveData > ClsPub_PgInfo.Cls_Mirror.Int_LeaveTermNo Then BlnLeaveFolderFileOk = True
                                 End If
                             Case False
                                 BlnLeaveFolderFileOk = True
@@ -502,81 +502,81 @@ Partial Public Class Form1
             Cls_CYRIBEXDate = New CYRIBEXDate()
             Dim IntLoop As Integer = 0
 
-            If ClsPub_PgInfo.Cls_Mirror.Bln_CheckBeforeCopyInfo = True Then
-                ' コピー後のパス作成のため
-                Dim StrDestination As String = ClsPub_PgInfo.Cls_Mirror.Str_DestinationFolder
-                ' 最後にフォルダ区切り文字がない場合、追加する
-                StrDestination = Cls_CYRIBEXFile.AddLastDirectorySeparatorChar(StrDestination) ' 2014-03-16
+            ' コピー後のパス作成のため
+            Dim StrDestination As String = ClsPub_PgInfo.Cls_Mirror.Str_DestinationFolder
+            ' 最後にフォルダ区切り文字がない場合、追加する
+            StrDestination = Cls_CYRIBEXFile.AddLastDirectorySeparatorChar(StrDestination) ' 2014-03-16
 
-                ' --> ファイル一覧
-                '------ ファイルの設定側
-                '------ 情報ファイルにある日付情報とコピー元の情報が一致の場合は古い情報の削除処理を行う
-                '------ ミラーリングの情報一覧を最新にする（比較削除後の情報は、比較後も残す）
-                ' --> 比較後ファイル一覧の個数取得（ファイルのパス名の（\）の個数取得）
-                For IntLoop = 0 To Cls_MirrorInfoFolderList.Count - 1
-                    ' フォルダリストをファイル情報リストに入れる
-                    Dim ClsNowInfo As CYRIBEXMirror.CYRIBEX_MIRROR_FOLDER_INFO = DirectCast(Cls_MirrorInfoFolderList(IntLoop), CYRIBEXSort.Item_StringSort).Data
-                    Dim ClsNowItem As CYRIBEXMirror.CYRIBEX_MIRROR_INFO_ITEM = ClsNowInfo.Obj_Object
+            ' --> ファイル一覧
+            '------ ファイルの設定側
+            '------ 情報ファイルにある日付情報とコピー元の情報が一致の場合は古い情報の削除処理を行う
+            '------ ミラーリングの情報一覧を最新にする（比較削除後の情報は、比較後も残す）
+            ' --> 比較後ファイル一覧の個数取得（ファイルのパス名の（\）の個数取得）
+            For IntLoop = 0 To Cls_MirrorInfoFolderList.Count - 1
+                ' フォルダリストをファイル情報リストに入れる
+                Dim ClsNowInfo As CYRIBEXMirror.CYRIBEX_MIRROR_FOLDER_INFO = DirectCast(Cls_MirrorInfoFolderList(IntLoop), CYRIBEXSort.Item_StringSort).Data
+                Dim ClsNowItem As CYRIBEXMirror.CYRIBEX_MIRROR_INFO_ITEM = ClsNowInfo.Obj_Object
 
-                    ' フォルダのパスからコピー元のフォルダパスをカットすることにより、フォルダの区切りが分かる
-                    ' フォルダの階層が分かる
-                    Dim StrCopyDestinationPath As String = ClsNowInfo.Str_DestinationPath
-                    ' The folder info's own destination path is preferred; the entry's path is the
-                    ' fallback.
-                    If String.IsNullOrEmpty(StrCopyDestinationPath) = True Then StrCopyDestinationPath = ClsNowItem.Str_DestinationPath
-                    Dim StrCopyNowDestination As String = Cls_CYRIBEXFile.CheckAndCutRootFolder(StrCopyDestinationPath, StrDestination)
-                    Dim ObjCopyPathItem() As String = StrCopyNowDestination.Split(IO.Path.DirectorySeparatorChar)
-                    ' The depth is stored in the entry's Obj_Object and is read back as Integer in
-                    ' the merge loop below. If cutting the root leaves "A\B", the depth is 2; with
-                    ' a trailing separator, "A\B\", it is 3.
-                    ClsNowItem.Obj_Object = ObjCopyPathItem.Length
+                ' フォルダのパスからコピー元のフォルダパスをカットすることにより、フォルダの区切りが分かる
+                ' フォルダの階層が分かる
+                Dim StrCopyDestinationPath As String = ClsNowInfo.Str_DestinationPath
+                ' The folder info's own destination path is preferred; the entry's path is the
+                ' fallback.
+                If String.IsNullOrEmpty(StrCopyDestinationPath) = True Then StrCopyDestinationPath = ClsNowItem.Str_DestinationPath
+                Dim StrCopyNowDestination As String = Cls_CYRIBEXFile.CheckAndCutRootFolder(StrCopyDestinationPath, StrDestination)
+                Dim ObjCopyPathItem() As String = StrCopyNowDestination.Split(IO.Path.DirectorySeparatorChar)
+                ' The depth is stored in the entry's Obj_Object and is read back as Integer in
+                ' the merge loop below. If cutting the root leaves "A\B", the depth is 2; with
+                ' a trailing separator, "A\B\", it is 3.
+                ClsNowItem.Obj_Object = ObjCopyPathItem.Length
 
-                    ' --> 除く情報のファイルがある時
-                    If ClsNowItem.Cls_FileInfo IsNot Nothing Then
-                        Dim IntLoop2 As Integer = 0
-                        ' Cls_FileInfo is checked again on every pass because it changes as
-                        ' entries are deleted. IntLoop2 advances only when an entry is kept, since
-                        ' a deletion moves the next entry into the same index.
-                        Do While Not (ClsNowItem.Cls_FileInfo Is Nothing)
-                            If IntLoop2 > ClsNowItem.Cls_FileInfo.Length - 1 Then Exit Do
+                ' --> 除く情報のファイルがある時
+                If ClsPub_PgInfo.Cls_Mirror.Bln_CheckBeforeCopyInfo = True AndAlso ClsNowItem.Cls_FileInfo IsNot Nothing Then
+                    Dim IntLoop2 As Integer = 0
+                    ' Cls_FileInfo is checked again on every pass because it changes as
+                    ' entries are deleted. IntLoop2 advances only when an entry is kept, since
+                    ' a deletion moves the next entry into the same index.
+                    Do While Not (ClsNowItem.Cls_FileInfo Is Nothing)
+                        If IntLoop2 > ClsNowItem.Cls_FileInfo.Length - 1 Then Exit Do
 
-                            ' 残すファイルか調査
-                            Dim BlnDeleteNowFileAction As Boolean = False
-                            Select Case ClsPub_PgInfo.Cls_Mirror.Bln_DeleteLeaveFolderFile
-                                Case True
-                                    If ClsPub_PgInfo.Cls_Mirror.Int_LeaveTermStyle <> 0 Then
-                                        Dim IntervalValue As Microsoft.VisualBasic.DateInterval
-                                        Select Case ClsPub_PgInfo.Cls_Mirror.Int_LeaveTermStyle
-                                            Case Cls_Main.CYRIBEX_MIRROR_LEAVE_TERM_STYLE.STYLE_MONTH : IntervalValue = Microsoft.VisualBasic.DateInterval.Month
-                                            Case Cls_Main.CYRIBEX_MIRROR_LEAVE_TERM_STYLE.STYLE_WEEKDAY : IntervalValue = Microsoft.VisualBasic.DateInterval.WeekOfYear
-                                            Case Cls_Main.CYRIBEX_MIRROR_LEAVE_TERM_STYLE.STYLE_DAY : IntervalValue = Microsoft.VisualBasic.DateInterval.Day
-                                        End Select
-                                        ' With retention on, an entry with no mirror day is always
-                                        ' kept.
-                                        If Cls_CYRIBEXDate.IsNothingDate(ClsNowItem.Cls_FileInfo(IntLoop2).Date_MirrorDay) = False Then
-                                            Dim DateNowData As DateTime = ClsDateOnly.GetDateOnly(ClsNowItem.Cls_FileInfo(IntLoop2).Date_MirrorDay)
-                                            Dim DateStartData As DateTime = ClsDateOnly.GetDateOnly(DateCls_StartDateTime)
-                                            Dim LngLeaveData As Long = ClsDatetDiff.DateDiff(IntervalValue, DateNowData, DateStartData, Microsoft.VisualBasic.FirstDayOfWeek.Sunday, Microsoft.VisualBasic.FirstWeekOfYear.Jan1)
-                                            If LngLeaveData > ClsPub_PgInfo.Cls_Mirror.Int_LeaveTermNo Then
-                                                BlnDeleteNowFileAction = True
-                                            End If
+                        ' 残すファイルか調査
+                        Dim BlnDeleteNowFileAction As Boolean = False
+                        Select Case ClsPub_PgInfo.Cls_Mirror.Bln_DeleteLeaveFolderFile
+                            Case True
+                                If ClsPub_PgInfo.Cls_Mirror.Int_LeaveTermStyle <> 0 Then
+                                    Dim IntervalValue As Microsoft.VisualBasic.DateInterval
+                                    Select Case ClsPub_PgInfo.Cls_Mirror.Int_LeaveTermStyle
+                                        Case Cls_Main.CYRIBEX_MIRROR_LEAVE_TERM_STYLE.STYLE_MONTH : IntervalValue = Microsoft.VisualBasic.DateInterval.Month
+                                        Case Cls_Main.CYRIBEX_MIRROR_LEAVE_TERM_STYLE.STYLE_WEEKDAY : IntervalValue = Microsoft.VisualBasic.DateInterval.WeekOfYear
+                                        Case Cls_Main.CYRIBEX_MIRROR_LEAVE_TERM_STYLE.STYLE_DAY : IntervalValue = Microsoft.VisualBasic.DateInterval.Day
+                                    End Select
+                                    ' With retention on, an entry with no mirror day is always
+                                    ' kept.
+                                    If Cls_CYRIBEXDate.IsNothingDate(ClsNowItem.Cls_FileInfo(IntLoop2).Date_MirrorDay) = False Then
+                                        Dim DateNowData As DateTime = ClsDateOnly.GetDateOnly(ClsNowItem.Cls_FileInfo(IntLoop2).Date_MirrorDay)
+                                        Dim DateStartData As DateTime = ClsDateOnly.GetDateOnly(DateCls_StartDateTime)
+                                        Dim LngLeaveData As Long = ClsDatetDiff.DateDiff(IntervalValue, DateNowData, DateStartData, Microsoft.VisualBasic.FirstDayOfWeek.Sunday, Microsoft.VisualBasic.FirstWeekOfYear.Jan1)
+                                        If LngLeaveData > ClsPub_PgInfo.Cls_Mirror.Int_LeaveTermNo Then
+                                            BlnDeleteNowFileAction = True
                                         End If
                                     End If
-                                Case False
-                                    BlnDeleteNowFileAction = True
-                            End Select
+                                End If
+                            Case False
+                                BlnDeleteNowFileAction = True
+                        End Select
 
-                            If BlnDeleteNowFileAction = True Then
-                                '残さない情報のため削除
-                                Cls_CYRIBEXFile.DeleteFile(ClsNowItem.Cls_FileInfo(IntLoop2).Str_DestinationPath)
-                                ClsMirror.DeleteInfoItem(ClsNowItem.Cls_FileInfo, IntLoop2)
-                            Else
-                                '次の処理
-                                IntLoop2 += 1
-                            End If
-                        Loop
-                    End If
-                Next
+                        If BlnDeleteNowFileAction = True Then
+                            '残さない情報のため削除
+                            Cls_CYRIBEXFile.DeleteFile(ClsNowItem.Cls_FileInfo(IntLoop2).Str_DestinationPath)
+                            ClsMirror.DeleteInfoItem(ClsNowItem.Cls_FileInfo, IntLoop2)
+                        Else
+                            '次の処理
+                            IntLoop2 += 1
+                        End If
+                    Loop
+                End If
+            Next
+            If ClsPub_PgInfo.Cls_Mirror.Bln_CheckBeforeCopyInfo = True Then
                 ' --> 比較後ファイル一覧を後ろから比べ、コピー先のフォルダの中身が無い場合、削除対象
                 For IntLoop = Cls_MirrorInfoFolderList.Count - 1 To 0 Step -1
                     ' フォルダリストをファイル情報リストに入れる

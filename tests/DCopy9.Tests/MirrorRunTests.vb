@@ -60,6 +60,8 @@ Public Class MirrorRunTests
         Dim StrSrc As String = NewTempDir(), StrDst As String = NewTempDir()
         WriteSource(Path.Combine(StrSrc, "a.txt"), "a1")
         WriteSource(Path.Combine(StrSrc, "b.txt"), "b1")
+        ' Found in the mirror on the 1st run, with no mirror day recorded yet: its term starts now.
+        WriteFile(Path.Combine(StrDst, "old.txt"), "not in the source")
         Using ClsForm As Form1 = NewMirrorForm(StrSrc, StrDst), ClsAns As New MsgBoxAnswerer
             ClsForm.Chk_Mode03_02.Checked = True
             ClsForm.Cmb_Mode03_02_1.SelectedIndex = Cls_Main.CYRIBEX_MIRROR_LEAVE_TERM_STYLE.STYLE_DAY
@@ -70,6 +72,7 @@ Public Class MirrorRunTests
             Assert.True(ClsAns.Saw("コピーが終わりました。"))
         End Using
         Assert.Equal("b1", File.ReadAllText(Path.Combine(StrDst, "b.txt")))
+        Assert.True(File.Exists(Path.Combine(StrDst, "old.txt")))
     End Sub
 
     <Fact>
