@@ -190,6 +190,8 @@ Partial Public Class Form1
 
                     Catch ex As Exception
 
+                        Throw
+
                     Finally
 
                         Di = Nothing
