@@ -773,8 +773,8 @@ Partial Public Class Form1
                         IntCls_Command_Run_WindowState = FormWindowState.Minimized
                     Else
                         Dim StrVal_FileName As String = StrPub_PgCommandLineValue(IntVal_Loop)
-                        If (String.IsNullOrEmpty(StrVal_FileName)) Then
-                            StrVal_FileName = StrVal_FileName.Replace(""""c, ChrW(0))
+                        If (Not String.IsNullOrEmpty(StrVal_FileName)) Then
+                            StrVal_FileName = StrVal_FileName.Replace("""", "")
                         End If
                         Using clsRef_File As New CYRIBEXFile
                             ' An argument that is not an existing file is silently ignored. Each
