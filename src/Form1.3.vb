@@ -96,8 +96,8 @@ Partial Public Class Form1
       Dim intColorCutRange As Integer                                                'メニューバーの色差
       Dim clsButtonBorderStyle As ButtonBorderStyle                                  '境界線のスタイル
 
-      ' ClipRectangle is only the area being repainted, which can be smaller than the client area.
-      clsRectangle = e.ClipRectangle                                                 'クライアントエリア
+      ' The border is placed against the whole client area, not only the area being repainted.
+      clsRectangle = Me.ClientRectangle                                              'クライアントエリア
       intBorderwidth = 1                                                             '境界線の幅
       intColorCutRange = 128                                                         'メニューバーの色差
       clsButtonBorderStyle = ButtonBorderStyle.Solid                                 '境界線のスタイル
