@@ -29,7 +29,7 @@ Partial Public Class Form1
                 Cls_CtrlInfo(Int_Cnt).Cls_TextBox = New CYRIBEXTextBox          'テキストボックス
 
                 ' This is reset on every pass so a File setting from one slot does not carry into
-                ' the next. Only the two copy-list slots switch to File.
+                ' the next. Only the log-file slot and the two copy-list slots switch to File.
                 NsdFileOrFolder = CYRIBEXTextBox.CYRIBEXFileOrFolder.Folder         '初期値はフォルダタイプ
                 Select Case Int_Cnt                                         'コントロールNoに応じて
                     Case Form1.CYRIBEX_PG_CTRL_NO.MODE01_01                     '比較元
@@ -112,6 +112,7 @@ Partial Public Class Form1
                             .Cls_FolderPanel = Nothing
                             .Str_Name = "ログファイル"
                         End With
+                        NsdFileOrFolder = CYRIBEXTextBox.CYRIBEXFileOrFolder.File       'ファイルタイプ
                     Case Form1.CYRIBEX_PG_CTRL_NO.MODE02_01                     '１：多コピーのコピー元
                         With Cls_CtrlInfo(Int_Cnt)
                             .Cls_Open_Btn = Btn_Mode02_01_01_Open
