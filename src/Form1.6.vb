@@ -561,7 +561,17 @@ AllCopy_End:
                 End If
             End If
         Catch ex As Exception
-
+            StrCls_ErrMsg = StrCls_ErrMsg & ex.Message & vbCrLf
+            Dispose_CopyFileDispControl()
+            Dispose_FromMsg()
+            If BlnCls_AutoRun = False Then
+                CYRIBEXMsgBox("コピーに失敗しました。" & vbCrLf & ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Me)
+            End If
+            If ClsPub_PgInfo.Cls_Option.Bln_ErrorMsgCreateLog = True Then
+                If String.IsNullOrEmpty(ClsPub_PgInfo.Cls_Option.Str_ErrorMsgFileName) = False Then
+                    CreateErrMsgLogFile()
+                End If
+            End If
         Finally
             ' Cleanup runs even after an exception. It releases the progress window, the network
             ' connection and the copy list, and it re-enables the controls disabled before the
