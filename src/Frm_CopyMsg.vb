@@ -378,9 +378,9 @@ Public Class Frm_CopyMsg
             ' Centres over the owner with integer division. For an owner at X 100 that is 800
             ' wide, and this form 520 wide, X is 100 + 280 \ 2 = 240. Without an owner only
             ' ParentForm's size is used, with no offset.
-            If Me.Owner Is Nothing Then
+            If Me.Owner Is Nothing AndAlso Not Me.ParentForm Is Nothing Then
                 Me.Location = New Point((Me.ParentForm.Width - Me.Width) \ 2, (Me.ParentForm.Height - Me.Height) \ 2)
-            Else
+            ElseIf Not Me.Owner Is Nothing Then
                 Me.Location = New Point(Me.Owner.Location.X + (Me.Owner.Width - Me.Width) \ 2, Me.Owner.Location.Y + (Me.Owner.Height - Me.Height) \ 2)
             End If
 
@@ -973,7 +973,9 @@ Public Class Frm_CopyMsg
             Dim Int_ArrIdx As Integer = 0
 
             ' Eight labels are handled here; the percentage and count labels go through
-            ' SetCopyFileState instead.
+            ' SetCopyFileState instead. Each flag is marked Set_Off as soon as it is read, so the
+            ' next tick resends only labels whose setter ran since then. The cached values remain
+            ' but are not shown again.
             For Lp_Style As Integer = 0 To 7
                 Dim StrVal_No As String = Nothing
                 Dim StrVal_Msg As String = Nothing
@@ -984,46 +986,54 @@ Public Class Frm_CopyMsg
                     Case 0
                         StrVal_LblStyle = CYRIBEX_COPY_MSG_Lable_Style.Lbl_FolderCount_01
                         StrVal_LblSetStyle = Me.IntCls_Lbl_FolderCount_01_Style
+                        Me.IntCls_Lbl_FolderCount_01_Style = CYRIBEX_COPY_MSG_Lable_SetStyle.Set_Off
                         StrVal_No = Me.IntCls_Lbl_FolderCount_01.ToString()
                         StrVal_Msg = Me.StrCls_Lbl_FolderCount_01
                     Case 1
                         StrVal_LblStyle = CYRIBEX_COPY_MSG_Lable_Style.Lbl_FileCount_01
                         StrVal_LblSetStyle = Me.IntCls_Lbl_FileCount_01_Style
+                        Me.IntCls_Lbl_FileCount_01_Style = CYRIBEX_COPY_MSG_Lable_SetStyle.Set_Off
                         StrVal_No = Me.IntCls_Lbl_FileCount_01.ToString()
                         StrVal_Msg = Me.StrCls_Lbl_FileCount_01
 
                     Case 2
                         StrVal_LblStyle = CYRIBEX_COPY_MSG_Lable_Style.Lbl_File_01
                         StrVal_LblSetStyle = Me.IntCls_Lbl_File_01_Style
+                        Me.IntCls_Lbl_File_01_Style = CYRIBEX_COPY_MSG_Lable_SetStyle.Set_Off
                         StrVal_No = Me.IntCls_Lbl_File_01.ToString()
                         StrVal_Msg = Me.StrCls_Lbl_File_01
                     Case 3
                         StrVal_LblStyle = CYRIBEX_COPY_MSG_Lable_Style.Lbl_Folder_01
                         StrVal_LblSetStyle = Me.IntCls_Lbl_Folder_01_Style
+                        Me.IntCls_Lbl_Folder_01_Style = CYRIBEX_COPY_MSG_Lable_SetStyle.Set_Off
                         StrVal_No = Me.IntCls_Lbl_Folder_01.ToString()
                         StrVal_Msg = Me.StrCls_Lbl_Folder_01
 
                     Case 4
                         StrVal_LblStyle = CYRIBEX_COPY_MSG_Lable_Style.Lbl_FFMsg
                         StrVal_LblSetStyle = Me.IntCls_Lbl_FFMsg_Style
+                        Me.IntCls_Lbl_FFMsg_Style = CYRIBEX_COPY_MSG_Lable_SetStyle.Set_Off
                         StrVal_No = CStr(Me.IntCls_Lbl_FFMsg)
                         StrVal_Msg = Me.StrCls_Lbl_FFMsg
 
                     Case 5
                         StrVal_LblStyle = CYRIBEX_COPY_MSG_Lable_Style.Lbl_CopyFileName_02
                         StrVal_LblSetStyle = Me.IntCls_Lbl_CopyFileName_02_Style
+                        Me.IntCls_Lbl_CopyFileName_02_Style = CYRIBEX_COPY_MSG_Lable_SetStyle.Set_Off
                         StrVal_No = CStr(Me.IntCls_Lbl_CopyFileName_02)
                         StrVal_Msg = Me.StrCls_Lbl_CopyFileName_02
 
                     Case 6
                         StrVal_LblStyle = CYRIBEX_COPY_MSG_Lable_Style.Lbl_OneFileCopy1
                         StrVal_LblSetStyle = Me.IntCls_Lbl_OneFileCopy1_Style
+                        Me.IntCls_Lbl_OneFileCopy1_Style = CYRIBEX_COPY_MSG_Lable_SetStyle.Set_Off
                         StrVal_No = CStr(Me.IntCls_Lbl_OneFileCopy1)
                         StrVal_Msg = Me.StrCls_Lbl_OneFileCopy1
 
                     Case 7
                         StrVal_LblStyle = CYRIBEX_COPY_MSG_Lable_Style.Lbl_OneFileCopy2
                         StrVal_LblSetStyle = Me.IntCls_Lbl_OneFileCopy2_Style
+                        Me.IntCls_Lbl_OneFileCopy2_Style = CYRIBEX_COPY_MSG_Lable_SetStyle.Set_Off
                         StrVal_No = CStr(Me.IntCls_Lbl_OneFileCopy2)
                         StrVal_Msg = Me.StrCls_Lbl_OneFileCopy2
                 End Select
@@ -1054,20 +1064,9 @@ Public Class Frm_CopyMsg
             ' up to one tick.
             Select Case Me.IntCls_CopyFileCount_Style
                 Case CYRIBEX_COPY_MSG_Lable_SetStyle.Set_OnNo
+                    Me.IntCls_CopyFileCount_Style = CYRIBEX_COPY_MSG_Lable_SetStyle.Set_Off
                     Me.SetCopyFileState()
             End Select
-
-            ' Marking every flag Set_Off means the next tick resends only labels whose setter ran
-            ' since this one. The cached values remain but are not shown again.
-            Me.IntCls_Lbl_FolderCount_01_Style = CYRIBEX_COPY_MSG_Lable_SetStyle.Set_Off
-            Me.IntCls_Lbl_Folder_01_Style = CYRIBEX_COPY_MSG_Lable_SetStyle.Set_Off
-            Me.IntCls_Lbl_File_01_Style = CYRIBEX_COPY_MSG_Lable_SetStyle.Set_Off
-            Me.IntCls_Lbl_FileCount_01_Style = CYRIBEX_COPY_MSG_Lable_SetStyle.Set_Off
-            Me.IntCls_Lbl_FFMsg_Style = CYRIBEX_COPY_MSG_Lable_SetStyle.Set_Off
-            Me.IntCls_Lbl_CopyFileName_02_Style = CYRIBEX_COPY_MSG_Lable_SetStyle.Set_Off
-            Me.IntCls_Lbl_OneFileCopy1_Style = CYRIBEX_COPY_MSG_Lable_SetStyle.Set_Off
-            Me.IntCls_Lbl_OneFileCopy2_Style = CYRIBEX_COPY_MSG_Lable_SetStyle.Set_Off
-            Me.IntCls_CopyFileCount_Style = CYRIBEX_COPY_MSG_Lable_SetStyle.Set_Off
 
             If Me.IsDisposed = False Then
                 sender.Enabled = True
