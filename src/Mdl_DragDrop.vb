@@ -211,8 +211,8 @@ Module Mdl_DragDrop
                                 BlnLoc_OK = True
                             End If
                             If True = BlnLoc_OK Then
-                                ' ReadFileContents returns "" when reading fails, so an unreadable
-                                ' file gives empty text while the function still returns True.
+                                ' ReadFileContents throws when reading fails, so an unreadable
+                                ' file makes the function return False.
                                 StrRef_ReadData = ReadFileContents(StrLoc_PathName)
                                 Exit For
                             End If
@@ -442,7 +442,7 @@ Module Mdl_DragDrop
                 sr.Close()
             End Using
         Catch ex As Exception
-
+            Throw
         End Try
 
         Return StrLoc_Ret
