@@ -261,7 +261,7 @@ Module Mdl_Main
                 StrLoc_PgInfoFolder = StrLoc_PgInfoFolder.Substring(0, IntLoc_LastIndex)
 
             'フォルダーが存在しない場合には作成する
-            If (Not (System.IO.Directory.Exists(StrLoc_PgInfoFolder))) Then _
+            If (IntLoc_LastIndex <> -1) AndAlso (Not (System.IO.Directory.Exists(StrLoc_PgInfoFolder))) Then _
                 System.IO.Directory.CreateDirectory(StrLoc_PgInfoFolder)
 
             'PG情報構造をXML形式で書き込む
