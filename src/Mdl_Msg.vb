@@ -209,6 +209,6 @@ Module Mdl_Msg
     ''' This parameter list must stay in step with the first CYRIBEXMsgBox overload for AddressOf
     ''' to bind.
     ''' </summary>
-    Public Delegate Sub SetMsgBox_Invoke(ByVal Prompt As Object, ByVal Buttons As System.Windows.Forms.MessageBoxButtons, ByVal Title As Object, ByVal IconNo As System.Windows.Forms.MessageBoxIcon, ByVal DefaultButton As System.Windows.Forms.MessageBoxDefaultButton, ByVal W_onwer As IWin32Window)
+    Public Delegate Function SetMsgBox_Invoke(ByVal Prompt As Object, ByVal Buttons As System.Windows.Forms.MessageBoxButtons, ByVal Title As Object, ByVal IconNo As System.Windows.Forms.MessageBoxIcon, ByVal DefaultButton As System.Windows.Forms.MessageBoxDefaultButton, ByVal W_onwer As IWin32Window) As DialogResult
 
 End Module
