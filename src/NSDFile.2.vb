@@ -54,6 +54,7 @@ Partial Public Class CYRIBEXFile
             Dim ClsFolderInfo As CYRIBEXFileInfo = New CYRIBEXFileInfo
             Dim ClsFindData As FindDataW
             Dim StrWork As String
+            Dim LstSubFolder As Collections.Generic.List(Of String) = New Collections.Generic.List(Of String)
 
             'フォルダー自身の情報を取得する
 
@@ -88,8 +89,8 @@ Partial Public Class CYRIBEXFile
             If Not StrRunPath.EndsWith(Path.DirectorySeparatorChar) Then
                 StrRunPath &= Path.DirectorySeparatorChar
             End If
-            ' "*.*" matches every entry, including "." and "..". Those and all sub-folders are
-            ' skipped in the loop, so only files are collected here.
+            ' "*.*" matches every entry, including "." and "..". Those are skipped in the loop and
+            ' sub-folders are only noted for the search below, so only files are collected here.
             StrRunPath &= "*.*"
 
             ClsFindData = New FindDataW
@@ -118,6 +119,11 @@ Partial Public Class CYRIBEXFile
                     Do
 
                         StrWork = ClsFindData.fileName
+
+                        If StrWork <> "." AndAlso StrWork <> ".." _
+                        AndAlso (ClsFindData.fileAttributes And FileAttributes.Directory) <> 0 Then
+                            LstSubFolder.Add(StrFolderPath & StrWork)
+                        End If
 
                         If StrWork <> "." AndAlso StrWork <> ".." _
                         AndAlso (ClsFindData.fileAttributes And FileAttributes.Directory) = 0 Then
@@ -339,7 +345,7 @@ Partial Public Class CYRIBEXFile
                     ' set and the folder check passed. When it does run, its result decides
                     ' whether the all-folders-end event fires and whether True is returned.
                     If Not BlnSubFolderSearch OrElse Not BlnFolderCheck OrElse Not ClsVal_FileGetInfo.Bln_SubFolder _
-                    OrElse GetFileListSub(ClsVal_FileGetInfo, ClsFolderInfo.FullPath) Then
+                    OrElse GetFileListSubFolders(ClsVal_FileGetInfo, LstSubFolder) Then
 
                         If IntCls_Instance_Event_GetFileListOneAllFolderEnd IsNot Nothing Then
                             Dim NsdfileEvent As CYRIBEXFileFolderListEventArgs = Nothing
@@ -374,6 +380,29 @@ Partial Public Class CYRIBEXFile
 
         ' False is returned when the folder cannot be opened, when the scan is stopped, or when
         ' any exception is caught. Callers only see the Boolean.
+        Return BlnReturnValue
+
+    End Function
+
+    ''' <summary>
+    ''' サブフォルダーごとにファイル一覧を取得する。
+    ''' </summary>
+    Private Function GetFileListSubFolders _
+    (ByVal ClsVal_FileGetInfo As FILE_GET_INFO _
+    , ByVal LstVal_SubFolder As Collections.Generic.List(Of String) _
+    ) As Boolean
+
+        Dim BlnReturnValue As Boolean = True
+
+        For Each StrSubFolder As String In LstVal_SubFolder
+            If BlnCls_StopGetFileList Then
+                Return False
+            End If
+            If Not GetFileListSub(ClsVal_FileGetInfo, StrSubFolder) Then
+                BlnReturnValue = False
+            End If
+        Next
+
         Return BlnReturnValue
 
     End Function
