@@ -13,9 +13,9 @@ Partial Public Class CYRIBEXFile
 
 	Private Function GetFileFolderCountSub(ClsVal_FileGetInfo As FILE_GET_INFO, StrVal_Path As String) As Boolean
 		Dim BlnRet As Boolean = False
+		Dim BlnStop As Boolean = False
 
 		Try
-			Dim BlnStop As Boolean = False
 			Dim BlnGetFiles As Boolean = True
 
 			Dim ClsDirInfo As New DirectoryInfo(GetRunFolderName(StrVal_Path))
@@ -161,7 +161,7 @@ SkipFiles:
 			End If
 
 		Catch ex As Exception
-
+			If BlnStop = False AndAlso BlnCls_StopGetFileFolderCount = False Then BlnRet = True
 		End Try
 
 		Return BlnRet
@@ -274,7 +274,6 @@ SkipFiles:
 					End If
 				End If
 			End If
-			BlnRet = True
 
 		Catch ex As Exception
 
@@ -551,7 +550,7 @@ SkipFiles:
 					Dim IntPos1 As Integer = 0
 					Dim IntPos2 As Integer = 0
 					If StrRunFolderName.StartsWith(Path.DirectorySeparatorChar & Path.DirectorySeparatorChar) Then
-						If StrRunFolderName.Length <= 2 Then GoTo GoToRet
+						If StrRunFolderName.Length <= 2 Then Exit Do
 						'UNCパスは、サーバー名の次の区切りまでを基準パスとする
 						IntPos1 = StrRunFolderName.IndexOf(Path.DirectorySeparatorChar, 2)
 						IntPos2 = StrRunFolderName.IndexOf(Path.DirectorySeparatorChar, IntPos1 + 1)
@@ -559,7 +558,7 @@ SkipFiles:
 						If IntPos2 <= IntPos1 + 1 Then
 							If IntPos2 <> -1 Then
 								'\\から続く文字列は無い場合は除外する
-								GoTo GoToRet
+								Exit Do
 							Else
 								' A path of only server and share has no levels to create and
 								' counts as success.
