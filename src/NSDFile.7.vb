@@ -197,17 +197,17 @@ End_Compare_Sub:
                                                                    FileInfo_TempCenter.FullName, _
                                                                    IntCls_ComparisonType)
 
-                                    ' Only a name result below zero is replaced by the size test.
-                                    ' A zero or positive name result is kept as it is.
+                                    ' Only a name result of zero is replaced by the size test.
+                                    ' A nonzero name result is kept as it is.
                                     Case CYRIBEX_FILE_SEARCH_SORT_STYLE.FileName_FileSize
 
                                         IntTemp_CompareStatus _
                                                   = String.Compare(Cls_FileInfo.Item(IntTemp_SearchMinIndex).Name, _
                                                                    FileInfo_TempCenter.Name, _
                                                                    IntCls_ComparisonType)
-                                        ' Smaller than the pivot by name, but not smaller by size,
+                                        ' Equal to the pivot by name, and not smaller by size,
                                         ' gives 1, which stops the left scan.
-                                        If IntTemp_CompareStatus < 0 Then
+                                        If IntTemp_CompareStatus = 0 Then
 
                                             If Cls_FileInfo.Item(IntTemp_SearchMinIndex).Length _
                                                < FileInfo_TempCenter.Length Then
@@ -228,7 +228,7 @@ End_Compare_Sub:
                                                   = String.Compare(Cls_FileInfo.Item(IntTemp_SearchMinIndex).FullName, _
                                                                    FileInfo_TempCenter.FullName, _
                                                                    IntCls_ComparisonType)
-                                        If IntTemp_CompareStatus < 0 Then
+                                        If IntTemp_CompareStatus = 0 Then
 
                                             If Cls_FileInfo.Item(IntTemp_SearchMinIndex).Length _
                                                < FileInfo_TempCenter.Length Then
@@ -314,9 +314,9 @@ Search_Min_Index_Done:
                                                   = String.Compare(Cls_FileInfo.Item(IntTemp_SearchMaxIndex).Name, _
                                                                    FileInfo_TempCenter.Name, _
                                                                    IntCls_ComparisonType)
-                                        ' Mirror of the left scan: greater by name, but not larger
+                                        ' Mirror of the left scan: equal by name, and not larger
                                         ' by size, gives -1, which stops the right scan.
-                                        If IntTemp_CompareStatus > 0 Then
+                                        If IntTemp_CompareStatus = 0 Then
 
                                             If Cls_FileInfo.Item(IntTemp_SearchMaxIndex).Length > FileInfo_TempCenter.Length Then
 
@@ -336,7 +336,7 @@ Search_Min_Index_Done:
                                                   = String.Compare(Cls_FileInfo.Item(IntTemp_SearchMaxIndex).FullName, _
                                                                    FileInfo_TempCenter.FullName, _
                                                                    IntCls_ComparisonType)
-                                        If IntTemp_CompareStatus > 0 Then
+                                        If IntTemp_CompareStatus = 0 Then
 
                                             If Cls_FileInfo.Item(IntTemp_SearchMaxIndex).Length > FileInfo_TempCenter.Length Then
 
