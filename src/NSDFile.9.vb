@@ -588,7 +588,14 @@ Partial Public Class CYRIBEXFile
                                 End If
                             End If
 
-                            Cls_myIcon = System.Drawing.Icon.FromHandle(IntPtr_hIconSource)
+                            If IntPtr_hIconSource <> shfi.hIcon Then
+                                Using icoTmp As System.Drawing.Icon = System.Drawing.Icon.FromHandle(IntPtr_hIconSource)
+                                    Cls_myIcon = CType(icoTmp.Clone(), System.Drawing.Icon)
+                                End Using
+                                API_DestroyIcon(IntPtr_hIconSource)
+                            Else
+                                Cls_myIcon = System.Drawing.Icon.FromHandle(IntPtr_hIconSource)
+                            End If
                             retIcon = Cls_myIcon
                             ' GethIcon always gets the shell's handle, even when the returned Icon
                             ' was built from a resource handle. The two differ whenever resource
@@ -641,10 +648,10 @@ Partial Public Class CYRIBEXFile
                 idata = DirectCast(gch.Target, CYRIBEXFileFolderIcon.CYRIBEX_ExtractIconData)
                 If idata.NowPos = idata.Index Then
                     idata.Found = True
-                    ' A resource name whose upper 16 bits are zero is an integer ID held in the
+                    ' A resource name whose bits above the low word are zero is an integer ID held in the
                     ' low word. Otherwise it is a pointer to an ANSI name string, which is copied
                     ' here before the enumeration moves on.
-                    idata.IsID = ((lpszName.ToInt32() And &HFFFF0000) = &H0)
+                    idata.IsID = ((lpszName.ToInt64() And &HFFFFFFFFFFFF0000L) = 0L)
                     If Not idata.IsID Then
                         strLpszName = Runtime.InteropServices.Marshal.PtrToStringAnsi(lpszName)
                         idata.Name = strLpszName
