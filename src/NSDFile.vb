@@ -307,14 +307,15 @@ Partial Public Class CYRIBEXFile
 		Try
 			Dim StrPara_FilePath As String = GetRunFolderName(StrVal_FolderName) '2022/06/28 add
 			' 248 is the directory limit under MAX_PATH. The root flag turns a drive or share
-			' root into a search of its contents, so for a root the attribute tested is that
-			' of the first entry returned.
+			' root into a search of its contents, so for a root any entry returned means the
+			' root exists as a folder.
 			If StrPara_FilePath.Length < 248 OrElse BlnCls_UseMAXPATH Then 'Mod 2023/09/14
 				Dim Cls_FindData As FindDataW = Nothing
 				StrPara_FilePath = GetAPIFilePath(StrVal_FolderName, True)
+				Dim BlnPara_IsRoot As Boolean = (StrPara_FilePath <> GetAPIFilePath(StrVal_FolderName, False))
 				Cls_FindData = GetFindDataInfo(StrPara_FilePath, False)
 				If Not Cls_FindData Is Nothing Then
-					BlnPara_ReturnValue = ((Cls_FindData.fileAttributes And 16) <> 0)
+					BlnPara_ReturnValue = BlnPara_IsRoot OrElse ((Cls_FindData.fileAttributes And 16) <> 0)
 				End If
 			End If
 
@@ -343,18 +344,19 @@ Partial Public Class CYRIBEXFile
 				Dim IntPara_L As Integer = 0
 				' The first pass searches the path itself. If that finds nothing, "\*.*" is
 				' added and the second pass lists the contents instead, which still finds a
-				' root that cannot be found by name. A hit that is not a folder leaves IsDir
-				' False after both passes.
+				' root that cannot be found by name. Any hit on the second pass means the
+				' listing worked, so the path is a folder; a first-pass hit that is not a
+				' folder leaves IsDir False.
 				For IntPara_L = 0 To 1
 					'ファイルを検索
 					IntPara_SearchHandle = FindDataLib.FindFirstFileW(StrPara_FindFolder, Cls_FindData)
 					If IntPara_SearchHandle <> CType(INVALID_HANDLE_VALUE, IntPtr) Then
 						FindClose(IntPara_SearchHandle)
 						IntPara_SearchHandle = CType(INVALID_HANDLE_VALUE, IntPtr)
-						If (Cls_FindData.fileAttributes And 16) <> 0 Then
+						If (Cls_FindData.fileAttributes And 16) <> 0 OrElse IntPara_L = 1 Then
 							IsDir = True
-							Exit For
 						End If
+						Exit For
 					Else
 						StrPara_FindFolder = StrPara_FindFolder & Path.DirectorySeparatorChar & "*.*"
 					End If
