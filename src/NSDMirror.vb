@@ -364,7 +364,7 @@ Public Class CYRIBEXMirror
 
             ' With SubFolder False only the root's direct files are scanned. The root folder entry
             ' is still added when requested.
-            If BlnCls_SubFolder Then
+            If BlnCls_SubFolder AndAlso Not BlnCls_Stop Then
                 SetOneFolderInfo(Cls_MirrorInfo.Cls_FolderInfo, ClsLoc_Root.FullPath, IntVal_SetSourceStyle, StrLoc_DestinationFolder, I_ClassNo + 1)
             End If
             ' True only when no exception reached this method. Errors inside the nested scans are
@@ -657,6 +657,7 @@ Public Class CYRIBEXMirror
                 ClsRef_Item(I_Cnt + 1) = ClsRef_Item(I_Cnt)
             Next
             ClsRef_Item(IntVal_InsertIndex) = ClsVal_InsertItem
+            BlnLoc_Result = True
         Catch ex As Exception
         End Try
         Return BlnLoc_Result
