@@ -103,12 +103,15 @@ Public Class SFrm_About
             Dim UserName As String = ""
 
             'アイコン設定
-            If (My.Application.ApplicationContext.MainForm IsNot Nothing) AndAlso
-               (My.Application.ApplicationContext.MainForm.Icon.ToBitmap IsNot Nothing) Then
-                Me.Pic_Icon.Image = My.Application.ApplicationContext.MainForm.Icon.ToBitmap
-            ElseIf (_myIcon IsNot Nothing) AndAlso
-                   (_myIcon.ToBitmap IsNot Nothing) Then
-                Me.Pic_Icon.Image = _myIcon.ToBitmap
+            Dim iconBmp As System.Drawing.Bitmap = Nothing
+            If (My.Application.ApplicationContext.MainForm IsNot Nothing) Then
+                iconBmp = My.Application.ApplicationContext.MainForm.Icon.ToBitmap
+            End If
+            If (iconBmp Is Nothing) AndAlso (_myIcon IsNot Nothing) Then
+                iconBmp = _myIcon.ToBitmap
+            End If
+            If (iconBmp IsNot Nothing) Then
+                Me.Pic_Icon.Image = iconBmp
             End If
 
             ' Falls back from the menu name to the assembly title or the system name.
