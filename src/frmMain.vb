@@ -243,9 +243,9 @@ End Function
                         Dim StrVal_CancelName As String = StrCls_ConnectName(I) & ChrW(0)
                         Dim Val_Force As Integer = 0
                         If BlnVal_Force Then
-                            Val_Force = 0
-                        Else
                             Val_Force = -1
+                        Else
+                            Val_Force = 0
                         End If
 
                         Dim Val_Reurnvalue As Integer = WNetCancelConnection2(StrVal_CancelName, IntVal_Flag, Val_Force)
