@@ -19,7 +19,7 @@ Public Class FileLibraryTests
         Return StrRoot
     End Function
 
-    ' ---- issue 2: path and file-name rules ----
+    ' ---- path and file-name rules ----
 
     <Fact>
     Public Sub GetLastNameAndCutLastPath_SplitAtTheLastSeparator()
@@ -44,7 +44,7 @@ Public Class FileLibraryTests
         End Using
     End Sub
 
-    ' ---- issue 2: CYRIBEXTextFile ----
+    ' ---- CYRIBEXTextFile ----
 
     <Fact>
     Public Sub LogWriter_CreatesTheFolderAndWritesOneLinePerPiece()
@@ -89,7 +89,7 @@ Public Class FileLibraryTests
         End Using
     End Sub
 
-    ' ---- issue 7: files and folders through kernel32 ----
+    ' ---- files and folders through kernel32 ----
 
     <Fact>
     Public Sub IsFileAndIsFolder_TellFilesFromFolders()

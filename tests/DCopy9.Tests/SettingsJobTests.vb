@@ -1,5 +1,5 @@
-' Settings files: the batch-file wizard (J5), the unattended run from a settings file (J4), and
-' saving / loading a settings file from the File menu with a mode switch and accounts (J6, J7, J16).
+' Settings files: the batch-file wizard, the unattended run from a settings file, and
+' saving / loading a settings file from the File menu with a mode switch and accounts.
 Imports System.Reflection
 Imports System.Text
 Imports System.Windows.Forms

@@ -18,7 +18,7 @@ Public Class UiJobTests
         End Using
     End Sub
 
-    ' J17: 中止 on the progress form, confirmed in Dialog_MsgBox, ends a copy-mode run early.
+    ' 中止 on the progress form, confirmed in Dialog_MsgBox, ends a copy-mode run early.
     <Fact>
     Public Sub Stop_EndsTheRunEarly()
         Dim StrSrc As String = NewTempDir(), StrDst As String = NewTempDir()
@@ -53,7 +53,7 @@ Public Class UiJobTests
         End Using
     End Sub
 
-    ' J17: left unanswered, the stop question closes itself when its count runs out, without stopping.
+    ' Left unanswered, the stop question closes itself when its count runs out, without stopping.
     <Fact>
     Public Sub StopQuestion_TimesOutWithoutStopping()
         BlnPub_CopyStopFlag = False
@@ -70,7 +70,7 @@ Public Class UiJobTests
         End Using
     End Sub
 
-    ' J19: closing asks first; No keeps the window open, Yes closes it and saves PgInfo.xml.
+    ' Closing asks first; No keeps the window open, Yes closes it and saves PgInfo.xml.
     <Fact>
     Public Sub Exit_AsksAndSavesTheSettings()
         Using ClsForm As Form1 = StartForm1(New Cls_Main.CYRIBEXPgInfo), ClsAnswer As New MsgBoxAnswerer
