@@ -257,7 +257,7 @@ Partial Public Class CYRIBEXFile
 					If Not Cls_FindData Is Nothing Then
 						' 16 is FILE_ATTRIBUTE_DIRECTORY; any entry without it counts as a
 						' file.
-						BlnPara_ReturnValue = ((Cls_FindData.fileAttributes And 16) = 0)
+						BlnPara_ReturnValue = ((Cls_FindData.fileAttributes And FileAttributes.Directory) = 0)
 					End If
 				End If
 			End If
@@ -315,7 +315,7 @@ Partial Public Class CYRIBEXFile
 				Dim BlnPara_IsRoot As Boolean = (StrPara_FilePath <> GetAPIFilePath(StrVal_FolderName, False))
 				Cls_FindData = GetFindDataInfo(StrPara_FilePath, False)
 				If Not Cls_FindData Is Nothing Then
-					BlnPara_ReturnValue = BlnPara_IsRoot OrElse ((Cls_FindData.fileAttributes And 16) <> 0)
+					BlnPara_ReturnValue = BlnPara_IsRoot OrElse ((Cls_FindData.fileAttributes And FileAttributes.Directory) <> 0)
 				End If
 			End If
 
@@ -353,7 +353,7 @@ Partial Public Class CYRIBEXFile
 					If IntPara_SearchHandle <> CType(INVALID_HANDLE_VALUE, IntPtr) Then
 						FindClose(IntPara_SearchHandle)
 						IntPara_SearchHandle = CType(INVALID_HANDLE_VALUE, IntPtr)
-						If (Cls_FindData.fileAttributes And 16) <> 0 OrElse IntPara_L = 1 Then
+						If (Cls_FindData.fileAttributes And FileAttributes.Directory) <> 0 OrElse IntPara_L = 1 Then
 							IsDir = True
 						End If
 						Exit For

@@ -340,7 +340,7 @@ Public Class CYRIBEXMirror
                     .Str_FullPath = ClsLoc_Root.FullPath
                     ' Bit 16 of the Win32 file attributes is FILE_ATTRIBUTE_DIRECTORY. When it is
                     ' set, the item is marked as a folder.
-                    If (Cls_NSDFile.GetFileDataInfo(.Str_FullPath, True).Cls_FindData.fileAttributes And 16) <> 0 Then
+                    If (Cls_NSDFile.GetFileDataInfo(.Str_FullPath, True).Cls_FindData.fileAttributes And IO.FileAttributes.Directory) <> 0 Then
                         .Int_FileOrFolder = CYRIBEX_MIRROR_FILEFOLDER_STYLE.STYLE_FOLDER
                     Else
                         .Int_FileOrFolder = CYRIBEX_MIRROR_FILEFOLDER_STYLE.STYLE_FILE
@@ -452,7 +452,7 @@ Public Class CYRIBEXMirror
                                 End With
                                 .Str_Name = ClsLoc_FolderInfo.Name
                                 .Str_FullPath = ClsLoc_FolderInfo.FullPath
-                                If (Cls_NSDFile.GetFileDataInfo(.Str_FullPath, True).Cls_FindData.fileAttributes And 16) <> 0 Then
+                                If (Cls_NSDFile.GetFileDataInfo(.Str_FullPath, True).Cls_FindData.fileAttributes And IO.FileAttributes.Directory) <> 0 Then
                                     .Int_FileOrFolder = CYRIBEX_MIRROR_FILEFOLDER_STYLE.STYLE_FOLDER
                                 Else
                                     .Int_FileOrFolder = CYRIBEX_MIRROR_FILEFOLDER_STYLE.STYLE_FILE
@@ -553,7 +553,7 @@ Public Class CYRIBEXMirror
                                     End With
                                     .Str_Name = ClsLoc_FileInfo.Name
                                     .Str_FullPath = ClsLoc_FileInfo.FullPath
-                                    If (Cls_NSDFile.GetFileDataInfo(.Str_FullPath, True).Cls_FindData.fileAttributes And 16) <> 0 Then
+                                    If (Cls_NSDFile.GetFileDataInfo(.Str_FullPath, True).Cls_FindData.fileAttributes And IO.FileAttributes.Directory) <> 0 Then
                                         .Int_FileOrFolder = CYRIBEX_MIRROR_FILEFOLDER_STYLE.STYLE_FOLDER
                                     Else
                                         .Int_FileOrFolder = CYRIBEX_MIRROR_FILEFOLDER_STYLE.STYLE_FILE
@@ -612,7 +612,7 @@ Public Class CYRIBEXMirror
                 End With
                 .Str_Name = ClsLoc_FolderInfo.Name
                 .Str_FullPath = ClsLoc_FolderInfo.FullPath
-                If (Cls_NSDFile.GetFileDataInfo(.Str_FullPath, True).Cls_FindData.fileAttributes And 16) <> 0 Then
+                If (Cls_NSDFile.GetFileDataInfo(.Str_FullPath, True).Cls_FindData.fileAttributes And IO.FileAttributes.Directory) <> 0 Then
                     .Int_FileOrFolder = CYRIBEX_MIRROR_FILEFOLDER_STYLE.STYLE_FOLDER
                 Else
                     .Int_FileOrFolder = CYRIBEX_MIRROR_FILEFOLDER_STYLE.STYLE_FILE
