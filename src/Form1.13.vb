@@ -16,10 +16,9 @@ Partial Public Class Form1
 #Region "CopyStart_各種Delegate,など定義"
     Private BlnCls_CopyStartGetSourceFileResult As Boolean = False
 
-    Private Function CopyStart_GetSourceFile_Run(ByVal StrVal_FolderList() As String) As Boolean
+    Private Sub CopyStart_GetSourceFile_Run(ByVal StrVal_FolderList() As String)
         BlnCls_CopyStartGetSourceFileResult = CopyStart_GetSourceFile(StrVal_FolderList)
-        Return BlnCls_CopyStartGetSourceFileResult
-    End Function
+    End Sub
 #End Region
 
 #Region "コピー処理"
