@@ -1199,14 +1199,14 @@ Public Class Dialog_DIFF_Option
             'StringFormatオブジェクトを作成
             Using TabSF As New StringFormat()
 
-            'タブを中央ぞろえにする
-            TabSF.Alignment = StringAlignment.Center
-            TabSF.LineAlignment = StringAlignment.Center
-            '背景の描画
-            e.Graphics.FillRectangle(TabBBrush, TabBRect)
-            'タブに文字描画
-            e.Graphics.DrawString(TabText, e.Font, TabFBrush, _
-                                  e.Bounds, TabSF)
+                'タブを中央ぞろえにする
+                TabSF.Alignment = StringAlignment.Center
+                TabSF.LineAlignment = StringAlignment.Center
+                '背景の描画
+                e.Graphics.FillRectangle(TabBBrush, TabBRect)
+                'タブに文字描画
+                e.Graphics.DrawString(TabText, e.Font, TabFBrush, _
+                                      e.Bounds, TabSF)
             End Using
 
         Catch ex As Exception
