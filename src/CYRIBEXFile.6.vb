@@ -696,7 +696,12 @@ Partial Public Class CYRIBEXFile
                                     ' Nothing.
                                     EventArg.CopyInfo = ClsRef_FileCopyInfo
                                     'イベントを通知
-                                    RaiseEvent Event_CopyFileEnd(Nothing, EventArg)
+                                    ' A listener's exception is kept here, so its handler is
+                                    ' still removed and the run flag still reset.
+                                    Try
+                                        RaiseEvent Event_CopyFileEnd(Nothing, EventArg)
+                                    Catch ex As Exception
+                                    End Try
                                     EventArg = Nothing
                                     'イベントの登録を削除する
                                     RemoveHandler Event_CopyFileEnd, ControlEvent.IntCls_Instance_Event_Handler

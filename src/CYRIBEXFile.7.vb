@@ -1226,11 +1226,11 @@ Partial Public Class CYRIBEXFile
                 IntCls_CopyFolder_EndStyle = CYRIBEXCopyFile.CYRIBEXFileCopy_EndStyle.ErrStop
             Finally
                 If Not BlnRet Then
-                    ' The end event is raised from here only while no file lister exists, that is,
-                    ' when the failure came before one was created. When GetFileList itself
-                    ' returned False, or a lister is left from an earlier call, no end event is
-                    ' raised here.
-                    If Cls_FileAndFolder_GetList Is Nothing Then
+                    ' The end event is raised from here when the source is not a folder, even with
+                    ' a lister left from an earlier call, or when the failure came before any lister
+                    ' was created. When GetFileList itself returned False, no end event is raised
+                    ' here.
+                    If Cls_FileAndFolder_GetList Is Nothing OrElse IntCls_CopyFolder_EndStyle = CYRIBEXCopyFile.CYRIBEXFileCopy_EndStyle.NotSourceFolder Then
                         ' The end handler is attached again because the failure may have come
                         ' before the handlers above were attached, for example when the source is
                         ' not a folder.

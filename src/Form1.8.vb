@@ -465,7 +465,8 @@ Partial Public Class Form1
 
                 Me.BlnCls_GetOneFile = False
                 Dim Ret_Bool As Boolean = Me.Cls_CYRIBEXFile.GetFileList(Item.FullPath, Nothing, False, FaFolderAttribute, FaFileAttribute, FaGetlistFolderAttribute, AddressOf Me.GetFileListOneAdd_Callback, Nothing, Nothing, Nothing, OneFileInfo, True)
-                If Ret_Bool = False Then Exit For
+                ' As on the source side, a failed scan returns False with the list incomplete.
+                If Ret_Bool = False Then Exit Try
             Next
             If Me.IsStop = False Then
                 If Cls_DestinationFileList.Count > 0 Then

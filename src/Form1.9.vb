@@ -125,6 +125,10 @@ Partial Public Class Form1
                     ' removed depends on the compare style and its own side; in the both-files
                     ' style a lone entry is always removed.
                     If IntLoopCnt + 1 > TmpCnt Then
+                        ' A last pair, kept (IntLoopCnt steps by 2) or removed, leaves no entry.
+                        If IntLoopCnt > TmpCnt Then
+                            Exit Do
+                        End If
                         Cls_NSD_FFTmp1 = CType(CType(Cls_SDFileList.Item(IntLoopCnt), CYRIBEXSort.Item_StringSort).Data, Form1.CYRIBEX_FileFolder_Item)
                         If IntLoopCnt - 1 >= 0 Then
                             Cls_Item_NSDTmp1 = CType(Cls_SDFileList.Item(IntLoopCnt - 1), CYRIBEXSort.Item_StringSort)

@@ -528,7 +528,10 @@ Partial Public Class CYRIBEXFile
 
         Catch ex As Exception
         Finally
-            IntCls_GetFileFolderCountRun = CYRIBEX_File_Run_Style.NotRunning
+            ' A started count is set back to NotRunning by GetFileFolderCountSubCallBack.
+            If BoolLocalVal_Start = False Then
+                IntCls_GetFileFolderCountRun = CYRIBEX_File_Run_Style.NotRunning
+            End If
         End Try
 
         Return BoolLocalVal_Start

@@ -516,11 +516,11 @@ Partial Public Class CYRIBEXFile
                     If IntCls_EndStyle = CYRIBEXFolderSize_EndStyle.NoErr Then
                         IntCls_EndStyle = CYRIBEXFolderSize_EndStyle.ErrStop
                     End If
-                    ' The lister is still Nothing only if the method failed before it was created,
-                    ' either because the folder is missing or because of an exception up to that
-                    ' point. Only then is the end event raised from here. Once a lister exists, no
-                    ' end event is raised by this block.
-                    If Cls_FileAndFolder_GetList Is Nothing Then
+                    ' The end event is raised from here when the folder is missing, even with a
+                    ' lister left from an earlier run, or when the method failed before any lister
+                    ' was created. When GetFileList itself returned False, no end event is raised
+                    ' by this block.
+                    If Cls_FileAndFolder_GetList Is Nothing OrElse IntCls_EndStyle = CYRIBEXFolderSize_EndStyle.NotSourceFolder Then
                         ' In the missing-folder path the handlers were never added above, so the
                         ' end handler is added here so the caller still gets an end event.
                         AddHandler_Event_GetFolderSizeEnd(EventVal_GetFolderSizeEnd)
@@ -1071,6 +1071,13 @@ Partial Public Class CYRIBEXFile
                                         ' 一番最初が一致しない場合は、これ以降のループは意味がない
                                         BlnLoc_Check = True
                                     End If
+                                    BlnLoc_Loop = False
+                                    Exit For
+                                End If
+                                ' A literal right after "?" must start at the current point. If it
+                                ' does not, the next attempt starts one past this attempt's start.
+                                If IntLoop > 0 AndAlso StrLoc_SearchList(IntLoop - 1) = "?" AndAlso IntLoc_FindPoint <> IntLoc_SearchPoint Then
+                                    IntLoc_SearchPoint = IntLoc_Point
                                     BlnLoc_Loop = False
                                     Exit For
                                 End If

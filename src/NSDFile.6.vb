@@ -147,11 +147,10 @@ Partial Public Class CYRIBEXFile
                                             ' Lowering Maximum below the current Value makes
                                             ' ProgressBar pull Value down to the new Maximum.
                                             Obj_ProgressBar.Maximum = ClsVal_FolderInfo.Int_AllFileCount
-                                            If ClsVal_FolderInfo.Int_AllFileCount > ClsVal_FolderInfo.Int_FileCount + ClsVal_FolderInfo.Int_SkipFileCount = True Then
-                                                ' ProgressBar rejects a Value outside
-                                                ' Minimum..Maximum with an exception. The Try around
-                                                ' the loop then ends the update for this control and
-                                                ' every control after it.
+                                            ' ProgressBar rejects a Value outside Minimum..Maximum
+                                            ' with an exception, so the failed files are counted
+                                            ' here too before the sum is used as Value.
+                                            If ClsVal_FolderInfo.Int_AllFileCount > ClsVal_FolderInfo.Int_FileCount + ClsVal_FolderInfo.Int_SkipFileCount + ClsVal_FolderInfo.Int_CopyErrFileCount = True Then
                                                 Obj_ProgressBar.Value = ClsVal_FolderInfo.Int_FileCount + ClsVal_FolderInfo.Int_SkipFileCount + ClsVal_FolderInfo.Int_CopyErrFileCount
                                             Else
                                                 Obj_ProgressBar.Value = ClsVal_FolderInfo.Int_AllFileCount
@@ -163,11 +162,12 @@ Partial Public Class CYRIBEXFile
                                             If ClsVal_FolderInfo.Int_AllFileCount <= ClsVal_FolderInfo.Int_FileCount + ClsVal_FolderInfo.Int_SkipFileCount = True Then
                                                 Obj_ProgressBar.Value = Obj_ProgressBar.Maximum
                                             Else
-                                                ' Maximum is raised to copied plus skipped before
-                                                ' Value is set, so the bar keeps growing while the
-                                                ' total is still unknown or too small.
-                                                If Obj_ProgressBar.Maximum < ClsVal_FolderInfo.Int_FileCount + ClsVal_FolderInfo.Int_SkipFileCount = True Then
-                                                    Obj_ProgressBar.Maximum = ClsVal_FolderInfo.Int_FileCount + ClsVal_FolderInfo.Int_SkipFileCount
+                                                ' Maximum is raised to copied plus skipped plus
+                                                ' failed before Value is set to that sum, so the bar
+                                                ' keeps growing while the total is still unknown or
+                                                ' too small.
+                                                If Obj_ProgressBar.Maximum < ClsVal_FolderInfo.Int_FileCount + ClsVal_FolderInfo.Int_SkipFileCount + ClsVal_FolderInfo.Int_CopyErrFileCount = True Then
+                                                    Obj_ProgressBar.Maximum = ClsVal_FolderInfo.Int_FileCount + ClsVal_FolderInfo.Int_SkipFileCount + ClsVal_FolderInfo.Int_CopyErrFileCount
                                                 End If
                                                 Obj_ProgressBar.Value = ClsVal_FolderInfo.Int_FileCount + ClsVal_FolderInfo.Int_SkipFileCount + ClsVal_FolderInfo.Int_CopyErrFileCount
                                             End If
@@ -450,12 +450,12 @@ Partial Public Class CYRIBEXFile
                         Return Int_Rtn
                     End If
 
-                ' This case compares FullName first, and only equal paths fall through to the size
-                ' step, which uses the second sort type entry.
+                ' This case compares Name first. Only equal names fall through to the size step,
+                ' which uses the second sort type entry, and then to the full path.
                 Case CYRIBEX_FILE_SEARCH_SORT_STYLE.FileName_FileSize
 
-                    'まずフルパス名で比較
-                    Int_Rtn = [String].Compare(x.FullName, y.FullName, Int_ComparisonType)
+                    'まずファイル名で比較
+                    Int_Rtn = [String].Compare(x.Name, y.Name, Int_ComparisonType)
                     If Int_Rtn <> 0 Then
                         Return Int_Rtn
                     End If
@@ -469,6 +469,9 @@ Partial Public Class CYRIBEXFile
                         ' file comes first.
                         Return Int_X_Small(1)
                     End If
+                    ' The same name and size in two folders still differ by path, as the sorted
+                    ' list refuses a duplicate key.
+                    Return [String].Compare(x.FullName, y.FullName, Int_ComparisonType)
 
                 Case CYRIBEX_FILE_SEARCH_SORT_STYLE.FileSize
 

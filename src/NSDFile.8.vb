@@ -443,7 +443,8 @@ Partial Public Class CYRIBEXFile
                             Case Else   '0
                                 'なし
                         End Select
-                        If IntLc_Rt >= Btsr.Length Then
+                        ' A read shorter than the newline still holds part of the last line.
+                        If IntLc_Rt > 0 OrElse IntLc_ChkBuffSize > 0 Then
                             IntLc_ChkBuffSize = 0
                             '改行途中になっているかチェック
                             Select Case Btsr.Length
@@ -524,6 +525,9 @@ Partial Public Class CYRIBEXFile
                                         IntLc_Pos += 1
                                     Loop
                             End Select
+                            ' Bytes after the last place a whole newline fits are not scanned;
+                            ' they belong to a last line without a newline.
+                            If IntLc_Pos < Btsr2.Length Then BlnLc_LastDataNotChk = True
 
                         End If
 

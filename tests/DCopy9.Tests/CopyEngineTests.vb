@@ -81,4 +81,52 @@ Public Class CopyEngineTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub CopyFiles_AfterAnEndListenerThrows_TheNextCopyStillEnds()
+        Dim StrDir As String = NewTempDir()
+        Dim StrSource As String = Path.Combine(StrDir, "a.txt")
+        File.WriteAllText(StrSource, "a")
+        Using ClsFirst As New ManualResetEvent(False), ClsSecond As New ManualResetEvent(False), ClsCopy As New CF
+            Assert.True(ClsCopy.CopyFiles(StrSource, {Path.Combine(StrDir, "b.txt")}, True, True, Nothing,
+                Sub(s, e)
+                    ClsFirst.Set()
+                    Throw New InvalidOperationException()
+                End Sub, Nothing, Nothing))
+            Assert.True(ClsFirst.WaitOne(60000))
+            Thread.Sleep(300)
+            Assert.True(ClsCopy.CopyFiles(StrSource, {Path.Combine(StrDir, "c.txt")}, True, True, Nothing,
+                Sub(s, e) ClsSecond.Set(), Nothing, Nothing))
+            Assert.True(ClsSecond.WaitOne(10000))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CopyFolder_AFailedFileMovesTheBarAndAMissingSourceStillEnds()
+        Dim StrDir As String = NewTempDir()
+        Directory.CreateDirectory(Path.Combine(StrDir, "src"))
+        Dim BlnEnd As Boolean = False
+        Using ClsForm As New System.Windows.Forms.Form, ClsBar As New System.Windows.Forms.ProgressBar,
+              ClsControl As New CYRIBEXFile.CYRIBEX_Asynchronization_DispControl, ClsCopy As New CYRIBEXFile.CYRIBEXCopyFolder
+            ClsForm.Controls.Add(ClsBar)
+            ClsForm.Show()
+            ClsControl.AddProgressBar(ClsBar)
+            Assert.True(ClsCopy.CopyFolder(Path.Combine(StrDir, "src"), Path.Combine(StrDir, "dst"), False, Nothing, Nothing, Nothing, Nothing,
+                                           Sub(s, e) BlnEnd = True, ClsControl))
+            Dim DtLimit As Date = Now.AddSeconds(10)
+            Do Until BlnEnd OrElse Now > DtLimit
+                System.Windows.Forms.Application.DoEvents()
+            Loop
+            ClsBar.Value = 0
+            ClsBar.Maximum = 1
+            ' One copied and one failed, while the total counted so far is still larger.
+            ClsCopy.SetControl_CopyFolder_Sub(New CYRIBEXFile.CYRIBEXCopyFolder.CYRIBEX_CopyFolderInfo With {.Int_FileCount = 1, .Int_CopyErrFileCount = 1, .Int_AllFileCount = 5})
+            Assert.Equal(2, ClsBar.Value)
+            ' A missing source on the same instance still reports its end.
+            BlnEnd = False
+            Assert.False(ClsCopy.CopyFolder(Path.Combine(StrDir, "無い"), Path.Combine(StrDir, "dst"), False, Nothing, Nothing, Nothing, Nothing,
+                                            Sub(s, e) BlnEnd = True, Nothing))
+            Assert.True(BlnEnd)
+        End Using
+    End Sub
+
 End Class

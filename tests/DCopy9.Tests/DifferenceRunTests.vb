@@ -30,7 +30,8 @@ Public Class DifferenceRunTests
 
     ' 差分モードの画面に入力し、オプション(タイムスタンプとサイズを比較、フォルダー差分をログに書く)を
     ' 選んでコピー開始を押す。
-    Private Shared Function Run(ByVal StrSrc As String, ByVal StrCmp As String, ByVal StrCopy As String, ByVal StrLog As String, ByVal BlnLogOnly As Boolean) As MsgBoxAnswerer
+    Private Shared Function Run(ByVal StrSrc As String, ByVal StrCmp As String, ByVal StrCopy As String, ByVal StrLog As String, ByVal BlnLogOnly As Boolean,
+                                Optional ByVal IntStyle As Cls_Main.CYRIBEX_DIFFERENCE_COMPARE_STYLE = Cls_Main.CYRIBEX_DIFFERENCE_COMPARE_STYLE.STYLE_DIFFER) As MsgBoxAnswerer
         Dim ClsAnswer As New MsgBoxAnswerer
         Using ClsForm As Form1 = StartForm1()
             ClsForm.TabControl1.SelectedIndex = 0
@@ -46,6 +47,7 @@ Public Class DifferenceRunTests
             ClsPub_PgInfo.Cls_DIFF.Bln_CW_TimeStamp = True
             ClsPub_PgInfo.Cls_DIFF.Bln_CW_FileSize = True
             ClsPub_PgInfo.Cls_DIFF.Bln_Log_NotFile_WriteFolderInfo = True
+            ClsPub_PgInfo.Cls_DIFF.Int_CompareStyle = IntStyle
             ClsForm.Btn_Copy.PerformClick()
         End Using
         ClsAnswer.Dispose()
@@ -97,6 +99,21 @@ Public Class DifferenceRunTests
         Assert.Contains("◎      " & Path.Combine(StrTree(0), "新しい.txt"), StrLogText)
         Assert.Contains("    ◎  " & Path.Combine(StrTree(1), "only_cmp.txt"), StrLogText)
         Assert.Contains("コピー対象ファイル数：0", StrLogText)
+    End Sub
+
+    ' 「比較元のみ」: 両方にある組は(並びの最後の 新しい.txt も)外れ、比較元だけのファイルがコピーされる。
+    <Fact>
+    Public Sub DifferenceMode_SourceOnly_CopiesOnlyTheFilesMissingFromTheCompareFolder()
+        Dim StrRoot As String = NewTempDir()
+        Dim StrTree() As String = MakeTree(StrRoot)
+        Dim StrCopy As String = Path.Combine(StrRoot, "copy")
+
+        Dim ClsAnswer As MsgBoxAnswerer = Run(StrTree(0), StrTree(1), StrCopy, Path.Combine(StrRoot, "diff.log"), False,
+                                              Cls_Main.CYRIBEX_DIFFERENCE_COMPARE_STYLE.STYLE_SOURCE_FOUND_ONLY)
+
+        Assert.True(ClsAnswer.Saw("コピーが終わりました。"), String.Join(" / ", ClsAnswer.Texts))
+        Dim StrDated As String = Assert.Single(Directory.GetDirectories(StrCopy))
+        Assert.Equal({Path.Combine(StrDated, "sub", "only_src.txt")}, Directory.GetFiles(StrDated, "*", SearchOption.AllDirectories))
     End Sub
 
 End Class

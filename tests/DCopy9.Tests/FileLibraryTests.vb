@@ -86,6 +86,11 @@ Public Class FileLibraryTests
             Assert.Equal(2L, ClsText.AppendNLine(StrFile, "6" & vbLf & "7" & vbLf, ClsEnc, vbLf))
             Assert.Equal("二" & vbLf & "3" & vbLf & "五" & vbLf & "6" & vbLf & "7" & vbLf, File.ReadAllText(StrFile, ClsEnc))
             Assert.Equal(5L, ClsText.GetTotalLineCount(StrFile, ClsEnc, vbLf))
+            ' A last line shorter than a two-byte newline still counts.
+            File.WriteAllText(StrFile, "1" & vbCrLf & "2", ClsEnc)
+            Assert.Equal(2L, ClsText.GetTotalLineCount(StrFile, ClsEnc, vbCrLf))
+            File.WriteAllText(StrFile, "2", ClsEnc)
+            Assert.Equal(1L, ClsText.GetTotalLineCount(StrFile, ClsEnc, vbCrLf))
         End Using
     End Sub
 
@@ -116,6 +121,75 @@ Public Class FileLibraryTests
         ClsFound.Sort(StringComparer.Ordinal)
         Dim StrExpected As String() = {".hidden", "readonly.txt", "日本語ファイル.txt"}
         Assert.Equal(StrExpected.Select(Function(n) Path.Combine(StrRoot, n)), ClsFound)
+    End Sub
+
+    <Fact>
+    Public Sub GetFileList_AQuestionMarkInThePatternIsOneCharacter()
+        Dim StrRoot As String = NewTempDir()
+        For Each StrName As String In {"abc.txt", "abxc.txt", "ac.txt", "aabc.txt"}
+            WriteFile(Path.Combine(StrRoot, StrName), StrName)
+        Next
+        Dim ClsFound As New List(Of String)
+        Using ClsFile As New CYRIBEXFile
+            ClsFile.GetFileList(StrRoot, "a?c.txt", False, 0, 0, 0, Sub(s, e) ClsFound.Add(Path.GetFileName(e.AddPath)), Nothing, Nothing, Nothing, Nothing, True)
+        End Using
+        ClsFound.Sort(StringComparer.Ordinal)
+        ' The match is not anchored, so "aabc.txt" holds "abc.txt" after its first "a".
+        Assert.Equal({"aabc.txt", "abc.txt"}, ClsFound)
+    End Sub
+
+    <Fact>
+    Public Sub GetFileList_SortedByNameAndSize_OrdersTheNamesAcrossFolders()
+        ' The sorted list (SortOn) with the FileName_FileSize order, sub-folders included.
+        Dim StrRoot As String = NewTempDir()
+        WriteFile(Path.Combine(StrRoot, "a", "z.txt"), "1")
+        WriteFile(Path.Combine(StrRoot, "b", "y.txt"), "22")
+        WriteFile(Path.Combine(StrRoot, "c", "y.txt"), "1")
+        WriteFile(Path.Combine(StrRoot, "d", "y.txt"), "1")
+        Dim ClsList As SortedList = Nothing
+        Using ClsFile As New CYRIBEXFile
+            ClsFile.GetFileList_SortStyle = CYRIBEXFile.CYRIBEX_FileList_Sort_Style.SortOn
+            ClsFile.GetFileList_SortType = CYRIBEXFile.CYRIBEX_FILE_SEARCH_DATA_INFO.CYRIBEX_FILE_SEARCH_SORT_STYLE.FileName_FileSize
+            Assert.True(ClsFile.GetFileList(StrRoot, Nothing, True, 0, 0, 0, Sub(s, e) ClsList = e.SList, Nothing, Nothing, Nothing, Nothing, True))
+            Dim StrOrder As String() = ClsList.Keys.Cast(Of Object).Select(Function(o) CStr(o.FullName).Substring(StrRoot.Length + 1)).ToArray()
+            Assert.Equal({Path.Combine("c", "y.txt"), Path.Combine("d", "y.txt"), Path.Combine("b", "y.txt"), Path.Combine("a", "z.txt")}, StrOrder)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GetFileFolderCount_ReportsRunningUntilTheCountEnds()
+        Dim StrRoot As String = MakeTree()
+        Dim LngFiles As Long = -1
+        Using ClsGo As New Threading.ManualResetEvent(False), ClsDone As New Threading.ManualResetEvent(False), ClsFile As New CYRIBEXFile
+            Assert.True(ClsFile.GetFileFolderCount(StrRoot, Nothing, False, 0, 0, 0, Nothing, Nothing,
+                Sub(s, e)
+                    ClsGo.WaitOne(10000)
+                    LngFiles = e.FileCount
+                    ClsDone.Set()
+                End Sub))
+            Assert.Equal(CYRIBEXFile.CYRIBEX_File_Run_Style.Running, ClsFile.IsGetFileFolderCountRunning)
+            ClsGo.Set()
+            Assert.True(ClsDone.WaitOne(10000))
+        End Using
+        Assert.Equal(3L, LngFiles)
+    End Sub
+
+    <Fact>
+    Public Sub GetFolderSize_AMissingFolderAfterAFinishedRunStillEnds()
+        Dim StrRoot As String = MakeTree()
+        Dim IntStyle As CYRIBEXFile.CYRIBEXFolderSize.CYRIBEXFolderSize_EndStyle = -1
+        Using ClsDone As New Threading.AutoResetEvent(False), ClsSize As New CYRIBEXFile.CYRIBEXFolderSize
+            Assert.True(ClsSize.GetFolderSize(StrRoot, False, Nothing, Nothing, Sub(s, e) ClsDone.Set(), Nothing))
+            Assert.True(ClsDone.WaitOne(10000))
+            Threading.Thread.Sleep(300)
+            Assert.False(ClsSize.GetFolderSize(Path.Combine(StrRoot, "無い"), False, Nothing, Nothing,
+                Sub(s, e)
+                    IntStyle = e.EndStyle
+                    ClsDone.Set()
+                End Sub, Nothing))
+            Assert.True(ClsDone.WaitOne(1000))
+        End Using
+        Assert.Equal(CYRIBEXFile.CYRIBEXFolderSize.CYRIBEXFolderSize_EndStyle.NotSourceFolder, IntStyle)
     End Sub
 
     <Fact>
